@@ -1,0 +1,29 @@
+Friend Module DatasetExtension
+    <System.Runtime.CompilerServices.Extension()> _
+    Sub WriteTxt(ByVal ds As Data.DataSet, fileName As String)
+        ' Only the first table is written. With no tables, no file is created or overwritten.
+        If ds.Tables.Count > 0 Then
+            Dim sw As New IO.StringWriter()
+            Dim hearderList As New List(Of String)
+            For Each dc As Data.DataColumn In ds.Tables(0).Columns
+                hearderList.Add(dc.ColumnName)
+            Next
+
+
+            Dim header = String.Join(",", hearderList.ToArray.Select(Function(f) String.Format("""{0}""", f)))
+            sw.WriteLine(header)
+
+            Dim row As String
+            For Each dr As Data.DataRow In ds.Tables(0).Rows
+                ' Every value is quoted as text, so 1 and Smith give "1","Smith". A DBNull
+                ' gives "".
+                row = String.Join(",", dr.ItemArray.Select(Function(f) String.Format("""{0}""", f)))
+                sw.WriteLine(row)
+
+
+            Next
+            Dim result = sw.ToString
+            System.IO.File.WriteAllText(fileName, result)
+        End If
+    End Sub
+End Module
