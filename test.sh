@@ -1,7 +1,9 @@
 #!/usr/bin/env bash
-# Builds every part, the stand-ins and the tests, then runs all tests under Mono.
+# Builds every part, the stand-ins and the tests, starts the SQL Server stand-in (MariaDB behind a
+# TDS front), then runs all tests under Mono, with a display for the forms.
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Miridor.sln
-xvfb-run -a dotnet test Miridor.sln --no-build
+bash stubs/SqlServer/start.sh
+timeout 1800 xvfb-run -a dotnet test Miridor.sln --no-build

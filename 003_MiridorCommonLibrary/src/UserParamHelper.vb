@@ -15,12 +15,12 @@ Public Class UserParamHelper
 
 	<DebuggerStepThrough>
 	Public Shared Function GetParam(ByVal db As Database, ByVal user As String, ByVal sysdep As String, ByVal section As String, ByVal key As String) As String
-		Return UserParamHelper.GetParam(Of String)(db, sysdep, user, section, key, "NA", String.Empty)
+		Return UserParamHelper.GetParam(Of String)(db, user, sysdep, section, key, "NA", String.Empty)
 	End Function
 
 	<DebuggerStepThrough>
 	Public Shared Function GetParam(ByVal db As Database, ByVal user As String, ByVal sysdep As String, ByVal section As String, ByVal key As String, ByVal lg As String) As String
-		Return UserParamHelper.GetParam(Of String)(db, sysdep, user, section, key, lg, String.Empty)
+		Return UserParamHelper.GetParam(Of String)(db, user, sysdep, section, key, lg, String.Empty)
 	End Function
 
 	''' <summary>

@@ -1,0 +1,45 @@
+Public Class ParamHelperTests
+
+    <Fact>
+    Public Sub CabinetParamIsSetThenReadWithDefaultWhenMissing()
+        Dim db = TestDb.Database()
+        Dim section = NewKey()
+
+        Assert.True(CabinetParamHelper.GetParam(Of Boolean)(db, section, "Ged", True))
+        Assert.Equal("", CabinetParamHelper.GetParam(db, section, "Path_Template"))
+
+        Assert.True(CabinetParamHelper.SetParam(db, section, "Ged", "0"))
+        Assert.True(CabinetParamHelper.SetParam(db, section, "Path_Template", "C:\Modeles"))
+        Assert.False(CabinetParamHelper.GetParam(Of Boolean)(db, section, "Ged", True))
+        Assert.Equal("C:\Modeles", CabinetParamHelper.GetParam(db, section, "Path_Template"))
+        ' The value of another department is not this one's.
+        Assert.Equal("", CabinetParamHelper.GetParam(db, "001", section, "Path_Template"))
+    End Sub
+
+    <Fact>
+    Public Sub UserParamIsSetThenReadPerUserWithDefaultWhenMissing()
+        Dim db = TestDb.Database()
+        Dim section = NewKey()
+
+        Assert.Equal(7, UserParamHelper.GetParam(Of Integer)(db, "jsmith", section, "FilterDaysBefore", 7))
+        Assert.True(UserParamHelper.SetParam(db, "jsmith", section, "FilterDaysBefore", "30"))
+        Assert.True(UserParamHelper.SetParam(db, "jsmith", section, "SilentMode", "1"))
+
+        Assert.Equal(30, UserParamHelper.GetParam(Of Integer)(db, "jsmith", section, "FilterDaysBefore", 7))
+        Assert.True(UserParamHelper.GetParam(Of Boolean)(db, "jsmith", section, "SilentMode", False))
+        Assert.Equal(7, UserParamHelper.GetParam(Of Integer)(db, "other", section, "FilterDaysBefore", 7))
+    End Sub
+
+    <Fact>
+    Public Sub UserParamOfADepartmentIsReadBackByTheStringOverloads()
+        Dim db = TestDb.Database()
+        Dim section = NewKey()
+
+        Assert.True(UserParamHelper.SetParam(db, "jsmith", "001", section, "FilterType", "Weeks"))
+
+        Assert.Equal("Weeks", UserParamHelper.GetParam(db, "jsmith", "001", section, "FilterType"))
+        Assert.Equal("Weeks", UserParamHelper.GetParam(db, "jsmith", "001", section, "FilterType", "NA"))
+        Assert.Equal("", UserParamHelper.GetParam(db, "jsmith", section, "FilterType"))
+    End Sub
+
+End Class
