@@ -98,6 +98,17 @@ Module Common
 
 #End Region
 
+#Region "Settings"
+
+    ''' <summary>
+    ''' Reads the store's parameters again, so that a PDF generation starts from them.
+    ''' </summary>
+    Public Sub LoadInitialSettings()
+        gestdoc.LoadSettings()
+    End Sub
+
+#End Region
+
 #Region "Properties"
 
 
