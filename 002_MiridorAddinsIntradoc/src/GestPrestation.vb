@@ -455,7 +455,7 @@ Public Class GestPrestation
     Public Sub deletePrest(preCode As Integer)
         Try
             Dim cmd As DbCommand = Common.Db.GetStoredProcCommand("pre_DeleteById")
-            Common.Db.AddInParameter(cmd, "@preCode ", DbType.Int32, preCode)
+            Common.Db.AddInParameter(cmd, "@preCode", DbType.Int32, preCode)
             Common.Db.ExecuteNonQuery(cmd)
         Catch ex As Exception
             ExceptionLogging.SendExceptToDB(Common.Db, ex, Common.gestdoc.App)

@@ -172,7 +172,7 @@ sealed class Session
     /// <summary>Runs SQL text with named parameters; sends each result set, returns the rows changed (-1: none).</summary>
     long Execute(string sql, IReadOnlyList<Parameter> parameters, TokenWriter w, byte doneToken)
     {
-        using var command = new MySqlCommand(sql, db);
+        using var command = new MySqlCommand(Translate.Sql(sql), db);
         foreach (var p in parameters) command.Parameters.AddWithValue(p.Name, ToMariaDb(p.Value));
         return Send(command, w, doneToken);
     }
