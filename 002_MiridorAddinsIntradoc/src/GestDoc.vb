@@ -107,7 +107,11 @@ Public Class GestDoc
         Return path
     End Function
 
-    ''' <summary>The default file name: the case code, then the document's name or the first mail's subject.</summary>
+    ''' <summary>
+    ''' The default file name: the case code, then the document's name or the first mail's subject
+    ''' (none while the mails are not listed yet: each is then named by its subject).
+    ''' </summary>
+
     Public Shared Function FillFileName() As String
         Dim name As String
         If App = "outlook" Then
@@ -118,7 +122,7 @@ Public Class GestDoc
             name = Now.ToString("yyyyMMdd")
         End If
         name = CleanName(name)
-        If String.IsNullOrEmpty(aff_Code) OrElse name.StartsWith(aff_Code.Trim & "_") Then Return name
+        If name = "" OrElse String.IsNullOrEmpty(aff_Code) OrElse name.StartsWith(aff_Code.Trim & "_") Then Return name
         Return aff_Code.Trim & "_" & name
     End Function
 
