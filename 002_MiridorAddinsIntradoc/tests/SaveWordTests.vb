@@ -26,7 +26,10 @@ Public Class SaveWordTests
 
             Assert.Equal("Courrier\Sortant", Find(Of System.Windows.Forms.TreeView)(form, "TrvFolders").SelectedNode.FullPath)
             Assert.True(Find(Of Button)(form, "BtSave").Enabled)
+            ' The dialog keeps the services choice of the last save.
+            Find(Of CheckBox)(form, "cbxPrestation").Checked = False
             Find(Of TextBox)(form, "txtFileName").Text = "Lettre 1"
+
             Find(Of TextBox)(form, "Save1.txtComment").Text = "First letter"
             Find(Of Button)(form, "BtSave").PerformClick()
             Pump()

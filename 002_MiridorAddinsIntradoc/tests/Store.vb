@@ -32,6 +32,10 @@ Public Module Store
         Execute("insert into Affaire (aff_Code, aff_Name) values (@p0, @p1)", code, "Case " & code)
         Execute("insert into Contact (co_Code, co_Full) values (@p0, @p1)", "C" & code, "Client of " & code)
         Execute("insert into AffaireClient (aff_Code, co_Code) values (@p0, @p1)", code, "C" & code)
+        Execute("delete from Collabo where col_Code = 'JSMITH'")
+        Execute("insert into Collabo (col_Code, col_Name) values ('JSMITH', 'John Smith')")
+        Execute("insert into Tarif (tar_Code, tar_Name, tar_Unit, tar_Price) values (@p0, 'Consultation', 'heure', 50)", "TAR" & code)
+
         Return code
     End Function
 
