@@ -21,7 +21,7 @@ Module Common
             ' Only a non-empty result is cached. While the server check fails, every read opens
             ' the ini file again and repeats the check.
             If String.IsNullOrEmpty(_ConnectionString) Then
-                Dim ini As String = String.Format("{0}\Northwind Soft\Miridor\avo.ini", System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData))
+                Dim ini As String = String.Format("{0}\Top System\Miridor\avo.ini", System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData))
                 Dim cp = New ConfigParser(ini)
                 If cp.IsServerAvailable(30000) Then
                     Dim hp = New Helper()

@@ -90,7 +90,7 @@ Public Class ContentPane
             Me.txtCode.Text = code
             Me.txtDescription.Text = description
             Me.btDelete.Visible = True
-            btAdd.Text = CommonInfoWord.TopMessageV2(Db, "AddinWord", "Edit", "Edit", Globals.ThisAddIn.Lg, "", "TopPortal")
+            btAdd.Text = CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "Edit", "Edit", Globals.ThisAddIn.Lg, "", "TopPortal")
         Else
             ' This puts the selection on the clipboard, replacing whatever the user had copied
             ' there.
@@ -102,15 +102,15 @@ Public Class ContentPane
             Me.btDelete.Visible = False
         End If
 
-        Me.ToolTip1.SetToolTip(txtCode, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Code", Globals.ThisAddIn.Lg, "", "TopPortal"))
-        Me.ToolTip1.SetToolTip(txtLabel, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Label", Globals.ThisAddIn.Lg, "", "TopPortal"))
-        Me.ToolTip1.SetToolTip(txtContent, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Content", Globals.ThisAddIn.Lg, "", "TopPortal"))
-        Me.ToolTip1.SetToolTip(txtDescription, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Description", Globals.ThisAddIn.Lg, "", "TopPortal"))
-        Me.ToolTip1.SetToolTip(btAdd, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Add", Globals.ThisAddIn.Lg, "", "TopPortal"))
-        Me.ToolTip1.SetToolTip(btCancel, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Cancel", Globals.ThisAddIn.Lg, "", "TopPortal"))
-        Me.ToolTip1.ToolTipTitle = CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Info", Globals.ThisAddIn.Lg, "", "TopPortal")
+        Me.ToolTip1.SetToolTip(txtCode, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Code", Globals.ThisAddIn.Lg, "", "TopPortal"))
+        Me.ToolTip1.SetToolTip(txtLabel, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Label", Globals.ThisAddIn.Lg, "", "TopPortal"))
+        Me.ToolTip1.SetToolTip(txtContent, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Content", Globals.ThisAddIn.Lg, "", "TopPortal"))
+        Me.ToolTip1.SetToolTip(txtDescription, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Description", Globals.ThisAddIn.Lg, "", "TopPortal"))
+        Me.ToolTip1.SetToolTip(btAdd, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Add", Globals.ThisAddIn.Lg, "", "TopPortal"))
+        Me.ToolTip1.SetToolTip(btCancel, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Cancel", Globals.ThisAddIn.Lg, "", "TopPortal"))
+        Me.ToolTip1.ToolTipTitle = CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Info", Globals.ThisAddIn.Lg, "", "TopPortal")
 
-        CommonInfoWord.TranslateFormV2(Me, Db, Globals.ThisAddIn.Lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Db, Globals.ThisAddIn.Lg)
     End Sub
 
     Public Sub New()
@@ -174,13 +174,13 @@ Public Class ContentPane
         ' reported. Whitespace passes, and the description may stay empty.
         If String.IsNullOrEmpty(txtContent.Text) Then
             retour = False
-            message = CommonInfoWord.TopMessageV2(Db, "AddinWord", "Error", "ErrorContent", Globals.ThisAddIn.Lg, "", "TopPortal")
+            message = CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "Error", "ErrorContent", Globals.ThisAddIn.Lg, "", "TopPortal")
         ElseIf String.IsNullOrEmpty(Me.txtCode.Text) Then
             retour = False
-            message = CommonInfoWord.TopMessageV2(Db, "AddinWord", "Error", "ErrorCode", Globals.ThisAddIn.Lg, "", "TopPortal")
+            message = CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "Error", "ErrorCode", Globals.ThisAddIn.Lg, "", "TopPortal")
         ElseIf String.IsNullOrEmpty(Me.txtLabel.Text) Then
             retour = False
-            message = CommonInfoWord.TopMessageV2(Db, "AddinWord", "Error", "ErrorLabel", Globals.ThisAddIn.Lg, "", "TopPortal")
+            message = CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "Error", "ErrorLabel", Globals.ThisAddIn.Lg, "", "TopPortal")
         Else
             retour = True
         End If

@@ -78,7 +78,7 @@ Public Class FieldsReplace
 
         ' Cet appel est requis par le concepteur.
         InitializeComponent()
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
 
         ' Ajoutez une initialisation quelconque après l'appel InitializeComponent().
 

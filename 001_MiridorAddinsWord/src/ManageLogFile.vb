@@ -34,7 +34,7 @@ Module ManageLogFile
     Public ReadOnly Property Logfile() As String
         Get
             ' The folder is created on demand on every read.
-            Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Example Vendor\Miridor"
+            Dim folder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Top System\Miridor"
             If Not System.IO.Directory.Exists(folder) Then
                 System.IO.Directory.CreateDirectory(folder)
             End If

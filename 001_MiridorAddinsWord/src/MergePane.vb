@@ -25,26 +25,26 @@ Public Class MergePane
             Select Case Me.Type
 
                 Case MergeType.Letter, MergeType.LetterCase, MergeType.LetterContact
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleParam", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleParam", CommonInfoIntradoc._Lg, "", "TopPortal")
 
 
                 Case MergeType.MailingParties
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleMailing", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleMailing", CommonInfoIntradoc._Lg, "", "TopPortal")
 
                 Case MergeType.MailingContacts
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleMailingContact", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleMailingContact", CommonInfoIntradoc._Lg, "", "TopPortal")
 
                 Case MergeType.MailingCreditors
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleCreancier", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleCreancier", CommonInfoIntradoc._Lg, "", "TopPortal")
 
                 Case MergeType.Invoice
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleFacture", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleFacture", CommonInfoIntradoc._Lg, "", "TopPortal")
 
                 Case MergeType.Agenda
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleFixation", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleFixation", CommonInfoIntradoc._Lg, "", "TopPortal")
 
                 Case MergeType.Unknown
-                    Return CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleInconnu", CommonInfoWord._Lg, "", "TopPortal")
+                    Return CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "TitleInconnu", CommonInfoIntradoc._Lg, "", "TopPortal")
 
                 Case Else
                     Return String.Empty
@@ -58,13 +58,13 @@ Public Class MergePane
     Public Sub New()
         InitializeComponent()
         ' No source control is added here, so MergeSourceControl stays Nothing.
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
     End Sub
 
     Public Sub New(ByVal type As MergeType)
 
         InitializeComponent()
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
 
         ' Initialisations du composant
         If Not Me.DesignMode Then

@@ -475,8 +475,8 @@ Public Class MergePreview
 
     Private Sub MergePreview_Load(sender As Object, e As EventArgs) Handles Me.Load
         FillContent()
-        ToolTip1.SetToolTip(btMerge, CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "btMerge", Globals.ThisAddIn.Lg, , "TopPortal"))
-        ToolTip1.ToolTipTitle = CommonInfoWord.TopMessageV2(Db, "AddinWord", "TootlTip", "Info", Globals.ThisAddIn.Lg, , "TopPortal")
+        ToolTip1.SetToolTip(btMerge, CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "btMerge", Globals.ThisAddIn.Lg, , "TopPortal"))
+        ToolTip1.ToolTipTitle = CommonInfoIntradoc.TopMessageV2(Db, "AddinWord", "TootlTip", "Info", Globals.ThisAddIn.Lg, , "TopPortal")
     End Sub
 
     Private Sub FillContent()

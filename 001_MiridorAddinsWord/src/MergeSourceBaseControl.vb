@@ -24,7 +24,23 @@ Public Class MergeSourceBaseControl
             _dsData = value
         End Set
     End Property
+    ''' <summary>The fields of the document ("/Nom/Ville/"), read again when refresh is set.</summary>
+    Default Public ReadOnly Property Item(ByVal refresh As Boolean) As String
+        Get
+            Return FieldSelection(refresh)
+        End Get
+    End Property
+
+    ''' <summary>The fields of the document, or "" when fieldName is not one of them.</summary>
+    Default Public ReadOnly Property Item(ByVal fieldName As String, ByVal refresh As Boolean) As String
+        Get
+            Dim selection As String = FieldSelection(refresh)
+            Return If(InStr(selection, "/" & fieldName & "/", CompareMethod.Text) > 0, selection, String.Empty)
+        End Get
+    End Property
+
     Protected Overridable ReadOnly Property IsParametersValid As Boolean
+
         Get
             Return True
 

@@ -22,7 +22,7 @@ Partial Public Class MergeSourceMailingCreditors
         InitCbSelection()
 
         'traduction du formulaire
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
 
     End Sub
 
@@ -156,7 +156,7 @@ Partial Public Class MergeSourceMailingParties
         txtAffCode.User = Environment.UserName
 
         'traduction du formulaire
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
     End Sub
 
     Public Sub GetCaseData(ByVal affCode As String)

@@ -89,7 +89,7 @@ Public Class MergeSourceInvoice
         InitializeComponent()
 
         ' Translation must run after InitializeComponent, because the controls must exist first.
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
     End Sub
 
 #Region "Methods" 
@@ -102,7 +102,43 @@ Public Class MergeSourceInvoice
         InitializeInvoice()
     End Sub
 
+    ''' <summary>
+    ''' Loads the invoice's header ([PelsaVan].[FactureFormGetHeader]): its name, client, date,
+    ''' type and the client's language, kept as the document's properties; then its data.
+    ''' </summary>
+    Public Sub InitializeInvoice()
+        Dim header As DataRow = GetHeader(FacCode, JnlCode, sysdep, SysYear)
+        If header IsNot Nothing Then
+            Fac_Code = FacCode
+            Fac_Jnl = JnlCode
+            Fac_SysDep = sysdep
+            Fac_Date = header("fac_Date").ToString
+            Fac_Type = header("fac_Type").ToString
+            Co_lgCode = header("co_LgCode").ToString
+            txtFacName.Text = header("fac_Name").ToString
+            txtCoName.Text = header("co_Name").ToString
+        End If
+        LoadData()
+    End Sub
+
+    Private Function GetHeader(ByVal facCode As String, ByVal jnlCode As String, ByVal sysDep As String, ByVal sysYear As String) As DataRow
+        Dim cmd As SqlCommand = CType(Common.Db.GetStoredProcCommand("[PelsaVan].[FactureFormGetHeader]"), SqlCommand)
+        Common.Db.AddInParameter(cmd, "@sysDep", DbType.String, sysDep)
+        Common.Db.AddInParameter(cmd, "@sysYear", DbType.String, sysYear)
+        Common.Db.AddInParameter(cmd, "@facJnl", DbType.String, jnlCode)
+        Common.Db.AddInParameter(cmd, "@facCode", DbType.String, facCode)
+        Dim ds As DataSet = Common.Db.ExecuteDataSet(cmd)
+        Return If(ds.Tables(0).Rows.Count > 0, ds.Tables(0).Rows(0), Nothing)
+    End Function
+
+    ''' <summary>The origin of the invoice (of its header), which names its file.</summary>
+    Private Function getFacOrigine(ByVal facCode As String, ByVal jnlCode As String, ByVal sysDep As String, ByVal sysYear As String) As String
+        Dim header As DataRow = GetHeader(facCode, jnlCode, sysDep, sysYear)
+        Return If(header Is Nothing, String.Empty, header("fac_Origine").ToString)
+    End Function
+
     'Retourne les données via la procedure stocké[PelsaVan].[FactureGetData]
+
     Protected Overrides Function GetData() As System.Data.DataSet
         Dim cmd As SqlCommand = CType(Common.Db.GetStoredProcCommand("[PelsaVan].[FactureGetData]"), SqlCommand)
         Common.Db.AddInParameter(cmd, "@Key", DbType.String, key)
@@ -162,7 +198,7 @@ Public Class MergeSourceInvoice
     End Sub
     'Set the data in db
     Private Sub FactureFormSetData()
-        Dim cmd As SqlCommand = CType(Miridor.Common.Db.GetStoredProcCommand("[PelsaVan].[FactureFormSetData]"), SqlCommand)
+        Dim cmd As SqlCommand = CType(Common.Db.GetStoredProcCommand("[PelsaVan].[FactureFormSetData]"), SqlCommand)
         Db.AddInParameter(cmd, "@sysDep", DbType.String, sysdep)
         Db.AddInParameter(cmd, "@sysYear", DbType.String, SysYear)
         Db.AddInParameter(cmd, "@facJnl", DbType.String, JnlCode)

@@ -43,7 +43,7 @@ Public Class MergeSourceLetter
         Me.txtCoCode.User = System.Environment.UserName
 
         ' Runs after InitializeComponent so that the controls exist when they are translated.
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, Me.lg)
+        Miridor.Common.Library.CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, Me.lg)
     End Sub
 
 #End Region

@@ -112,7 +112,7 @@ Public Class MergeSourceMailingContacts
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        CommonInfoWord.TranslateFormV2(Me, Common.Db, lg)
+        CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, lg)
 
 
     End Sub

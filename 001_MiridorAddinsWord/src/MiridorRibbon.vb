@@ -13,6 +13,11 @@ Partial Public Class MiridorRibbon
 
 
 #Region "IRibbonExtensibility Members"
+    Public Function GetCustomUI(ByVal ribbonID As String) As String Implements Office.IRibbonExtensibility.GetCustomUI
+        Return GetResourceText("Miridor.Addins.Word.MiridorRibbon.xml")
+    End Function
+
+
     ''' <summary>
     ''' Keeps the IRibbonUI so that Activate can switch tabs later. It must stay public so Office
     ''' can reach it through COM.
@@ -84,7 +89,7 @@ Public Class PelsaVan
     Sub LetterCase(ByVal affCode As String) Implements IPelsaVan.LetterCase
         ' Letter already catches its own failures inside its Try. This Try catches failures from
         ' the trace step that Letter runs before its Try.
-        Dim msg As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeginLetter", CommonInfoWord._Lg, "", "TopPortal")
+        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeginLetter", CommonInfoIntradoc._Lg, "", "TopPortal")
         writetrace(msg)
         Try
             Letter(MergeType.LetterCase, affCode)
@@ -103,7 +108,7 @@ Public Class PelsaVan
     End Sub
 
     Private Sub Letter(ByVal type As MergeType, ByVal code As String)
-        Dim msg As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeforeLoad", CommonInfoWord._Lg, "", "TopPortal")
+        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeforeLoad", CommonInfoIntradoc._Lg, "", "TopPortal")
         writetrace(msg)
         Try
             Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorWait
@@ -178,7 +183,7 @@ Public Class PelsaVan
 
 
     Public Sub HelloWorld() Implements IPelsaVan.HelloWorld
-        Dim msg As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "HelloWord", CommonInfoWord._Lg, "", "TopPortal")
+        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "HelloWord", CommonInfoIntradoc._Lg, "", "TopPortal")
         ' The message text is used as a format string, with {0} receiving the current time. Any
         ' placeholder above {0} throws FormatException.
         MsgBox(String.Format(msg, Now.ToLongTimeString))
@@ -190,7 +195,7 @@ Public Class PelsaVan
     Public Sub writetrace(msg As String, Optional ByVal infosuplem As String = "")
         Try
 
-            Dim logFile As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Northwind Soft\Miridor\AddinWordTrace.log"
+            Dim logFile As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Top System\Miridor\AddinWordTrace.log"
             Dim fs As System.IO.FileStream
             If File.Exists(logFile) Then
                 fs = File.Open(logFile, FileMode.Append)

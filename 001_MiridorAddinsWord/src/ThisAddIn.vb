@@ -5,6 +5,8 @@ Partial Public NotInheritable Class ThisAddIn
     Implements INotifyPropertyChanged
     Public PelsaVan As PelsaVan
     Public Ribbon As MiridorRibbon
+    ''' <summary>The one task pane of the add-in at a time: the merge pane or the fields pane.</summary>
+    Public PelsaVanPane As Microsoft.Office.Tools.CustomTaskPane
     Public GaffCode As String
     Public AvoFacCode As String 'Facture n° FAF000000
     Public AvoFacDate As String 'Date de la facture
@@ -97,7 +99,18 @@ Partial Public NotInheritable Class ThisAddIn
         End Set
     End Property
 
+    ''' <summary>A path parameter of section Path: Path_Template, Path_Agenda or Path_Invoice.</summary>
+    Default Public Property Item(ByVal keyPath As String) As String
+        Get
+            Return PathTemplate(keyPath)
+        End Get
+        Set(value As String)
+            PathTemplate(keyPath) = value
+        End Set
+    End Property
+
     Public Property PathTemplate(ByVal pathType As String) As String
+
         Get
             Dim path As String = String.Empty
 
@@ -133,7 +146,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim verMaj As Integer = Convert.ToInt32(verStr.Split("."c)(0))
             Dim isSatisfied = verMaj >= 12
             If Not isSatisfied Then
-                Dim messageAlert = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "VersionOffice", Lg, "", "TopPortal")
+                Dim messageAlert = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "VersionOffice", Lg, "", "TopPortal")
                 MessageBox.Show(messageAlert)
             End If
             Return isSatisfied
@@ -175,8 +188,34 @@ Partial Public NotInheritable Class ThisAddIn
     End Function
 
 
+    ''' <summary>
+    ''' The user (the Windows account), the language and department (his user parameters
+    ''' Miridor/Lg and Miridor/SysDep) and the year; the Word events the add-in handles. Offline
+    ''' (no database server), the add-in says so and stays uninitialized.
+    ''' </summary>
+    Private Sub ThisAddIn_Startup()
+        Try
+            Dim configFilePath As String = $"{System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)}\Top System\Miridor\avo.ini"
+            If New ConfigParser(configFilePath).IsServerAvailable(30000) Then
+                User = Environment.UserName
+                Lg = UserParamHelper.GetParam(Of String)(Common.Db, User, "Miridor", "Lg", "FR")
+                SysDep = UserParamHelper.GetParam(Of String)(Common.Db, User, "Miridor", "SysDep", "000")
+                SysYear = Now.Year.ToString
+                AddHandler Application.DocumentBeforeClose, AddressOf WordApp_DocumentBeforeClose
+                AddHandler Application.WindowBeforeRightClick, AddressOf ApplicationEvents4_WindowBeforeRightClickEventHandler
+                isInitialized = True
+            Else
+                OffLine = "True"
+                ShowCustomMessageBox()
+            End If
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
+    End Sub
+
     Private Sub ThisAddIn_Close() Handles Me.Shutdown
     End Sub
+
 
     Public Sub ApplicationEvents4_WindowBeforeRightClickEventHandler(selection As Microsoft.Office.Interop.Word.Selection, ByRef Cancel As Boolean)
 
@@ -206,7 +245,7 @@ Partial Public NotInheritable Class ThisAddIn
     Protected Overrides Function CreateRibbonExtensibilityObject() As Microsoft.Office.Core.IRibbonExtensibility
 
         'http://msdn.microsoft.com/en-us/library/vstudio/bb608590.aspx
-        Dim configFilePath As String = $"{System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)}\DordeRex\Miridor\avo.ini"
+        Dim configFilePath As String = $"{System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonApplicationData)}\Top System\Miridor\avo.ini"
         Dim configParser = New ConfigParser(configFilePath)
         ' When Nothing is returned, Ribbon stays Nothing. ShowMergePane and Merge call
         ' Ribbon.Activate and rely on it being set.
@@ -247,13 +286,13 @@ Partial Public NotInheritable Class ThisAddIn
                         Case "btOpenIntradoc"
                             ShowOpenIntradoc()
                         Case Else
-                            Dim messageForUser = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "ControlClicked", Lg, "", "TopPortal")
+                            Dim messageForUser = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "ControlClicked", Lg, "", "TopPortal")
                             MsgBox(String.Format(messageForUser, control.Id))
 
                     End Select
                     My.Computer.Keyboard.SendKeys("{F6}")
                 Else
-                    Dim messageAlert As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "InitializedAddin", Lg, "", "TopPortal")
+                    Dim messageAlert As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "InitializedAddin", Lg, "", "TopPortal")
 
                     MessageBox.Show(messageAlert)
                 End If
@@ -335,7 +374,7 @@ Partial Public NotInheritable Class ThisAddIn
             ' The width is read before the control is added, so the task pane gets the control's
             ' designed width.
             Dim width As Integer = pane.Width
-            Dim title As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "Champs", Lg, "", "TopPortal")
+            Dim title As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "Champs", Lg, "", "TopPortal")
             pane.AllowDrop = True
             pane.Enabled = True
             PelsaVanPane = CustomTaskPanes.Add(pane, title)
@@ -359,7 +398,7 @@ Partial Public NotInheritable Class ThisAddIn
             Application.WindowState = Microsoft.Office.Interop.Word.WdWindowState.wdWindowStateMaximize
             Reset()
         Catch ex As Exception
-            Dim msg As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "Activation", Lg, "", "TopPortal")
+            Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "Activation", Lg, "", "TopPortal")
             MsgBox(msg & vbCrLf & ex.ToString)
         End Try
 
@@ -387,7 +426,7 @@ Partial Public NotInheritable Class ThisAddIn
             ' Template-free merges require that no document is open. The user either closes them
             ' all or gets Nothing back.
             If Not IsTemplateNeeded(mergeKind) And Globals.ThisAddIn.Application.Documents.Count > 0 Then
-                Dim messageAlert = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "ClosedDoc", Lg, "", "TopPortal")
+                Dim messageAlert = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "ClosedDoc", Lg, "", "TopPortal")
                 Dim reponse As DialogResult = MessageBox.Show(messageAlert, "", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
 
                 Select Case reponse
@@ -469,9 +508,9 @@ Partial Public NotInheritable Class ThisAddIn
 
             ' The alert shows only while the registry value is absent; any stored value, whatever
             ' it is, suppresses it.
-            Dim myValue As Object = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\DordeRex", "showOfflineAlert", Nothing)
+            Dim myValue As Object = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Top System", "showOfflineAlert", Nothing)
             If myValue Is Nothing Then
-                Dim frm = New DordeRex.Windows.formOffLine
+                Dim frm = New TopSystem.Windows.formOffLine
                 frm.ShowDialog()
             End If
         End If
@@ -493,7 +532,7 @@ Partial Public NotInheritable Class ThisAddIn
             ResetPane()
             Type = MergeType.Unknown
         Catch ex As Exception
-            Dim msgError As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "ResetError", Lg, "", "TopPortal")
+            Dim msgError As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "ErrorOffice", "ResetError", Lg, "", "TopPortal")
             MsgBox(msgError)
         End Try
     End Sub
@@ -529,7 +568,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim fedPane As FieldsReplace = New FieldsReplace
             Dim pane As Microsoft.Office.Tools.CustomTaskPane
             Dim width As Integer = fedPane.Width
-            Dim title As String = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "ReplaceFusion", Lg, "", "TopPortal")
+            Dim title As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "ReplaceFusion", Lg, "", "TopPortal")
             pane = CustomTaskPanes.Add(fedPane, title)
             pane.DockPosition = Microsoft.Office.Core.MsoCTPDockPosition.msoCTPDockPositionFloating
             pane.Width = width
@@ -887,7 +926,7 @@ Partial Public NotInheritable Class ThisAddIn
                 datas.WriteTxt(DataSourceFileName)
                 Merge()
             Next
-            Dim messageAlert = CommonInfoWord.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "MergeComplete", Lg, "", "TopPortal")
+            Dim messageAlert = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "MergeComplete", Lg, "", "TopPortal")
 
             MsgBox(messageAlert)
 

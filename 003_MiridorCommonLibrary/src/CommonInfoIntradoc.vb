@@ -21,7 +21,8 @@ Public Module CommonInfoIntradoc
     ''' value is sent as the default text. On error the message is shown and logged, and a fixed
     ''' text is returned.
     ''' </summary>
-    Function TopMessageV2(ByVal db As Database, ByVal appModule As String, ByVal type As String, ByVal code As String, ByVal lg As String, ByVal value As String, Optional ByVal SqlConnection As String = "TopPortal") As String
+    Function TopMessageV2(ByVal db As Database, ByVal appModule As String, ByVal type As String, ByVal code As String, ByVal lg As String, Optional ByVal value As String = "", Optional ByVal SqlConnection As String = "TopPortal") As String
+
 
         Try
 

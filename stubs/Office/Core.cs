@@ -35,3 +35,64 @@ namespace Microsoft.Office.Core
         public IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 }
+
+namespace Microsoft.Office.Core
+{
+    public enum MsoCTPDockPosition { msoCTPDockPositionLeft = 0, msoCTPDockPositionTop = 1, msoCTPDockPositionRight = 2, msoCTPDockPositionBottom = 3, msoCTPDockPositionFloating = 4 }
+
+    public enum MsoShapeType { msoAutoShape = 1, msoPicture = 13, msoTextBox = 17 }
+
+    /// <summary>The ribbon of an add-in: its XML, whose callbacks the host calls by name.</summary>
+    public interface IRibbonExtensibility
+    {
+        string GetCustomUI(string RibbonID);
+    }
+
+    public interface IRibbonUI
+    {
+        void Invalidate();
+        void InvalidateControl(string ControlID);
+        void ActivateTab(string ControlID);
+    }
+
+    public interface IRibbonControl
+    {
+        string Id { get; }
+        object Context { get; }
+        string Tag { get; }
+    }
+
+    public class CommandBarControl
+    {
+        public string Caption { get; set; }
+        public bool Visible { get; set; } = true;
+    }
+
+    public class CommandBarControls : System.Collections.IEnumerable
+    {
+        readonly System.Collections.Generic.List<CommandBarControl> items = new System.Collections.Generic.List<CommandBarControl>();
+
+        public CommandBarControl this[object index] => index is int i ? items[i - 1]
+            : items.Find(c => c.Caption == (string)index) ?? throw new System.ArgumentException("No control " + index + " on this bar.");
+
+        public int Count => items.Count;
+
+        public CommandBarControl Add(string caption) { var c = new CommandBarControl { Caption = caption }; items.Add(c); return c; }
+
+        public System.Collections.IEnumerator GetEnumerator() => items.GetEnumerator();
+    }
+
+    public class CommandBar
+    {
+        public CommandBar(string name) => Name = name;
+        public string Name { get; }
+        public CommandBarControls Controls { get; } = new CommandBarControls();
+    }
+
+    public class CommandBars
+    {
+        readonly System.Collections.Generic.Dictionary<string, CommandBar> bars = new System.Collections.Generic.Dictionary<string, CommandBar>(System.StringComparer.OrdinalIgnoreCase);
+
+        public CommandBar this[object index] => bars.TryGetValue((string)index, out var bar) ? bar : bars[(string)index] = new CommandBar((string)index);
+    }
+}
