@@ -12,7 +12,8 @@ Public Module Store
 
     ''' <summary>The avo.ini of this machine (003), with its one profile on the stand-in.</summary>
     Public Function MachineIni() As AvoIni
-        Return New AvoIni("[Settings]", "[DatabaseMiridor]", "ServerName=localhost", "DataBase=MIRIDOR", "IntegratedLogin=0")
+        Return New AvoIni(File.ReadAllLines(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "avo.ini")))
+
     End Function
 
     ''' <summary>Makes the store's settings and folders, and a case of its own; returns the case code.</summary>

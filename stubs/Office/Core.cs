@@ -96,3 +96,34 @@ namespace Microsoft.Office.Core
         public CommandBar this[object index] => bars.TryGetValue((string)index, out var bar) ? bar : bars[(string)index] = new CommandBar((string)index);
     }
 }
+
+namespace Microsoft.Office.Core
+{
+    /// <summary>An add-in as the host lists it, with the automation object that it hands out.</summary>
+    public class COMAddIn
+    {
+        public string ProgId { get; internal set; }
+        public object Object { get; set; }
+        public bool Connect { get; set; } = true;
+    }
+
+    public class COMAddIns : System.Collections.IEnumerable
+    {
+        readonly System.Collections.Generic.List<COMAddIn> items = new System.Collections.Generic.List<COMAddIn>();
+
+        public int Count => items.Count;
+
+        public COMAddIn Item(ref object Index)
+        {
+            object index = Index;
+            return index is int i ? items[i - 1]
+                : items.Find(a => string.Equals(a.ProgId, (string)index, System.StringComparison.OrdinalIgnoreCase)) ?? throw new System.Runtime.InteropServices.COMException("No add-in " + index);
+        }
+
+
+        /// <summary>What the host does when it has loaded an add-in.</summary>
+        public void Register(string progId, object automationObject) => items.Add(new COMAddIn { ProgId = progId, Object = automationObject });
+
+        public System.Collections.IEnumerator GetEnumerator() => items.GetEnumerator();
+    }
+}

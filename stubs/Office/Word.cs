@@ -42,6 +42,8 @@ namespace Microsoft.Office.Interop.Word
         public WdWindowState WindowState { get; set; }
         public object CustomizationContext { get; set; }
         public CommandBars CommandBars { get; } = new CommandBars();
+        public COMAddIns COMAddIns { get; } = new COMAddIns();
+
         public Documents Documents { get; }
         public Document ActiveDocument { get; internal set; }
         public Selection Selection { get; }
