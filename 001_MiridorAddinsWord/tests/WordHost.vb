@@ -18,8 +18,13 @@ Public Class WordHost
     Public Sub New()
         AddHandler Microsoft.Office.Tools.CustomTaskPaneCollection.Changed, Sub(s, e) collections.Add(CType(s, Microsoft.Office.Tools.CustomTaskPaneCollection))
         Host = New Host(Word, "Miridor.Addins.Word", New Microsoft.Office.Tools.Word.ApplicationFactory(), GetType(ThisAddIn).Assembly)
-        Host.Start()
+        Window = New HostForm(Host)
+        Window.Show()
+        Pump()
     End Sub
+
+    ''' <summary>Word's window, where the host docks the task panes.</summary>
+    Public ReadOnly Window As HostForm
 
     Public ReadOnly Property AddIn As ThisAddIn
         Get
@@ -55,7 +60,7 @@ Public Class WordHost
                 Dim all = AllControls(dialog).ToList()
                 all.OfType(Of ComboBox).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
                 all.OfType(Of Button).First(Function(b) b.Text.Contains("Open") OrElse b.Text.Contains("Save")).PerformClick()
-            End Sub)
+            End Sub, Function(dialog) dialog.GetType().Name = "DialogForm")
     End Sub
 
     Private Shared Iterator Function AllControls(root As Control) As IEnumerable(Of Control)
@@ -68,8 +73,9 @@ Public Class WordHost
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Host.Shutdown()
+        Window.Close()
         ini.Dispose()
+
     End Sub
 End Class
 
@@ -77,3 +83,18 @@ End Class
 Public Class WordCollection
     Implements ICollectionFixture(Of WordHost)
 End Class
+
+''' <summary>The fields of the tests: parties (par#) and contacts (cont#), in French and Dutch.</summary>
+Public Module FieldData
+    Public Sub MakeFields()
+        Execute("delete from pelsavan.Language where lg_Code in ('FR', 'NL')")
+        Execute("insert into pelsavan.Language (lg_Code, lg_Name) values ('FR', 'Français'), ('NL', 'Nederlands')")
+        Execute("delete from pelsavan.FieldType where fldt_Id in ('1', '2')")
+        Execute("insert into pelsavan.FieldType (fldt_Id, lg_Code, fldt_Code, fldt_Name, fldt_MaxNumber) values " &
+                "('1', 'FR', 'par', 'Parties', 3), ('2', 'FR', 'cont', 'Contacts', 2), ('1', 'NL', 'par', 'Partijen', 3)")
+        Execute("delete from pelsavan.Field where fldt_Code in ('par', 'cont')")
+        Execute("insert into pelsavan.Field (fld_Code, lg_Code, fldt_Code, fld_Label, fld_Description) values " &
+                "('par#_Nom', 'FR', 'par', 'Nom de la partie', 'Nom'), ('par#_Ville', 'FR', 'par', 'Ville de la partie', 'Ville'), " &
+                "('cont#_Nom', 'FR', 'cont', 'Nom du contact', 'Nom')")
+    End Sub
+End Module

@@ -88,11 +88,13 @@ Public Module Store
     ''' Runs answer on the first open form of type T as soon as it shows, while the code under test
     ''' waits in its ShowDialog.
     ''' </summary>
-    Public Sub WhenShown(Of T As Form)(answer As Action(Of T))
+    Public Sub WhenShown(Of T As Form)(answer As Action(Of T), Optional accept As Func(Of T, Boolean) = Nothing)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                Dim form = Application.OpenForms.OfType(Of T).FirstOrDefault()
+                Dim form = Application.OpenForms.OfType(Of T).LastOrDefault(Function(f) accept Is Nothing OrElse accept(f))
+
+
                 If form Is Nothing Then Return
                 timer.Stop()
                 answer(form)
