@@ -27,6 +27,13 @@ Public Class SaveMailTests
             Pump()
 
             Assert.Equal(code, Find(Of Control)(form, "Save1.SAffaire").Text)
+            ' The user confirms the folder of the mails.
+            Dim folders = Find(Of System.Windows.Forms.TreeView)(form, "TrvFolders")
+            Dim outgoing = folders.SelectedNode
+            Assert.Equal("Courrier\Sortant", outgoing.FullPath)
+            folders.SelectedNode = Nothing
+            folders.SelectedNode = outgoing
+
             Find(Of CheckBox)(form, "cbxAttached").Checked = True
             Find(Of CheckBox)(form.frmListAdv, "cbxPathAttachment").Checked = True
             Pump()
