@@ -12,10 +12,10 @@ Public Class GlobalSettings
 #Region "avancées ?"
   Public Property IsAdvanced() As Boolean
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "IsAdvanced", False)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "IsAdvanced", False)
     End Get
     Set(value As Boolean)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "IsAdvanced", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "IsAdvanced", value.ToString)
     End Set
   End Property
 #End Region
@@ -23,10 +23,10 @@ Public Class GlobalSettings
 #Region "fermer après synchronisation"
   Public Property CloseAfterSync() As Boolean
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "CloseAfterSync", False)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "CloseAfterSync", False)
     End Get
     Set(value As Boolean)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "CloseAfterSync", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "CloseAfterSync", value.ToString)
     End Set
   End Property
 #End Region
@@ -34,10 +34,10 @@ Public Class GlobalSettings
 #Region "include private items"
   Public Property IncludePrivateItems() As Boolean
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "IncludePrivateItems", False)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "IncludePrivateItems", False)
     End Get
     Set(value As Boolean)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "IncludePrivateItems", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "IncludePrivateItems", value.ToString)
     End Set
   End Property
 #End Region
@@ -46,10 +46,10 @@ Public Class GlobalSettings
   Public Property FilterType() As String
     Get
       ' Default filter type is "Days".
-      Return Common.Library.UserParamHelper.GetParam(Common.Db, Common.User, GlobalSection, "FilterType", "Days")
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Common.Db, Common.User, GlobalSection, "FilterType", "Days")
     End Get
     Set(value As String)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterType", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterType", value.ToString)
     End Set
   End Property
 #End Region
@@ -60,10 +60,10 @@ Public Class GlobalSettings
   ''' </summary>
   Public Property FilterDaysBefore() As Integer
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Integer)(Common.Db, Common.User, GlobalSection, "FilterDaysBefore", 0)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Integer)(Common.Db, Common.User, GlobalSection, "FilterDaysBefore", 0)
     End Get
     Set(value As Integer)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterDaysBefore", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterDaysBefore", value.ToString)
     End Set
   End Property
 #End Region
@@ -74,10 +74,10 @@ Public Class GlobalSettings
   ''' </summary>
   Public Property FilterDaysAfter() As Integer
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Integer)(Common.Db, Common.User, GlobalSection, "FilterDaysAfter", 0)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Integer)(Common.Db, Common.User, GlobalSection, "FilterDaysAfter", 0)
     End Get
     Set(value As Integer)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterDaysAfter", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterDaysAfter", value.ToString)
     End Set
   End Property
 #End Region
@@ -85,10 +85,10 @@ Public Class GlobalSettings
 #Region "enable silent afterlogon"
   Public Property SilentMode() As Boolean
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "SilentMode", False)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "SilentMode", False)
     End Get
     Set(value As Boolean)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "SilentMode", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "SilentMode", value.ToString)
     End Set
   End Property
 #End Region
@@ -96,10 +96,10 @@ Public Class GlobalSettings
 #Region "sync on start"
   Public Property SyncOnStart() As Boolean
     Get
-      Return Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "SyncOnStart", False)
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of Boolean)(Common.Db, Common.User, GlobalSection, "SyncOnStart", False)
     End Get
     Set(value As Boolean)
-      Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "SyncOnStart", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "SyncOnStart", value.ToString)
     End Set
   End Property
 #End Region

@@ -28,7 +28,7 @@ Module ManageLogFile
             If (File.Exists(Logfile)) Then
                 File.Delete(Logfile)
                 If displayMessage Then
-                    Dim sKey As String = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "Log", "Log", Common.Lg, "", "TopPortal")
+                    Dim sKey As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "Log", "Log", Common.Lg, "", "TopPortal")
                 End If
             Else
                 Beep()
@@ -59,7 +59,7 @@ Module ManageLogFile
         Get
             ' Reading the path also creates the folder, so the directory exists once Logfile
             ' has been read.
-            Dim TargetFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\DordeRex\Miridor"
+            Dim TargetFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Top System\Miridor"
             If Not Directory.Exists(TargetFolder) Then
                 Directory.CreateDirectory(TargetFolder)
             End If

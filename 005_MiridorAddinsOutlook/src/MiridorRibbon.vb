@@ -40,13 +40,13 @@ Public Class MiridorRibbon
 
             ' Replace is case-sensitive, so each placeholder must match the resource XML exactly.
             ' The labels are translated for Common.Lg.
-            strText = strText.Replace("Sauver dans Intradoc", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "Save", "Save", Common.Lg, "", "TopPortal"))
-            strText = strText.Replace("Synchronisation", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "Synch", "Synch", Common.Lg, "", "TopPortal"))
-            strText = strText.Replace("Sync On Start", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "SyncStart", "SyncStart", Common.Lg, "", "TopPortal"))
-            strText = strText.Replace("Close After Sync", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "Close", "Close", Common.Lg, "", "TopPortal"))
-            strText = strText.Replace("Silent Mode", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "Silent", "Silent", Common.Lg, "", "TopPortal"))
-            strText = strText.Replace("Miridor Outlook", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "MiridorOutlook", "MiridorOutlook", Common.Lg, "", "TopPortal"))
-            strText = strText.Replace("Ouvrir à partir d'Intradoc", CommonInfoOutlook.TopMessageV2(Common.Db, "Ribbon", "Open", "Open", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Sauver dans Intradoc", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "Save", "Save", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Synchronisation", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "Synch", "Synch", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Sync On Start", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "SyncStart", "SyncStart", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Close After Sync", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "Close", "Close", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Silent Mode", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "Silent", "Silent", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Miridor Outlook", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "MiridorOutlook", "MiridorOutlook", Common.Lg, "", "TopPortal"))
+            strText = strText.Replace("Ouvrir à partir d'Intradoc", Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "Ribbon", "Open", "Open", Common.Lg, "", "TopPortal"))
         Catch ex As Exception
             Call Miridor.Common.Library.ExceptionLogging.SendExceptToDB(Common.Db, ex, "outlook")
         End Try

@@ -106,18 +106,21 @@ Public Class OutlookItemCustomProperties
     ''' <summary>
     ''' Returns an empty string when the item has no MiridorId.
     ''' </summary>
-    Public ReadOnly Property Id() As String
+    Public Property Id() As String
         Get
             Dim returnValue As Object = Me.olProperty(properties, "MiridorId")
             Return Convert.ToString(returnValue)
         End Get
+        Set(ByVal value As String)
+            Me.olProperty(properties, "MiridorId") = value
+        End Set
     End Property
 
     ''' <summary>
     ''' A missing or unparseable value returns DateTime.Now, so the item reads as synced at this
     ''' moment.
     ''' </summary>
-    Public ReadOnly Property LastSyncDate() As DateTime
+    Public Property LastSyncDate() As DateTime
         Get
             Try
                 Dim returnValue As Object = Me.olProperty(properties, "MiridorLastSyncDate")
@@ -126,7 +129,11 @@ Public Class OutlookItemCustomProperties
                 Return DateTime.Now
             End Try
         End Get
+        Set(ByVal value As DateTime)
+            Me.olProperty(properties, "MiridorLastSyncDate") = value.ToString()
+        End Set
     End Property
+
 
     ''' <summary>
     ''' The setter creates the property as text when it is absent. Values are therefore stored

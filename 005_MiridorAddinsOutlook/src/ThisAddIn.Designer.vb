@@ -2,7 +2,10 @@
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "11.0.0.0")> _
 Partial Friend NotInheritable Class Globals
 
+    Private Shared _ThisAddIn As ThisAddIn
+
     Private Shared _factory As Global.Microsoft.Office.Tools.Outlook.Factory
+
 
     Private Shared _ThisRibbonCollection As ThisRibbonCollection
 

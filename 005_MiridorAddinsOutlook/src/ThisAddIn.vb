@@ -168,7 +168,7 @@ Partial Public NotInheritable Class ThisAddIn
             Dim strInipath As String
             ' The folder and file name are joined by string concatenation before Path.Combine,
             ' which receives a single argument.
-            strInipath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\DordeRex\Miridor\avo.ini")
+            strInipath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Top System\Miridor\avo.ini")
             Dim parser As ConfigParser = New ConfigParser(strInipath)
             ' Settings, and sync when enabled, are loaded only when the server answers.
             ' Otherwise the add-in is marked offline and the offline dialog may be shown.
@@ -199,12 +199,12 @@ Partial Public NotInheritable Class ThisAddIn
     Private Sub ShowCustomMessageBox()
         Dim sysKey As String
         If OffLine = "True" Then
-            sysKey = "HKEY_CURRENT_USER\Software\DordeRex"
+            sysKey = "HKEY_CURRENT_USER\Software\Top System"
             ' Any value under showOfflineAlert, whatever it holds, suppresses the offline
             ' dialog. Only a missing value shows it.
             Dim results As Object = Registry.GetValue(sysKey, "showOfflineAlert", Nothing)
             If results Is Nothing Then
-                Dim frm As New DordeRex.Windows.formOffLine
+                Dim frm As New TopSystem.Windows.formOffLine
                 frm.ShowDialog()
             End If
         End If
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class ThisAddIn
     Protected Overrides Function CreateRibbonExtensibilityObject() As Microsoft.Office.Core.IRibbonExtensibility
         Try
             Dim strInipath As String
-            strInipath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\DordeRex\Miridor\avo.ini")
+            strInipath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Top System\Miridor\avo.ini")
             Dim parser As ConfigParser = New ConfigParser(strInipath)
             ' With no server the ribbon object is Nothing, so no ribbon is loaded for the
             ' session. This is checked separately from the startup check.
@@ -404,7 +404,7 @@ Partial Public NotInheritable Class ThisAddIn
                         End If
 
                     Else
-                        Dim str_err As String = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "ErrorOutlook", "SelectedItems", Lg, "", "TopPortal")
+                        Dim str_err As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "ErrorOutlook", "SelectedItems", Lg, "", "TopPortal")
                         MessageBox.Show(str_err)
                     End If
 
@@ -464,7 +464,7 @@ Partial Public NotInheritable Class ThisAddIn
                             Case ".doc", ".docx"
                                 ' enregistrer le fichier en pdf'
 
-                                PathApp = "C:\Program Files (x86)\DordeRex\Miridor\"
+                                PathApp = "C:\Program Files (x86)\Top System\Miridor\"
                                 ' Each Word or Excel attachment is written to a fixed folder
                                 ' under Program Files before conversion. The PDF is created in
                                 ' the same folder, named from the attachment's DisplayName.
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class ThisAddIn
                                 Mail.Attachments.Remove(attachment.Index)
                                 Mail.Attachments.Add(PathApp & System.IO.Path.GetFileNameWithoutExtension(attachment.DisplayName) & ".pdf")
                             Case ".xls", ".xlsx"
-                                PathApp = "C:\Program Files (x86)\DordeRex\Miridor\"
+                                PathApp = "C:\Program Files (x86)\Top System\Miridor\"
                                 attachment.SaveAsFile(PathApp & attachmentName)
                                 Dim excel As New Microsoft.Office.Interop.Excel.Application
                                 Dim wb As Microsoft.Office.Interop.Excel.Workbook = excel.Workbooks.Add(PathApp & attachmentName)
@@ -565,11 +565,32 @@ Partial Public NotInheritable Class ThisAddIn
         End If
     End Function
 
+    Private Popsearch As TopSystem.Windows.Forms.FrmDbSearch
+
+    ''' <summary>The case picked in the search becomes the case of the mails.</summary>
+    Private Sub frm_Closing(ByVal sender As Object, ByVal e As FormClosingEventArgs)
+        If Popsearch.result.ContainsKey("aff_Code") Then affCode = Popsearch.result("aff_Code").Trim
+    End Sub
+
+    ''' <summary>
+    ''' The user (the Windows account), his language and department (his user parameters
+    ''' Miridor/Lg and Miridor/SysDep, as for Word), the year, and his sync settings.
+    ''' </summary>
+    Private Sub LoadInitialSettings()
+        User = Environment.UserName
+        Lg = Miridor.Common.Library.UserParamHelper.GetParam(Of String)(Common.Db, User, "Miridor", "Lg", "FR")
+        ColLg = Lg
+        SysDep = Miridor.Common.Library.UserParamHelper.GetParam(Of String)(Common.Db, User, "Miridor", "SysDep", "000")
+        SysYear = Now.Year.ToString
+        Settings = New GlobalSettings
+    End Sub
+
     Private Sub openSearch()
+
         Try
             ' The search form is opened on the "PELSAVAN-AFF" search with an empty starting
             ' value. Its result is handled in frm_Closing.
-            Popsearch = New DordeRex.Windows.Forms.FrmDbSearch
+            Popsearch = New TopSystem.Windows.Forms.FrmDbSearch
             Popsearch.PsName = "PELSAVAN-AFF"
             Popsearch.value = String.Empty
             Popsearch.Lg = ColLg

@@ -137,7 +137,7 @@ Public Class fChooseFolder
     Private Sub FolderDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Any failure ends loading silently, leaving the tree as far as it was built.
-            CommonInfoOutlook.TranslateFormV2(Me, Common.Db, Common.Lg)
+            Miridor.Common.Library.CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, Common.Lg)
 
             TrvFolder.Nodes.Clear()
             lblPath.Text = ""
@@ -163,7 +163,7 @@ Public Class fChooseFolder
         ' _selector must be set first, since FilterName below reads it.
         _selector = selector
         InitializeComponent()
-        Dim lg As String = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "FolderSynch", "FolderSynch", Common.Lg, "", "TopPortal")
+        Dim lg As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "FolderSynch", "FolderSynch", Common.Lg, "", "TopPortal")
         Me.Text = String.Format(lg, FilterName)
     End Sub
 
@@ -175,7 +175,7 @@ Public Class fChooseFolder
             lblPath.Tag = TrvFolder.SelectedNode.Tag
             lblPath.ForeColor = Color.Green
         Else
-            Dim lg As String = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "ChooseFolder", "ChooseFolder", Common.Lg, "", "TopPortal")
+            Dim lg As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "ChooseFolder", "ChooseFolder", Common.Lg, "", "TopPortal")
             lblPath.Text = String.Format(lg, FilterName)
             lblPath.Tag = ""
             lblPath.ForeColor = Color.Red

@@ -20,7 +20,7 @@ Public Class fConflictManager
 
   Private Sub fConflictManager_Load(sender As Object, e As EventArgs) Handles MyBase.Load
     Try
-      CommonInfoOutlook.TranslateFormV2(Me, Common.Db, Common.Lg)
+      Miridor.Common.Library.CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, Common.Lg)
       Dim s As New BindingSource
       s.DataSource = values
       ' Only the four columns added below are shown; other public members of ItemValues get no

@@ -25,7 +25,7 @@ Partial Public Class fMiridorSync
                 Dim f As FileVersionInfo = FileVersionInfo.GetVersionInfo(Assembly.GetExecutingAssembly.Location)
                 ' This replaces Title's initial value, so only the translated title reaches
                 ' _version. The result is cached for the life of the form.
-                Title = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "TitleSynch", "TitleSynch", Common.Lg, "", "TopPortal")
+                Title = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "TitleSynch", "TitleSynch", Common.Lg, "", "TopPortal")
                 _version = Title + f.FileVersion
             End If
             Return _version
@@ -94,7 +94,7 @@ Partial Public Class fMiridorSync
         Dim dTo As Date
         Dim strLog As String
 
-        Dim translate As String = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynch", "SynchroStarted", Common.Lg, "", "TopPortal")
+        Dim translate As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynch", "SynchroStarted", Common.Lg, "", "TopPortal")
         strLog = String.Format(translate, dFrom.ToString("dd/MM/yy HH:mm:ss"))
         ' All three synchronizers are switched on before any of them runs. They then run in order:
         ' contacts, calendar, tasks.
@@ -111,11 +111,11 @@ Partial Public Class fMiridorSync
         ' 83.5 s prints as "01:23.500". Whole hours are not shown by "mm:ss.fff".
         Dim dtTotalTime As New DateTime(dTo.Subtract(dFrom).Ticks)
 
-        translate = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynch", "SynchroEnded", Common.Lg, "", "TopPortal")
+        translate = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynch", "SynchroEnded", Common.Lg, "", "TopPortal")
         strLog = String.Format(translate, dTo.ToString("dd/MM/yy HH:mm:ss"), dtTotalTime.ToString("mm:ss.fff"))
 
         If Not SilentMode Then
-            translate = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynchro", "InfoComplete", Common.Lg, "", "TopPortal")
+            translate = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynchro", "InfoComplete", Common.Lg, "", "TopPortal")
             MessageBox.Show(translate, "Miridor Sync")
         Else
             Beep()
@@ -192,7 +192,7 @@ Partial Public Class fMiridorSync
                 ' A failed delete is swallowed by the empty Catch below.
                 IO.File.Delete(Logfile)
                 If displayMessage Then
-                    Dim translate As String = CommonInfoOutlook.TopMessageV2(Common.Db, "AddinOutlook", "Log", "Log", Common.Lg, "", "TopPortal")
+                    Dim translate As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "Log", "Log", Common.Lg, "", "TopPortal")
                     MessageBox.Show(translate, "Miridor Sync")
                 End If
 
@@ -228,7 +228,7 @@ Partial Public Class fMiridorSync
     Public ReadOnly Property Logfile() As String
         Get
             ' Reading Logfile creates the folder if it does not exist.
-            Dim sDordeRexPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\DordeRex\Miridor\"
+            Dim sDordeRexPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Top System\Miridor\"
             If Not IO.Directory.Exists(sDordeRexPath) Then IO.Directory.CreateDirectory(sDordeRexPath)
             Dim lf As String = sDordeRexPath & "\syncavo.log"
             Return lf
@@ -539,7 +539,7 @@ Partial Public Class fMiridorSync
     Private Sub fMiridorSync_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Try
-            CommonInfoOutlook.TranslateFormV2(Me, Common.Db, Common.Lg)
+            Miridor.Common.Library.CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, Common.Lg)
         Catch ex As Exception
 
         End Try

@@ -8,6 +8,7 @@ using System.Linq;
 namespace Microsoft.Office.Interop.Excel
 {
     public enum XlFileFormat { xlOpenXMLWorkbook = 51, xlCSV = 6, xlWorkbookNormal = -4143 }
+    public enum XlFixedFormatType { xlTypePDF = 0, xlTypeXPS = 1 }
 
     public class Application
     {
@@ -21,7 +22,14 @@ namespace Microsoft.Office.Interop.Excel
     {
         readonly List<Workbook> items = new List<Workbook>();
         public int Count => items.Count;
-        public Workbook Add(object Template = null) { var w = new Workbook(); items.Add(w); return w; }
+        /// <summary>A new workbook, or one of the cells of a file that SaveAs wrote.</summary>
+        public Workbook Add(object Template = null)
+        {
+            var workbook = new Workbook();
+            if (Template is string path) workbook.Load(File.ReadAllLines(path.Replace('\\', Path.DirectorySeparatorChar)));
+            items.Add(workbook);
+            return workbook;
+        }
     }
 
     public class Workbook
@@ -36,6 +44,21 @@ namespace Microsoft.Office.Interop.Excel
         }
 
         public void Close(object SaveChanges = null) { }
+
+        /// <summary>Writes the first sheet as text to a file that stands for its PDF.</summary>
+        public void ExportAsFixedFormat(XlFixedFormatType Type, object Filename = null) => SaveAs(Filename);
+
+        internal void Load(IEnumerable<string> lines)
+        {
+            int row = 0;
+            foreach (var line in lines)
+            {
+                row++;
+                var cells = line.Split('\t');
+                for (int column = 0; column < cells.Length; column++) sheets[0][row, column + 1] = cells[column];
+            }
+        }
+
     }
 
     public class Sheets

@@ -150,3 +150,45 @@ namespace Microsoft.Office.Tools.Word
 
     public delegate void SaveEventHandler(object sender, SaveEventArgs e);
 }
+
+namespace Microsoft.Office.Tools.Ribbon
+{
+    public class RibbonFactory { }
+
+    /// <summary>The designer ribbons of an add-in; this host has only XML ribbons, so it holds none.</summary>
+    public abstract class RibbonCollectionBase
+    {
+        protected RibbonCollectionBase(RibbonFactory factory) { }
+        protected T GetRibbonContextCollection<T>(object context) => (T)(object)this;
+    }
+}
+
+namespace Microsoft.Office.Tools.Outlook
+{
+    using System.Collections.ObjectModel;
+    using Microsoft.Office.Tools.Ribbon;
+
+    public class Factory : Microsoft.Office.Tools.Factory
+    {
+        public RibbonFactory GetRibbonFactory() => new RibbonFactory();
+    }
+
+    public interface IFormRegion { }
+
+    public abstract class FormRegionCollectionBase : ReadOnlyCollection<IFormRegion>
+    {
+        protected FormRegionCollectionBase(IList<IFormRegion> list) : base(list) { }
+    }
+
+    /// <summary>An Outlook add-in; this host shows no form regions.</summary>
+    public abstract class OutlookAddInBase : AddInBase
+    {
+        protected OutlookAddInBase(Factory factory, IServiceProvider serviceProvider, string primaryCookie, string identifier)
+            : base(factory, serviceProvider, primaryCookie, identifier) { }
+
+        public IList<IFormRegion> GetFormRegions() => new List<IFormRegion>();
+
+        public object GetFormRegions(object explorerOrInspector, Type formRegionCollectionType) =>
+            Activator.CreateInstance(formRegionCollectionType, new object[] { new List<IFormRegion>() });
+    }
+}

@@ -57,6 +57,11 @@ namespace Microsoft.Office.Interop.Word
 
         public void Activate() { }
 
+        public void Quit(object SaveChanges = null)
+        {
+            foreach (Document document in Documents) document.Close(SaveChanges);
+        }
+
         /// <summary>What the host does on a right click in the document; true when an add-in cancelled it.</summary>
         public bool RightClick()
         {

@@ -49,12 +49,16 @@ namespace Miridor.Stubs.OfficeHost
         /// <summary>Raised when the ribbon is to be drawn again (new ribbon, Invalidate, ActivateTab).</summary>
         public event EventHandler RibbonChanged;
 
-        /// <summary>Loads the add-in as Office does at start.</summary>
+        /// <summary>
+        /// Loads the add-in as Office does at start. Word asks for the ribbon before the add-in's
+        /// Startup; Outlook asks when its explorer opens, after the add-ins have started.
+        /// </summary>
         public void Start()
         {
             AddIn.HostInitialize();
-            LoadRibbon();
-            Startup();
+            if (Application is Microsoft.Office.Interop.Outlook.Application) { Startup(); LoadRibbon(); }
+            else { LoadRibbon(); Startup(); }
+
             AutomationObject = AddIn.HostAutomationObject();
             if (Application.GetType().GetProperty("COMAddIns")?.GetValue(Application) is COMAddIns addIns) addIns.Register(ProgId, AutomationObject);
         }

@@ -1,4 +1,5 @@
-// Stand-in for Word or Outlook as a program (stubs/OfficeHost): OfficeHost word <add-in assembly>.
+// Stand-in for Word or Outlook as a program (stubs/OfficeHost): OfficeHost word <add-in assembly>, or
+// OfficeHost outlook <add-in assembly> [<store folder>] (see Outlook's Application.Load).
 using System;
 using System.Reflection;
 using System.Windows.Forms;
@@ -10,14 +11,25 @@ namespace Miridor.Stubs.OfficeHost
         [STAThread]
         static int Main(string[] args)
         {
-            if (args.Length < 2 || args[0] != "word")
+            if (args.Length < 2 || (args[0] != "word" && args[0] != "outlook"))
             {
-                Console.Error.WriteLine("usage: OfficeHost word <add-in assembly>");
+                Console.Error.WriteLine("usage: OfficeHost word <add-in assembly> | OfficeHost outlook <add-in assembly> [<store folder>]");
                 return 2;
             }
             Application.EnableVisualStyles();
-            var host = new Host(new Microsoft.Office.Interop.Word.Application(), "Miridor.Addins.Word", new Microsoft.Office.Tools.Word.ApplicationFactory(), Assembly.LoadFrom(args[1]));
-            Application.Run(new HostForm(host));
+            var addIn = Assembly.LoadFrom(args[1]);
+            if (args[0] == "word")
+            {
+                var host = new Host(new Microsoft.Office.Interop.Word.Application(), addIn.GetName().Name, new Microsoft.Office.Tools.Word.ApplicationFactory(), addIn);
+                Application.Run(new HostForm(host));
+            }
+            else
+            {
+                var outlook = new Microsoft.Office.Interop.Outlook.Application();
+                if (args.Length > 2) outlook.Load(args[2]);
+                var host = new Host(outlook, addIn.GetName().Name, new Microsoft.Office.Tools.Outlook.Factory(), addIn);
+                Application.Run(new HostForm(host, new OutlookView(outlook)));
+            }
             return 0;
         }
     }
