@@ -1,0 +1,69 @@
+Imports System.IO
+Imports Miridor.Addins.Intradoc
+
+<Collection("Outlook")>
+Public Class IntradocTests
+    Private ReadOnly outlook As OutlookHost
+
+    Public Sub New(outlook As OutlookHost)
+        Me.outlook = outlook
+        outlook.Outlook.Open(Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub SavesTheSelectedMailsIntoTheCaseOfTheirSubjectAndThenTheMails()
+        Dim code = NewCase()
+        Dim first = outlook.NewMail("AFF " & code & " Contrat")
+        Dim second = outlook.NewMail("AFF " & code & " Annexe")
+        outlook.Outlook.ActiveExplorer().Select(first, second)
+        WhenShown(Of FrmSaveDoc)(
+            Sub(dialog)
+                Find(Of CheckBox)(dialog, "cbxPrestation").Checked = False
+                Dim folders = Find(Of System.Windows.Forms.TreeView)(dialog, "TrvFolders")
+                Dim folder = folders.SelectedNode
+                folders.SelectedNode = Nothing
+                folders.SelectedNode = folder
+                Find(Of Button)(dialog, "BtSave").PerformClick()
+            End Sub)
+
+        outlook.Host.Click("btSaveIntradoc")
+
+        Dim folderOnDisk = CaseFolder(code, "Courrier", "Entrant")
+        Assert.True(File.Exists(Path.Combine(folderOnDisk, "AFF " & code & " Contrat.msg")))
+        Assert.True(File.Exists(Path.Combine(folderOnDisk, "AFF " & code & " Annexe.msg")))
+        Assert.True(first.Saved)
+        Assert.True(second.Saved)
+    End Sub
+
+    <Fact>
+    Public Sub AttachesAStoredDocumentToTheOpenMail()
+        Dim code = NewCase()
+        Dim folder = CaseFolder(code, "Courrier", "Sortant")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "Offre.pdf"), "offre")
+        Execute("insert into Intradoc (aff_code, id_location, id_filename, id_comment, id_outlook, dCreate, dUpdate) values (@p0, @p1, 'Offre.pdf', '', 0, now(), now())",
+                code, Root & "\" & code & "\Courrier\Sortant\")
+        Dim mail = outlook.NewMail("RE: AFF " & code & " Votre offre")
+        outlook.Outlook.Open(mail)
+        WhenShown(Of FrmOpenDoc)(
+            Sub(dialog)
+                Dim search = Find(Of TopSystem.Windows.Forms.Search)(dialog, "SAffaire")
+                search.validateAffCode()
+                Dim tree = Find(Of System.Windows.Forms.TreeView)(dialog, "TrvFolders")
+                tree.SelectedNode = tree.Nodes.Find("Sortant", True).Single()
+                Dim files = Find(Of DataGridView)(dialog, "DGFolder")
+                files.CurrentCell = files.Rows(0).Cells(0)
+                files.BeginEdit(False)
+                CType(files.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = True
+                files.NotifyCurrentCellDirty(True)
+                Raise(files, "OnCellContentClick", New DataGridViewCellEventArgs(0, 0))
+                Find(Of Button)(dialog, "BtAdd").PerformClick()
+            End Sub)
+
+        outlook.Host.Click("btOpenIntradoc")
+
+        Assert.Equal({"Offre.pdf"}, mail.Attachments.Cast(Of Microsoft.Office.Interop.Outlook.Attachment).Select(Function(a) a.FileName))
+        outlook.Outlook.Open(Nothing)
+    End Sub
+
+End Class
