@@ -127,3 +127,20 @@ namespace Microsoft.Office.Core
         public System.Collections.IEnumerator GetEnumerator() => items.GetEnumerator();
     }
 }
+
+namespace Microsoft.Office
+{
+    /// <summary>
+    /// A Windows path as this machine writes it: backslashes become slashes, and a drive ("C:\")
+    /// stands for the root.
+    /// </summary>
+    internal static class WindowsPath
+    {
+        public static string Local(string path)
+        {
+            if (System.IO.Path.DirectorySeparatorChar == '\\' || path == null) return path;
+            if (path.Length > 2 && char.IsLetter(path[0]) && path[1] == ':' && (path[2] == '\\' || path[2] == '/')) path = path.Substring(2);
+            return path.Replace('\\', '/');
+        }
+    }
+}

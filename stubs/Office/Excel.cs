@@ -26,7 +26,7 @@ namespace Microsoft.Office.Interop.Excel
         public Workbook Add(object Template = null)
         {
             var workbook = new Workbook();
-            if (Template is string path) workbook.Load(File.ReadAllLines(path.Replace('\\', Path.DirectorySeparatorChar)));
+            if (Template is string path) workbook.Load(File.ReadAllLines(WindowsPath.Local(path)));
             items.Add(workbook);
             return workbook;
         }
@@ -39,7 +39,7 @@ namespace Microsoft.Office.Interop.Excel
 
         public void SaveAs(object Filename, object FileFormat = null)
         {
-            string path = ((string)Filename).Replace('\\', Path.DirectorySeparatorChar);
+            string path = WindowsPath.Local((string)Filename);
             File.WriteAllLines(path, sheets[0].Lines());
         }
 

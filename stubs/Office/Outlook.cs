@@ -493,6 +493,6 @@ namespace Microsoft.Office.Interop.Outlook
             File.WriteAllBytes(local, content);
         }
 
-        internal static string LocalPath(string path) => System.IO.Path.DirectorySeparatorChar == '\\' ? path : path.Replace('\\', '/');
+        internal static string LocalPath(string path) => WindowsPath.Local(path);
     }
 }

@@ -263,7 +263,7 @@ namespace Microsoft.Office.Interop.Word
         }
 
         /// <summary>A Windows path (backslashes) as this machine writes it.</summary>
-        internal static string LocalPath(string path) => Path.DirectorySeparatorChar == '\\' ? path : path.Replace('\\', '/');
+        internal static string LocalPath(string path) => WindowsPath.Local(path);
     }
 
     /// <summary>A piece of a story: text, or a field.</summary>
