@@ -46,7 +46,7 @@ Public Class GlobalSettings
   Public Property FilterType() As String
     Get
       ' Default filter type is "Days".
-      Return Miridor.Common.Library.UserParamHelper.GetParam(Common.Db, Common.User, GlobalSection, "FilterType", "Days")
+      Return Miridor.Common.Library.UserParamHelper.GetParam(Of String)(Common.Db, Common.User, GlobalSection, "FilterType", "Days")
     End Get
     Set(value As String)
       Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterType", value.ToString)

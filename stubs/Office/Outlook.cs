@@ -72,8 +72,8 @@ namespace Microsoft.Office.Interop.Outlook
 
     public class AddressEntry
     {
-        public string Name { get; set; }
-        public string Address { get; set; }
+        public string Name { get; set; } = "";
+        public string Address { get; set; } = "";
     }
 
     /// <summary>MAPI properties by their schema name; one that is not set reads as "".</summary>
@@ -144,7 +144,7 @@ namespace Microsoft.Office.Interop.Outlook
             Items = new Items(application, this);
         }
 
-        public string Name { get; set; }
+        public string Name { get; set; } = "";
         public Folder Parent { get; }
         public string EntryID { get; } = Guid.NewGuid().ToString("N").ToUpperInvariant();
         public OlItemType DefaultItemType { get; }
@@ -337,29 +337,29 @@ namespace Microsoft.Office.Interop.Outlook
     public class ContactItem : Item
     {
         public override string MessageClass { get; set; } = "IPM.Contact";
-        public string LastName { get; set; }
-        public string FirstName { get; set; }
-        public string Title { get; set; }
-        public string Language { get; set; }
-        public string JobTitle { get; set; }
-        public string BusinessTelephoneNumber { get; set; }
-        public string Business2TelephoneNumber { get; set; }
-        public string HomeTelephoneNumber { get; set; }
-        public string Home2TelephoneNumber { get; set; }
-        public string BusinessFaxNumber { get; set; }
-        public string MobileTelephoneNumber { get; set; }
-        public string Email1Address { get; set; }
-        public string WebPage { get; set; }
-        public string CompanyName { get; set; }
-        public string MailingAddressStreet { get; set; }
-        public string MailingAddressPostalCode { get; set; }
-        public string MailingAddressCity { get; set; }
-        public string MailingAddressCountry { get; set; }
-        public string BusinessAddressStreet { get; set; }
-        public string BusinessAddressPostalCode { get; set; }
-        public string BusinessAddressCity { get; set; }
-        public string BusinessAddressCountry { get; set; }
-        public string Account { get; set; }
+        public string LastName { get; set; } = "";
+        public string FirstName { get; set; } = "";
+        public string Title { get; set; } = "";
+        public string Language { get; set; } = "";
+        public string JobTitle { get; set; } = "";
+        public string BusinessTelephoneNumber { get; set; } = "";
+        public string Business2TelephoneNumber { get; set; } = "";
+        public string HomeTelephoneNumber { get; set; } = "";
+        public string Home2TelephoneNumber { get; set; } = "";
+        public string BusinessFaxNumber { get; set; } = "";
+        public string MobileTelephoneNumber { get; set; } = "";
+        public string Email1Address { get; set; } = "";
+        public string WebPage { get; set; } = "";
+        public string CompanyName { get; set; } = "";
+        public string MailingAddressStreet { get; set; } = "";
+        public string MailingAddressPostalCode { get; set; } = "";
+        public string MailingAddressCity { get; set; } = "";
+        public string MailingAddressCountry { get; set; } = "";
+        public string BusinessAddressStreet { get; set; } = "";
+        public string BusinessAddressPostalCode { get; set; } = "";
+        public string BusinessAddressCity { get; set; } = "";
+        public string BusinessAddressCountry { get; set; } = "";
+        public string Account { get; set; } = "";
         public string FullName => (FirstName + " " + LastName).Trim();
         public string Subject => FullName;
     }
@@ -367,19 +367,19 @@ namespace Microsoft.Office.Interop.Outlook
     public class AppointmentItem : Item
     {
         public override string MessageClass { get; set; } = "IPM.Appointment";
-        public string Subject { get; set; }
-        public string Location { get; set; }
+        public string Subject { get; set; } = "";
+        public string Location { get; set; } = "";
         public DateTime Start { get; set; } = DateTime.Now;
         public int Duration { get => (int)(End - Start).TotalMinutes; set => End = Start.AddMinutes(value); }
         public DateTime End { get; set; } = DateTime.Now.AddMinutes(30);
         public bool AllDayEvent { get; set; }
-        public string Organizer { get; set; }
+        public string Organizer { get; set; } = "";
     }
 
     public class TaskItem : Item
     {
         public override string MessageClass { get; set; } = "IPM.Task";
-        public string Subject { get; set; }
+        public string Subject { get; set; } = "";
         public DateTime DueDate { get; set; } = new DateTime(4501, 1, 1);
         public int Status { get; set; }
         public DateTime DateCompleted { get; set; } = new DateTime(4501, 1, 1);
@@ -483,7 +483,7 @@ namespace Microsoft.Office.Interop.Outlook
         public Attachment(string fileName, byte[] content) { FileName = fileName; DisplayName = fileName; this.content = content; }
 
         public string FileName { get; }
-        public string DisplayName { get; set; }
+        public string DisplayName { get; set; } = "";
         public int Index { get; internal set; }
 
         public void SaveAsFile(string Path)

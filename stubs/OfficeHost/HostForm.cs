@@ -34,7 +34,8 @@ namespace Miridor.Stubs.OfficeHost
             Controls.Add(status);
             host.RibbonChanged += (s, e) => ShowRibbon();
             CustomTaskPaneCollection.Changed += (s, e) => { collections.Add((CustomTaskPaneCollection)s); ShowPanes(); };
-            if (host.Application is Word.Application word) word.DocumentChanged += (s, e) => ShowDocument(word);
+            if (host.Application is Word.Application word) word.DocumentChanged += (s, e) => { if (InvokeRequired) BeginInvoke((Action)(() => ShowDocument(word))); else ShowDocument(word); };
+
             Shown += (s, e) => { host.Start(); ShowRibbon(); };
             FormClosed += (s, e) => host.Shutdown();
         }

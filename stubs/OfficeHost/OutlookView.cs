@@ -35,7 +35,9 @@ namespace Miridor.Stubs.OfficeHost
             items.SelectedIndexChanged += (s, e) => { if (!filling) outlook.ActiveExplorer().Select(items.SelectedItems.Cast<ListViewItem>().Select(i => i.Tag).ToArray()); };
             items.DoubleClick += (s, e) => { if (items.SelectedItems.Count == 1) outlook.Open(items.SelectedItems[0].Tag); };
             close.Click += (s, e) => outlook.Open(null);
-            outlook.Changed += (s, e) => Show();
+            // Items are also saved from other threads (the sync saves on a timer).
+            outlook.Changed += (s, e) => { if (!IsHandleCreated) return; if (InvokeRequired) BeginInvoke((Action)Show); else Show(); };
+
             Show();
         }
 

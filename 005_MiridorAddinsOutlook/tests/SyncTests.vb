@@ -1,0 +1,101 @@
+Imports OutlookInterop = Microsoft.Office.Interop.Outlook
+
+<Collection("Outlook")>
+Public Class SyncTests
+    Private ReadOnly outlook As OutlookHost
+
+    Public Sub New(outlook As OutlookHost)
+        Me.outlook = outlook
+        outlook.Outlook.Open(Nothing)
+        Dim db = TestDb.Database()
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Contactitems", "Enabled", "True")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Agendaitems", "Enabled", "False")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Taskitems", "Enabled", "False")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "SilentMode", "False")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "CloseAfterSync", "False")
+    End Sub
+
+    ''' <summary>Synchronises from the ribbon: the sync dialog, its Sync button, the closing message.</summary>
+    Private Sub Sync()
+        WhenShown(Of Form)(Sub(message) message.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
+        WhenShown(Of fMiridorSync)(
+            Sub(dialog)
+                Find(Of Button)(dialog, "btSync").PerformClick()
+                dialog.Close()
+            End Sub)
+        outlook.Host.Click("btSync")
+    End Sub
+
+    ''' <summary>The Outlook contact of a Miridor id, once the sync has saved it (the sync saves at the next whole second).</summary>
+    Private Function Contact(id As String, Optional lastName As String = Nothing) As OutlookInterop.ContactItem
+        Dim folder = CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder)
+        Dim until = Now.AddSeconds(10)
+        Do
+            Pump()
+            Dim found = folder.Items.Cast(Of OutlookInterop.ContactItem).FirstOrDefault(Function(c) c.Saved AndAlso CStr(c.UserProperties.Find("MiridorId")?.Value) = id AndAlso (lastName Is Nothing OrElse c.LastName = lastName))
+            If found IsNot Nothing Then Return found
+            Threading.Thread.Sleep(100)
+        Loop While Now < until
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub SyncCreatesTheContactsThenCopiesAnOutlookChangeBack()
+        Dim id = NewKey()
+        Execute("insert into miridorsync.Contact (MiridorId, MiridorUser, MiridorDupdate, MiridorLg, LastName, FirstName, Email1Address) values (@p0, @p1, now() - interval 1 hour, 'FR', 'Dupont', 'Marie', 'marie@example.org')",
+                id, Environment.UserName)
+
+        Sync()
+        Dim created = Contact(id)
+        Assert.NotNull(created)
+        Assert.Equal({"Dupont", "Marie", "marie@example.org"}, {created.LastName, created.FirstName, created.Email1Address})
+
+        Threading.Thread.Sleep(1500)
+        created.Email1Address = "marie.durand@example.org"
+        created.Save()
+        Sync()
+        Dim until = Now.AddSeconds(10)
+        Do
+            Pump()
+            Threading.Thread.Sleep(100)
+        Loop While CStr(Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0)) <> "marie.durand@example.org" AndAlso Now < until
+        Assert.Equal("marie.durand@example.org", Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0))
+        Assert.Single(CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder).Items.Cast(Of OutlookInterop.ContactItem).Where(Function(c) CStr(c.UserProperties.Find("MiridorId")?.Value) = id))
+    End Sub
+
+    <Fact>
+    Public Sub AChangeOnBothSidesGoesThroughTheConflictManager()
+        Dim id = NewKey()
+        Execute("insert into miridorsync.Contact (MiridorId, MiridorUser, MiridorDupdate, MiridorLg, LastName, FirstName, Email1Address) values (@p0, @p1, now() - interval 1 hour, 'FR', 'Martin', 'Paul', 'paul@example.org')",
+                id, Environment.UserName)
+        Sync()
+        Dim contact = Me.Contact(id)
+
+        Threading.Thread.Sleep(1500)
+        Execute("update miridorsync.Contact set LastName = 'Martens', MiridorDupdate = now() where MiridorId = @p0", id)
+        contact.Email1Address = "paul.martin@example.org"
+        contact.Save()
+        Dim conflicts As List(Of String) = Nothing
+        WhenShown(Of fConflictManager)(
+            Sub(dialog)
+                Dim grid = dialog.Controls.OfType(Of DataGridView)().Concat(AllGrids(dialog)).First()
+                conflicts = grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CType(r.DataBoundItem, ItemValues)).Where(Function(v) v.SyncSource = UpdateSource.MiridorAndOutlook).Select(Function(v) v.PropertyName).ToList()
+                Dim row = grid.Rows.Cast(Of DataGridViewRow).Single(Function(r) CType(r.DataBoundItem, ItemValues).PropertyName = "LastName")
+                Raise(grid, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, row.Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
+                Find(Of Button)(dialog, "btSync").PerformClick()
+            End Sub)
+        Sync()
+
+        Assert.Contains("LastName", conflicts)
+        Assert.Contains("Email1Address", conflicts)
+        Assert.DoesNotContain("FirstName", conflicts)
+
+        Assert.NotNull(Me.Contact(id, "Martens"))
+    End Sub
+
+    Private Shared Function AllGrids(root As Control) As IEnumerable(Of DataGridView)
+        Return root.Controls.Cast(Of Control).SelectMany(Function(c) If(TypeOf c Is DataGridView, {CType(c, DataGridView)}, AllGrids(c)))
+    End Function
+
+End Class
+
