@@ -13,6 +13,10 @@ Public Class SyncTests
         UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Taskitems", "Enabled", "False")
         UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "SilentMode", "False")
         UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "CloseAfterSync", "False")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "SyncOnStart", "False")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "IsAdvanced", "False")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Contactitems", "EntryId", "")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Contactitems", "StoreId", "")
     End Sub
 
     ''' <summary>Synchronises from the ribbon: the sync dialog, its Sync button, the closing message.</summary>
@@ -93,7 +97,63 @@ Public Class SyncTests
         Assert.NotNull(Me.Contact(id, "Martens"))
     End Sub
 
-    Private Shared Function AllGrids(root As Control) As IEnumerable(Of DataGridView)
+    <Fact>
+    Public Sub SettingsAreKeptAsUserParametersAndUsedByTheSync()
+        Dim user = Environment.UserName
+        Dim contacts = CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder)
+        Dim clients = contacts.Folders.Add("Clients " & NewKey(), OutlookInterop.OlDefaultFolders.olFolderContacts)
+        Dim id = NewKey()
+        Execute("insert into miridorsync.Contact (MiridorId, MiridorUser, MiridorDupdate, MiridorLg, LastName) values (@p0, @p1, now() - interval 1 hour, 'FR', 'Lambert')", id, user)
+
+        outlook.Host.Click("cbxSilentMode")
+        outlook.Host.Click("cbxCloseAfterSync")
+        Assert.True(outlook.Host.Pressed("cbxSilentMode"))
+        Assert.True(outlook.Host.Pressed("cbxCloseAfterSync"))
+        Assert.False(outlook.Host.Pressed("cbxSyncOnStart"))
+
+        WhenShown(Of fChooseFolder)(
+            Sub(chooser)
+                Dim tree = Find(Of System.Windows.Forms.TreeView)(chooser, "TrvFolder")
+                tree.SelectedNode = tree.Nodes.Find("", True).Concat(AllNodes(tree.Nodes)).First(Function(n) n.Text = clients.Name)
+                Find(Of Button)(chooser, "BtnOK").PerformClick()
+            End Sub)
+        WhenShown(Of fMiridorSync)(
+            Sub(dialog)
+                Find(Of Button)(dialog, "btSettings").PerformClick()
+                Find(Of NumericUpDown)(dialog, "nFilterDaysBefore").Value = 12
+                Find(Of CheckBox)(dialog, "cbIncludePrivateItems").Checked = True
+                Find(Of Button)(dialog, "avContactSynchronizer.btChooseFolder").PerformClick()
+                Find(Of Button)(dialog, "btSync").PerformClick()
+            End Sub)
+        outlook.Host.Click("btSync")
+
+        Dim db = TestDb.Database()
+        Assert.True(UserParamHelper.GetParam(Of Boolean)(db, user, "MiridorSync", "IsAdvanced", False))
+        Assert.Equal(12, UserParamHelper.GetParam(Of Integer)(db, user, "MiridorSync", "FilterDaysBefore", 0))
+        Assert.True(UserParamHelper.GetParam(Of Boolean)(db, user, "MiridorSync", "IncludePrivateItems", False))
+        Assert.Equal(clients.EntryID, UserParamHelper.GetParam(db, user, "MiridorSync_Contactitems", "EntryId"))
+        Dim until = Now.AddSeconds(10)
+        Do
+            Pump()
+            Threading.Thread.Sleep(100)
+        Loop Until clients.Items.Cast(Of OutlookInterop.ContactItem).Any(Function(c) c.Saved AndAlso CStr(c.UserProperties.Find("MiridorId")?.Value) = id) OrElse Now > until
+        Assert.Equal("Lambert", clients.Items.Cast(Of OutlookInterop.ContactItem).Single(Function(c) CStr(c.UserProperties.Find("MiridorId")?.Value) = id).LastName)
+
+        Assert.False(Application.OpenForms.OfType(Of fMiridorSync).Any())
+
+    End Sub
+
+    Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
+        For Each node As TreeNode In nodes
+            Yield node
+            For Each child In AllNodes(node.Nodes)
+                Yield child
+            Next
+        Next
+    End Function
+
+    Private Shared Function AllGrids(
+root As Control) As IEnumerable(Of DataGridView)
         Return root.Controls.Cast(Of Control).SelectMany(Function(c) If(TypeOf c Is DataGridView, {CType(c, DataGridView)}, AllGrids(c)))
     End Function
 
