@@ -793,7 +793,7 @@ namespace Microsoft.Office.Interop.Word
             foreach (var run in from.Runs)
                 text.Append(run.Field == null ? run.Text : run.Field.Type == WdFieldType.wdFieldMergeField
                     ? (record.TryGetValue(run.Field.MergeName, out var value) ? value : "") : "");
-            string merged = SuppressBlankLines ? Regex.Replace(text.ToString(), @"(\r?\n|\r)[ \t]*(?=\r?\n|\r)", "") : text.ToString();
+            string merged = SuppressBlankLines ? Regex.Replace(text.ToString(), @"(?>\r\n|\n|\r)[ \t]*(?=\r\n|\n|\r)", "") : text.ToString();
             to.Runs.Add(new Run(merged + (pageBreak ? "\f" : "")));
             foreach (var shape in from.Shapes)
             {
