@@ -16,19 +16,9 @@ Public Class StartTests
         Assert.Equal("MiridorTab", word.Host.ActiveTab)
         Assert.Equal(Environment.UserName, word.AddIn.User)
 
-        Using New AvoIni("[Settings]", "DataBase=DatabaseMiridor", "[DatabaseMiridor]", "ServerName=localhost", "DataBase=NOWHERE", "LogId=avcondb", "LogPass=<db-service-password>")
-            Dim offline As String = Nothing
-            WhenShown(Of TopSystem.Windows.formOffLine)(
-                Sub(message)
-                    offline = message.Controls.Find("lblMessage", True).Single().Text
-                    message.Close()
-                End Sub)
-            word.Host.LoadRibbon()
-            word.Host.Startup()
-
-            Assert.Null(word.Host.Ribbon)
-            Assert.Contains("hors ligne", offline)
-        End Using
+        Dim offline = StartOffline(word.Host)
+        Assert.Null(word.Host.Ribbon)
+        Assert.Contains("hors ligne", offline)
         word.Host.LoadRibbon()
         Assert.NotNull(word.Host.Ribbon)
     End Sub

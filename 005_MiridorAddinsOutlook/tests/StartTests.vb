@@ -28,19 +28,9 @@ Public Class StartTests
         Assert.Equal({"btSync", "cbxSyncOnStart", "cbxCloseAfterSync", "cbxSilentMode"}, outlook.Host.Controls.Select(Function(c) c.Id))
         CabinetParamHelper.SetParam(db, "Intradoc", "Ged", "0")
 
-        Using New AvoIni("[Settings]", "DataBase=DatabaseMiridor", "[DatabaseMiridor]", "ServerName=localhost", "DataBase=NOWHERE", "LogId=avcondb", "LogPass=<db-service-password>")
-            Dim offline As String = Nothing
-            WhenShown(Of TopSystem.Windows.formOffLine)(
-                Sub(message)
-                    offline = message.Controls.Find("lblMessage", True).Single().Text
-                    message.Close()
-                End Sub)
-            outlook.Host.LoadRibbon()
-            outlook.Host.Startup()
-
-            Assert.Null(outlook.Host.Ribbon)
-            Assert.Contains("hors ligne", offline)
-        End Using
+        Dim offline = StartOffline(outlook.Host)
+        Assert.Null(outlook.Host.Ribbon)
+        Assert.Contains("hors ligne", offline)
         outlook.Host.LoadRibbon()
     End Sub
 
