@@ -43,6 +43,8 @@ Public Class WordHost
         For Each document As WordInterop.Document In Word.Documents
             document.Close(WordInterop.WdSaveOptions.wdDoNotSaveChanges)
         Next
+        ' The add-in keeps the fields of the last document until they are read again.
+        Dim unused = AddIn.FieldSelection(True)
     End Sub
 
     ''' <summary>A template of the stand-in's plain format: text, and fields written "{ CODE }".</summary>

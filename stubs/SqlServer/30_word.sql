@@ -46,3 +46,73 @@ BEGIN
   GROUP BY u.name ORDER BY u.name;
 END //
 DELIMITER ;
+
+-- The data of a merge: the parties of a case or a contact loaded under a key, as the tree of the
+-- merge pane shows them (one section per kind of field), with the choice and order made there.
+CREATE TABLE IF NOT EXISTS TempData (tmpd_Id INT AUTO_INCREMENT PRIMARY KEY, tmpd_Key VARCHAR(100) NOT NULL,
+  fldt_Code VARCHAR(20) NOT NULL, co_Code VARCHAR(50) NOT NULL, co_Name VARCHAR(200) NOT NULL,
+  tmpd_visible BOOLEAN NOT NULL DEFAULT 1, tmpd_Selected BOOLEAN NOT NULL DEFAULT 0, tmpd_Indice INT NOT NULL DEFAULT 0,
+  KEY (tmpd_Key));
+
+DELIMITER //
+-- The label of a case or a contact ("code - name").
+CREATE OR REPLACE PROCEDURE LetParamGetAffData(sysDep VARCHAR(10), LgCode VARCHAR(10), affCode VARCHAR(50))
+BEGIN
+  SELECT CONCAT(aff_Code, ' - ', aff_Name) FROM dbo.Affaire WHERE aff_Code = affCode;
+END //
+CREATE OR REPLACE PROCEDURE LetParamGetContData(sysDep VARCHAR(10), LgCode VARCHAR(10), coCode VARCHAR(50))
+BEGIN
+  SELECT CONCAT(co_Code, ' - ', co_Full) FROM dbo.Contact WHERE co_Code = coCode;
+END //
+
+-- The tree of a letter: its case first (the root), the clients of the case as parties ("par"),
+-- and the contact asked ("cont"); a letter to a contact alone has the contact as its root.
+CREATE OR REPLACE PROCEDURE LetParamGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), affCode VARCHAR(50),
+  coCode VARCHAR(50), FieldSelection TEXT)
+BEGIN
+  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'par', c.co_Code, c.co_Full
+    FROM dbo.AffaireClient ac JOIN dbo.Contact c ON c.co_Code = ac.co_Code WHERE ac.aff_Code = affCode ORDER BY c.co_Full;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'cont', co_Code, co_Full FROM dbo.Contact WHERE co_Code = coCode;
+  SELECT t.tmpd_Id AS Id, t.fldt_Code, COALESCE(MIN(ft.fldt_Name), t.fldt_Code) AS fldt_Name, t.co_Name, t.tmpd_visible, t.co_Code AS tmpd_Tooltip
+  FROM TempData t LEFT JOIN FieldType ft ON ft.fldt_Code = t.fldt_Code AND ft.lg_Code = Lg
+  WHERE t.tmpd_Key = `Key` GROUP BY t.tmpd_Id ORDER BY t.tmpd_Id;
+END //
+
+-- A node of the tree checked or moved.
+CREATE OR REPLACE PROCEDURE TempDataSetParties(id INT, Selected BOOLEAN, indice INT)
+BEGIN
+  UPDATE TempData SET tmpd_Selected = Selected, tmpd_Indice = indice WHERE tmpd_Id = id;
+END //
+
+-- One record for a letter: the root of the tree (aff_Code, aff_Name, or cont1_ for a contact)
+-- and each checked row, numbered in its kind in the order of the tree (par1_Nom, par1_Code ...).
+CREATE OR REPLACE PROCEDURE GetDataLetter(`Key` VARCHAR(100), Lg VARCHAR(10), FieldSelection TEXT)
+BEGIN
+  DECLARE root INT;
+  SELECT MIN(tmpd_Id) INTO root FROM TempData WHERE tmpd_Key = `Key`;
+  SELECT CONCAT('SELECT ', GROUP_CONCAT(CONCAT(QUOTE(v), ' AS `', c, '`') ORDER BY o SEPARATOR ', ')) INTO @letter FROM (
+    SELECT tmpd_Id AS o, IF(fldt_Code = 'aff', 'aff_Code', 'cont1_Code') AS c, co_Code AS v FROM TempData WHERE tmpd_Id = root
+    UNION ALL SELECT tmpd_Id + 0.5, IF(fldt_Code = 'aff', 'aff_Name', 'cont1_Nom'), co_Name FROM TempData WHERE tmpd_Id = root
+    UNION ALL SELECT tmpd_Id, CONCAT(fldt_Code, n, '_Code'), co_Code FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
+      FROM TempData WHERE tmpd_Key = `Key` AND tmpd_Selected AND tmpd_Id <> root) s
+    UNION ALL SELECT tmpd_Id + 0.5, CONCAT(fldt_Code, n, '_Nom'), co_Name FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
+      FROM TempData WHERE tmpd_Key = `Key` AND tmpd_Selected AND tmpd_Id <> root) s) f;
+  PREPARE letter FROM @letter;
+  EXECUTE letter;
+  DEALLOCATE PREPARE letter;
+END //
+DELIMITER ;
+
+-- The content blocks of a user, which the preview lists and inserts.
+CREATE TABLE IF NOT EXISTS Content (ctt_ID INT AUTO_INCREMENT PRIMARY KEY, sysDep VARCHAR(10) NOT NULL, us_Code VARCHAR(50) NOT NULL,
+  ctt_Code VARCHAR(50) NOT NULL, ctt_Label VARCHAR(200) NOT NULL, ctt_Description TEXT, ctt_Content LONGTEXT);
+
+DELIMITER //
+CREATE OR REPLACE PROCEDURE ContentGetList(sysDep VARCHAR(10), Lg VARCHAR(10), usCode VARCHAR(50))
+BEGIN
+  SELECT c.ctt_Label, c.ctt_ID, c.ctt_Description, c.ctt_Content, c.ctt_Code FROM Content c
+  WHERE c.sysDep = sysDep AND c.us_Code = usCode ORDER BY c.ctt_Label;
+END //
+DELIMITER ;
