@@ -116,3 +116,25 @@ BEGIN
   WHERE c.sysDep = sysDep AND c.us_Code = usCode ORDER BY c.ctt_Label;
 END //
 DELIMITER ;
+
+DELIMITER //
+-- The tree of a mailing to the parties of a case: the case and its clients, as for a letter.
+CREATE OR REPLACE PROCEDURE MailPartiesGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), affCode VARCHAR(50), FieldSelection TEXT)
+BEGIN
+  CALL LetParamGetData(`Key`, sysDep, Lg, affCode, NULL, FieldSelection);
+END //
+
+-- One record per checked row of a kind, in the order of the tree, under the field codes of the
+-- index asked (par1_Nom, par1_Code), with the case (aff_Code, aff_Name).
+CREATE OR REPLACE PROCEDURE GetDataMailParties(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), fieldType VARCHAR(20),
+  fieldIndice INT, FieldSelection TEXT)
+BEGIN
+  SET @mailing = CONCAT('SELECT a.co_Code AS aff_Code, a.co_Name AS aff_Name, t.co_Code AS `', fieldType, fieldIndice, '_Code`, t.co_Name AS `',
+    fieldType, fieldIndice, '_Nom` FROM TempData t LEFT JOIN TempData a ON a.tmpd_Key = t.tmpd_Key AND a.fldt_Code = ''aff''',
+    ' WHERE t.tmpd_Key = ? AND t.fldt_Code = ? AND t.tmpd_Selected ORDER BY t.tmpd_Indice, t.tmpd_Id');
+  SET @mailingKey = `Key`, @mailingType = fieldType;
+  PREPARE mailing FROM @mailing;
+  EXECUTE mailing USING @mailingKey, @mailingType;
+  DEALLOCATE PREPARE mailing;
+END //
+DELIMITER ;
