@@ -33,4 +33,33 @@ Public Class MailingTests
         Assert.Equal("Case " & code & ": Adverse of " & code & vbCrLf & vbFormFeed & "Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
 
+    <Fact>
+    Public Sub MailingToTheCreditorsOfACaseTakesThoseOfTheCategoryChosen()
+        Dim code = NewCase()
+        Execute("delete from dd_ListItems where dd_Type = 'MailingCreanciersType'")
+        Execute("insert into dd_ListItems (dd_Type, lg_Code, dd_Code, dd_Label) values ('MailingCreanciersType', 'FR', 'H', 'Hypothécaires'), ('MailingCreanciersType', 'FR', 'O', 'Ordinaires')")
+        Execute("insert into Contact (co_Code, co_Full) values (@p0, @p1)", "D" & code, "Adverse of " & code)
+        Execute("insert into Creancier (aff_Code, co_Code, crc_Type) values (@p0, @p1, 'H'), (@p0, @p2, 'O')", code, "D" & code, "C" & code)
+        Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-mailings", code), "Creanciers.dotx",
+                                         "{ MERGEFIELD LibFaillite }{ MERGEFIELD aff_Name }: { MERGEFIELD crc1_Nom }" & vbCrLf)
+        word.Word.Documents.Open(template)
+
+        word.Host.Click("btMailingCreditors")
+        Dim pane = CType(word.Panes().Single().Control, MergePane)
+        Dim search = Find(Of Control)(pane, "txtAffCode")
+        search.Text = code
+        Raise(search, "OnValidating", New ComponentModel.CancelEventArgs())
+        Dim tree = Find(Of TreeView)(pane, "tvData")
+        Find(Of ComboBox)(pane, "cbFilter").SelectedValue = "H"
+        Assert.Equal({"1 : Adverse of " & code}, tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Find(Of ComboBox)(pane, "cbFilter").SelectedValue = "O"
+        Dim creditor = tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Single()
+        creditor.Checked = True
+        Raise(tree, "OnAfterCheck", New TreeViewEventArgs(creditor, TreeViewAction.ByMouse))
+        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
+        Find(Of Button)(pane, "btMerge").PerformClick()
+
+        Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
+    End Sub
+
 End Class

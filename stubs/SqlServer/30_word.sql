@@ -75,6 +75,12 @@ BEGIN
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'par', c.co_Code, c.co_Full
     FROM dbo.AffaireClient ac JOIN dbo.Contact c ON c.co_Code = ac.co_Code WHERE ac.aff_Code = affCode ORDER BY c.co_Full;
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'cont', co_Code, co_Full FROM dbo.Contact WHERE co_Code = coCode;
+  CALL TempDataTree(`Key`, Lg);
+END //
+
+-- The rows loaded under a key, as the merge pane's tree reads them (the first is the root).
+CREATE OR REPLACE PROCEDURE TempDataTree(`Key` VARCHAR(100), Lg VARCHAR(10))
+BEGIN
   SELECT t.tmpd_Id AS Id, t.fldt_Code, COALESCE(MIN(ft.fldt_Name), t.fldt_Code) AS fldt_Name, t.co_Name, t.tmpd_visible, t.co_Code AS tmpd_Tooltip
   FROM TempData t LEFT JOIN FieldType ft ON ft.fldt_Code = t.fldt_Code AND ft.lg_Code = Lg
   WHERE t.tmpd_Key = `Key` GROUP BY t.tmpd_Id ORDER BY t.tmpd_Id;
@@ -136,5 +142,36 @@ BEGIN
   PREPARE mailing FROM @mailing;
   EXECUTE mailing USING @mailingKey, @mailingType;
   DEALLOCATE PREPARE mailing;
+END //
+DELIMITER ;
+
+-- The creditors of a case with their category (dd_ListItems of type MailingCreanciersType).
+CREATE TABLE IF NOT EXISTS dbo.Creancier (aff_Code VARCHAR(50) NOT NULL, co_Code VARCHAR(50) NOT NULL, crc_Type VARCHAR(20) NOT NULL,
+  PRIMARY KEY (aff_Code, co_Code));
+CREATE TABLE IF NOT EXISTS dbo.dd_ListItems (dd_Type VARCHAR(50) NOT NULL, lg_Code VARCHAR(10) NOT NULL, dd_Code VARCHAR(20) NOT NULL,
+  dd_Label VARCHAR(200) NOT NULL, PRIMARY KEY (dd_Type, lg_Code, dd_Code));
+
+DELIMITER //
+-- The items of a drop-down list in a language.
+CREATE OR REPLACE PROCEDURE dbo.dd_GetListItems(cType VARCHAR(50), cLg VARCHAR(10))
+BEGIN
+  SELECT dd_Label AS Label, dd_Code AS Code FROM dbo.dd_ListItems WHERE dd_Type = cType AND lg_Code = cLg ORDER BY dd_Code;
+END //
+
+-- The tree of a mailing to the creditors of a case of one category ("crc").
+CREATE OR REPLACE PROCEDURE MailCreanciersGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), affCode VARCHAR(50),
+  crcType VARCHAR(20), FieldSelection TEXT)
+BEGIN
+  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'crc', c.co_Code, c.co_Full
+    FROM dbo.Creancier cr JOIN dbo.Contact c ON c.co_Code = cr.co_Code WHERE cr.aff_Code = affCode AND cr.crc_Type = crcType ORDER BY c.co_Full;
+  CALL TempDataTree(`Key`, Lg);
+END //
+
+-- One record per creditor checked (crc1_Nom, crc1_Code), whatever the category asked.
+CREATE OR REPLACE PROCEDURE GetDataMailCreanciers(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), crcType VARCHAR(20), FieldSelection TEXT)
+BEGIN
+  CALL GetDataMailParties(`Key`, sysDep, Lg, 'crc', 1, FieldSelection);
 END //
 DELIMITER ;

@@ -78,7 +78,9 @@ Namespace TopSystem.Windows.Forms
         Private Sub Box_TextChanged(sender As Object, e As EventArgs) Handles Box.TextChanged
             RaiseEvent SearchChanged(Box, e)
             RaiseEvent TextChangedControl(Me, e)
+            OnTextChanged(e)
         End Sub
+
 
         Private Sub Box_KeyDown(sender As Object, e As KeyEventArgs) Handles Box.KeyDown
             If e.KeyCode = Keys.Enter Then validateAffCode()
