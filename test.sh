@@ -6,4 +6,6 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Miridor.sln
 bash stubs/SqlServer/start.sh
-timeout 1800 xvfb-run -a dotnet test Miridor.sln --no-build
+# One test assembly at a time (-m:1): the tests of 003, 006 and the add-ins share this machine's avo.ini.
+timeout 1800 xvfb-run -a dotnet test Miridor.sln --no-build -m:1
+
