@@ -62,4 +62,28 @@ Public Class MailingTests
         Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
 
+    <Fact>
+    Public Sub MailingToContactsTakesThoseThatTheFilterFinds()
+        Dim city = "City " & NewKey()
+        Execute("insert into Contact (co_Code, co_Full, co_City) values (@p0, 'Dupont Jean', @p2), (@p1, 'Martin Anne', @p2)", "A" & city, "B" & city, city)
+        Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-mailings", city), "Contacts.dotx", "{ MERGEFIELD cont1_Nom }" & vbCrLf)
+        word.Word.Documents.Open(template)
+
+        word.Host.Click("btMailingContacts")
+        Dim pane = CType(word.Panes().Single().Control, MergePane)
+        Find(Of TextBox)(pane, "txtCity").Text = city
+        Find(Of Button)(pane, "btOk").PerformClick()
+        Dim tree = Find(Of TreeView)(pane, "tvData")
+        Dim contacts = tree.Nodes(0).Nodes(0).Nodes
+        Assert.Equal({"1 : Dupont Jean", "2 : Martin Anne"}, contacts.Cast(Of TreeNode).Select(Function(n) n.Text))
+        For Each contact As TreeNode In contacts
+            contact.Checked = True
+            Raise(tree, "OnAfterCheck", New TreeViewEventArgs(contact, TreeViewAction.ByMouse))
+        Next
+        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
+        Find(Of Button)(pane, "btMerge").PerformClick()
+
+        Assert.Equal("Dupont Jean" & vbCrLf & vbFormFeed & "Martin Anne" & vbCrLf, word.Word.ActiveDocument.Text)
+    End Sub
+
 End Class

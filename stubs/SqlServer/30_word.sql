@@ -175,3 +175,52 @@ BEGIN
   CALL GetDataMailParties(`Key`, sysDep, Lg, 'crc', 1, FieldSelection);
 END //
 DELIMITER ;
+
+-- The address of a contact, which the contacts mailing filters on.
+ALTER TABLE dbo.Contact ADD COLUMN IF NOT EXISTS co_Last_Name VARCHAR(100), ADD COLUMN IF NOT EXISTS co_First_Name VARCHAR(100),
+  ADD COLUMN IF NOT EXISTS co_Street VARCHAR(200), ADD COLUMN IF NOT EXISTS zip_Code VARCHAR(20), ADD COLUMN IF NOT EXISTS co_City VARCHAR(100);
+
+DELIMITER //
+CREATE OR REPLACE PROCEDURE TempDataReset(`Key` VARCHAR(100))
+BEGIN
+  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+END //
+
+-- The root of a contacts mailing: the department that sends it.
+CREATE OR REPLACE PROCEDURE TempDataGetCabinet(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10))
+BEGIN
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) VALUES (`Key`, 'cab', sysDep, sysDep);
+END //
+
+-- Adds the contacts that match a filter ("co_City = 'Namur'") as "cont" rows; without AddRow,
+-- keeps only the contacts already there that match it.
+CREATE OR REPLACE PROCEDURE TempDataGetMailContacts(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), AddRow BOOLEAN, WhereClause TEXT)
+BEGIN
+  SET @contactsKey = `Key`;
+  IF AddRow THEN
+    SET @contacts = CONCAT('INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT ?, ''cont'', co_Code, co_Full FROM dbo.Contact WHERE ',
+      WhereClause, ' AND co_Code NOT IN (SELECT co_Code FROM TempData WHERE tmpd_Key = ? AND fldt_Code = ''cont'') ORDER BY co_Full');
+    PREPARE contacts FROM @contacts;
+    EXECUTE contacts USING @contactsKey, @contactsKey;
+  ELSE
+    SET @contacts = CONCAT('DELETE FROM TempData WHERE tmpd_Key = ? AND fldt_Code = ''cont'' AND co_Code NOT IN (SELECT co_Code FROM dbo.Contact WHERE ',
+      WhereClause, ')');
+    PREPARE contacts FROM @contacts;
+    EXECUTE contacts USING @contactsKey;
+  END IF;
+  DEALLOCATE PREPARE contacts;
+END //
+
+-- The tree of the rows loaded under a key for a mailing.
+CREATE OR REPLACE PROCEDURE TempDataCheckUsage(`Key` VARCHAR(100), Lg VARCHAR(10), FieldSelection TEXT, tmpDType VARCHAR(20))
+BEGIN
+  CALL TempDataTree(`Key`, Lg);
+END //
+
+-- One record per contact checked (cont1_Nom, cont1_Code).
+CREATE OR REPLACE PROCEDURE GetDataMailContacts(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), fieldType VARCHAR(20),
+  fieldIndice INT, FieldSelection TEXT)
+BEGIN
+  CALL GetDataMailParties(`Key`, sysDep, Lg, fieldType, fieldIndice, FieldSelection);
+END //
+DELIMITER ;
