@@ -94,10 +94,11 @@ Public Class MergeSourceInvoice
 
 #Region "Methods" 
     Public Sub InitializeInvoice(ByVal sysDep As String, ByVal sysYear As String, ByVal jnlCode As String, ByVal facCode As String)
-        sysdep = sysDep
-        SysYear = sysYear
-        JnlCode = jnlCode
-        FacCode = facCode
+        Me.sysdep = sysDep
+        Me.SysYear = sysYear
+        Me.JnlCode = jnlCode
+        Me.FacCode = facCode
+
         InitializeBic()
         InitializeInvoice()
     End Sub

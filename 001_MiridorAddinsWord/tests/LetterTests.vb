@@ -21,7 +21,7 @@ Public Class LetterTests
         CType(word.Host.AutomationObject, IPelsaVan).LetterCase(code)
         Pump()
 
-        Dim pane = CType(word.Panes().Single().Control, MergePane)
+        Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
         Dim tree = Find(Of TreeView)(pane, "tvData")
         Assert.Equal("Case " & code, tree.Nodes(0).Text)
         Dim parties = tree.Nodes(0).Nodes(0).Nodes

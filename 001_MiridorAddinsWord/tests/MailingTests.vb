@@ -21,7 +21,7 @@ Public Class MailingTests
         CType(word.Host.AutomationObject, IPelsaVan).MailingParties(code)
         Pump()
 
-        Dim pane = CType(word.Panes().Single().Control, MergePane)
+        Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
         Dim tree = Find(Of TreeView)(pane, "tvData")
         For Each party As TreeNode In tree.Nodes(0).Nodes(0).Nodes
             party.Checked = True
@@ -45,7 +45,7 @@ Public Class MailingTests
         word.Word.Documents.Open(template)
 
         word.Host.Click("btMailingCreditors")
-        Dim pane = CType(word.Panes().Single().Control, MergePane)
+        Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
         Dim search = Find(Of Control)(pane, "txtAffCode")
         search.Text = code
         Raise(search, "OnValidating", New ComponentModel.CancelEventArgs())
@@ -70,7 +70,7 @@ Public Class MailingTests
         word.Word.Documents.Open(template)
 
         word.Host.Click("btMailingContacts")
-        Dim pane = CType(word.Panes().Single().Control, MergePane)
+        Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
         Find(Of TextBox)(pane, "txtCity").Text = city
         Find(Of Button)(pane, "btOk").PerformClick()
         Dim tree = Find(Of TreeView)(pane, "tvData")

@@ -224,3 +224,16 @@ BEGIN
   CALL GetDataMailParties(`Key`, sysDep, Lg, fieldType, fieldIndice, FieldSelection);
 END //
 DELIMITER ;
+
+DELIMITER //
+-- A content block saved: a new one when cttID is 0, else the one of that id.
+CREATE OR REPLACE PROCEDURE ContentUpsert(cttID INT, sysDep VARCHAR(10), usCode VARCHAR(50), cttCode VARCHAR(50), cttLabel VARCHAR(200),
+  cttDescription TEXT, cttContent LONGTEXT)
+BEGIN
+  IF COALESCE(cttID, 0) = 0 THEN
+    INSERT INTO Content (sysDep, us_Code, ctt_Code, ctt_Label, ctt_Description, ctt_Content) VALUES (sysDep, usCode, cttCode, cttLabel, cttDescription, cttContent);
+  ELSE
+    UPDATE Content SET ctt_Code = cttCode, ctt_Label = cttLabel, ctt_Description = cttDescription, ctt_Content = cttContent WHERE ctt_ID = cttID;
+  END IF;
+END //
+DELIMITER ;
