@@ -247,8 +247,9 @@ Public Class MergeSourceInvoice
 #End Region
     Private Sub Reset()
         Dim wdoc = Globals.ThisAddIn.ActiveDocument
-        wdoc.Close(Microsoft.Office.Interop.Word.WdSaveOptions.wdDoNotSaveChanges)
+        wdoc?.Close(Microsoft.Office.Interop.Word.WdSaveOptions.wdDoNotSaveChanges)
         ResetData()
+
     End Sub
 #End Region
 End Class

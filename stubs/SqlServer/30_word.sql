@@ -92,15 +92,15 @@ BEGIN
   UPDATE TempData SET tmpd_Selected = Selected, tmpd_Indice = indice WHERE tmpd_Id = id;
 END //
 
--- One record for a letter: the root of the tree (aff_Code, aff_Name, or cont1_ for a contact)
+-- One record for a letter: the root of the tree (aff_Code, aff_Name, fac_ for an invoice, or cont1_ for a contact)
 -- and each checked row, numbered in its kind in the order of the tree (par1_Nom, par1_Code ...).
 CREATE OR REPLACE PROCEDURE GetDataLetter(`Key` VARCHAR(100), Lg VARCHAR(10), FieldSelection TEXT)
 BEGIN
   DECLARE root INT;
   SELECT MIN(tmpd_Id) INTO root FROM TempData WHERE tmpd_Key = `Key`;
   SELECT CONCAT('SELECT ', GROUP_CONCAT(CONCAT(QUOTE(v), ' AS `', c, '`') ORDER BY o SEPARATOR ', ')) INTO @letter FROM (
-    SELECT tmpd_Id AS o, IF(fldt_Code = 'aff', 'aff_Code', 'cont1_Code') AS c, co_Code AS v FROM TempData WHERE tmpd_Id = root
-    UNION ALL SELECT tmpd_Id + 0.5, IF(fldt_Code = 'aff', 'aff_Name', 'cont1_Nom'), co_Name FROM TempData WHERE tmpd_Id = root
+    SELECT tmpd_Id AS o, IF(fldt_Code = 'cont', 'cont1_Code', CONCAT(fldt_Code, '_Code')) AS c, co_Code AS v FROM TempData WHERE tmpd_Id = root
+    UNION ALL SELECT tmpd_Id + 0.5, IF(fldt_Code = 'cont', 'cont1_Nom', CONCAT(fldt_Code, '_Name')), co_Name FROM TempData WHERE tmpd_Id = root
     UNION ALL SELECT tmpd_Id, CONCAT(fldt_Code, n, '_Code'), co_Code FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
       FROM TempData WHERE tmpd_Key = `Key` AND tmpd_Selected AND tmpd_Id <> root) s
     UNION ALL SELECT tmpd_Id + 0.5, CONCAT(fldt_Code, n, '_Nom'), co_Name FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
@@ -235,5 +235,54 @@ BEGIN
   ELSE
     UPDATE Content SET ctt_Code = cttCode, ctt_Label = cttLabel, ctt_Description = cttDescription, ctt_Content = cttContent WHERE ctt_ID = cttID;
   END IF;
+END //
+DELIMITER ;
+
+-- Invoices, with the document, bank and free text that the invoice pane saves, and the bank
+-- journals of a year.
+CREATE TABLE IF NOT EXISTS dbo.Facture (sysDep VARCHAR(10) NOT NULL, sysYear VARCHAR(10) NOT NULL, fac_Jnl VARCHAR(20) NOT NULL, fac_Code INT NOT NULL,
+  fac_Name VARCHAR(200) NOT NULL, co_Code VARCHAR(50) NOT NULL, fac_Date DATE, fac_Type VARCHAR(20), fac_Origine VARCHAR(50) NOT NULL DEFAULT '',
+  fac_Document VARCHAR(500), internal_Bank VARCHAR(20), fac_FreeText TEXT, PRIMARY KEY (sysDep, sysYear, fac_Jnl, fac_Code));
+CREATE TABLE IF NOT EXISTS dbo.Journal (sysDep VARCHAR(10) NOT NULL, sysYear VARCHAR(10) NOT NULL, jnl_code VARCHAR(20) NOT NULL,
+  jnl_name VARCHAR(200) NOT NULL, PRIMARY KEY (sysDep, sysYear, jnl_code));
+ALTER TABLE dbo.Contact ADD COLUMN IF NOT EXISTS co_LgCode VARCHAR(10);
+
+DELIMITER //
+CREATE OR REPLACE PROCEDURE FactureFormGetHeader(sysDep VARCHAR(10), sysYear VARCHAR(10), facJnl VARCHAR(20), facCode VARCHAR(20))
+BEGIN
+  SELECT f.fac_Name, c.co_Full AS co_Name, f.fac_Date, f.fac_Type, COALESCE(c.co_LgCode, '') AS co_LgCode, f.fac_Origine
+  FROM dbo.Facture f LEFT JOIN dbo.Contact c ON c.co_Code = f.co_Code
+  WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
+END //
+CREATE OR REPLACE PROCEDURE FactureFormGetBic(sysDep VARCHAR(10), sysYear VARCHAR(10))
+BEGIN
+  SELECT j.jnl_code, j.jnl_name FROM dbo.Journal j WHERE j.sysDep = sysDep AND j.sysYear = sysYear ORDER BY j.jnl_code;
+END //
+
+-- The tree of an invoice: the invoice (root) and its client ("cli").
+CREATE OR REPLACE PROCEDURE FactureGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), FieldSelection TEXT, sysYear VARCHAR(10),
+  facJnl VARCHAR(20), facCode VARCHAR(20))
+BEGIN
+  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'fac', f.fac_Code, f.fac_Name FROM dbo.Facture f
+    WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'cli', c.co_Code, c.co_Full FROM dbo.Facture f
+    JOIN dbo.Contact c ON c.co_Code = f.co_Code WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
+  CALL TempDataTree(`Key`, Lg);
+END //
+
+-- The file name of an invoice's document: year, journal and number, and its origin when it has one.
+CREATE OR REPLACE PROCEDURE FactureFormGetFilenameV2(sysDep VARCHAR(10), sysYear VARCHAR(10), facJnl VARCHAR(20), facCode INT,
+  facOrigine VARCHAR(50), OUT filename VARCHAR(255))
+BEGIN
+  SET filename = CONCAT_WS('_', sysYear, facJnl, facCode, NULLIF(facOrigine, ''));
+END //
+
+CREATE OR REPLACE PROCEDURE FactureFormSetData(sysDep VARCHAR(10), sysYear VARCHAR(10), facJnl VARCHAR(20), facCode VARCHAR(20),
+  facDocument VARCHAR(500), internalBank VARCHAR(20), facFreeText TEXT)
+BEGIN
+  UPDATE dbo.Facture f SET f.fac_Document = facDocument, f.internal_Bank = internalBank, f.fac_FreeText = facFreeText
+  WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
+  SELECT ROW_COUNT();
 END //
 DELIMITER ;
