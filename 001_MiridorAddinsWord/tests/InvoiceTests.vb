@@ -36,10 +36,8 @@ Public Class InvoiceTests
 
         Dim tree = Find(Of TreeView)(pane, "tvData")
         Dim client = tree.Nodes(0).Nodes(0).Nodes(0)
-        client.Checked = True
-        Raise(tree, "OnAfterCheck", New TreeViewEventArgs(client, TreeViewAction.ByMouse))
-        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
-        Find(Of Button)(pane, "btMerge").PerformClick()
+        Tick(tree, client)
+        MergeFrom(pane)
 
         Assert.Equal("Facture " & number & " Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub

@@ -11,9 +11,7 @@ Public Class LetterTests
 
     <Fact>
     Public Sub LetterForACaseShowsItsPartiesAndMergesTheOnesChecked()
-        Dim code = NewCase()
-        Execute("insert into Contact (co_Code, co_Full) values (@p0, @p1)", "D" & code, "Adverse of " & code)
-        Execute("insert into AffaireClient (aff_Code, co_Code) values (@p0, @p1)", code, "D" & code)
+        Dim code = NewCaseWithAdverseParty()
         Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-letters", code), "Lettre.dotx",
                                          "{ MERGEFIELD aff_Name }: { MERGEFIELD par1_Nom }" & vbCrLf)
         word.Word.Documents.Open(template)
@@ -26,10 +24,8 @@ Public Class LetterTests
         Assert.Equal("Case " & code, tree.Nodes(0).Text)
         Dim parties = tree.Nodes(0).Nodes(0).Nodes
         Assert.Equal({"1 : Adverse of " & code, "2 : Client of " & code}, parties.Cast(Of TreeNode).Select(Function(n) n.Text))
-        parties(1).Checked = True
-        Raise(tree, "OnAfterCheck", New TreeViewEventArgs(parties(1), TreeViewAction.ByMouse))
-        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
-        Find(Of Button)(pane, "btMerge").PerformClick()
+        Tick(tree, parties(1))
+        MergeFrom(pane)
 
         Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub

@@ -11,9 +11,7 @@ Public Class MailingTests
 
     <Fact>
     Public Sub MailingToThePartiesOfACaseMakesOneLetterForEachPartyChecked()
-        Dim code = NewCase()
-        Execute("insert into Contact (co_Code, co_Full) values (@p0, @p1)", "D" & code, "Adverse of " & code)
-        Execute("insert into AffaireClient (aff_Code, co_Code) values (@p0, @p1)", code, "D" & code)
+        Dim code = NewCaseWithAdverseParty()
         Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-mailings", code), "Mailing.dotx",
                                          "{ MERGEFIELD LibFaillite }{ MERGEFIELD aff_Name }: { MERGEFIELD par1_Nom }" & vbCrLf)
         word.Word.Documents.Open(template)
@@ -24,11 +22,9 @@ Public Class MailingTests
         Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
         Dim tree = Find(Of TreeView)(pane, "tvData")
         For Each party As TreeNode In tree.Nodes(0).Nodes(0).Nodes
-            party.Checked = True
-            Raise(tree, "OnAfterCheck", New TreeViewEventArgs(party, TreeViewAction.ByMouse))
+            Tick(tree, party)
         Next
-        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
-        Find(Of Button)(pane, "btMerge").PerformClick()
+        MergeFrom(pane)
 
         Assert.Equal("Case " & code & ": Adverse of " & code & vbCrLf & vbFormFeed & "Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
@@ -54,10 +50,8 @@ Public Class MailingTests
         Assert.Equal({"1 : Adverse of " & code}, tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         Find(Of ComboBox)(pane, "cbFilter").SelectedValue = "O"
         Dim creditor = tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Single()
-        creditor.Checked = True
-        Raise(tree, "OnAfterCheck", New TreeViewEventArgs(creditor, TreeViewAction.ByMouse))
-        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
-        Find(Of Button)(pane, "btMerge").PerformClick()
+        Tick(tree, creditor)
+        MergeFrom(pane)
 
         Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
@@ -77,11 +71,9 @@ Public Class MailingTests
         Dim contacts = tree.Nodes(0).Nodes(0).Nodes
         Assert.Equal({"1 : Dupont Jean", "2 : Martin Anne"}, contacts.Cast(Of TreeNode).Select(Function(n) n.Text))
         For Each contact As TreeNode In contacts
-            contact.Checked = True
-            Raise(tree, "OnAfterCheck", New TreeViewEventArgs(contact, TreeViewAction.ByMouse))
+            Tick(tree, contact)
         Next
-        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
-        Find(Of Button)(pane, "btMerge").PerformClick()
+        MergeFrom(pane)
 
         Assert.Equal("Dupont Jean" & vbCrLf & vbFormFeed & "Martin Anne" & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub

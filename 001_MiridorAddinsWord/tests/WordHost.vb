@@ -103,3 +103,26 @@ Public Module FieldData
                 "('cont#_Nom', 'FR', 'cont', 'Nom du contact', 'Nom')")
     End Sub
 End Module
+
+''' <summary>What a user does in the merge pane.</summary>
+Public Module MergePaneUse
+    ''' <summary>A case of its own (NewCase) with a second party, "Adverse of" the case, beside its client.</summary>
+    Public Function NewCaseWithAdverseParty() As String
+        Dim code = NewCase()
+        Execute("insert into Contact (co_Code, co_Full) values (@p0, @p1)", "D" & code, "Adverse of " & code)
+        Execute("insert into AffaireClient (aff_Code, co_Code) values (@p0, @p1)", code, "D" & code)
+        Return code
+    End Function
+
+    ''' <summary>Ticks a node as a click does: Mono raises no AfterCheck when Checked is set by code.</summary>
+    Public Sub Tick(tree As TreeView, node As TreeNode)
+        node.Checked = True
+        Raise(tree, "OnAfterCheck", New TreeViewEventArgs(node, TreeViewAction.ByMouse))
+    End Sub
+
+    ''' <summary>Merges from the pane, and closes the message that follows a merge on the Word stand-in.</summary>
+    Public Sub MergeFrom(pane As MergePane)
+        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
+        Find(Of Button)(pane, "btMerge").PerformClick()
+    End Sub
+End Module
