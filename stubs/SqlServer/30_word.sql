@@ -55,6 +55,12 @@ CREATE TABLE IF NOT EXISTS TempData (tmpd_Id INT AUTO_INCREMENT PRIMARY KEY, tmp
   KEY (tmpd_Key));
 
 DELIMITER //
+-- The rows loaded under a key cleared, before a merge source loads them again.
+CREATE OR REPLACE PROCEDURE TempDataReset(`Key` VARCHAR(100))
+BEGIN
+  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+END //
+
 -- The label of a case or a contact ("code - name").
 CREATE OR REPLACE PROCEDURE LetParamGetAffData(sysDep VARCHAR(10), LgCode VARCHAR(10), affCode VARCHAR(50))
 BEGIN
@@ -70,7 +76,7 @@ END //
 CREATE OR REPLACE PROCEDURE LetParamGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), affCode VARCHAR(50),
   coCode VARCHAR(50), FieldSelection TEXT)
 BEGIN
-  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+  CALL TempDataReset(`Key`);
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'par', c.co_Code, c.co_Full
     FROM dbo.AffaireClient ac JOIN dbo.Contact c ON c.co_Code = ac.co_Code WHERE ac.aff_Code = affCode ORDER BY c.co_Full;
@@ -101,10 +107,9 @@ BEGIN
   SELECT CONCAT('SELECT ', GROUP_CONCAT(CONCAT(QUOTE(v), ' AS `', c, '`') ORDER BY o SEPARATOR ', ')) INTO @letter FROM (
     SELECT tmpd_Id AS o, IF(fldt_Code = 'cont', 'cont1_Code', CONCAT(fldt_Code, '_Code')) AS c, co_Code AS v FROM TempData WHERE tmpd_Id = root
     UNION ALL SELECT tmpd_Id + 0.5, IF(fldt_Code = 'cont', 'cont1_Nom', CONCAT(fldt_Code, '_Name')), co_Name FROM TempData WHERE tmpd_Id = root
-    UNION ALL SELECT tmpd_Id, CONCAT(fldt_Code, n, '_Code'), co_Code FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
-      FROM TempData WHERE tmpd_Key = `Key` AND tmpd_Selected AND tmpd_Id <> root) s
-    UNION ALL SELECT tmpd_Id + 0.5, CONCAT(fldt_Code, n, '_Nom'), co_Name FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
-      FROM TempData WHERE tmpd_Key = `Key` AND tmpd_Selected AND tmpd_Id <> root) s) f;
+    UNION ALL SELECT s.tmpd_Id + h.half, CONCAT(s.fldt_Code, s.n, IF(h.half = 0, '_Code', '_Nom')), IF(h.half = 0, s.co_Code, s.co_Name)
+    FROM (SELECT *, ROW_NUMBER() OVER (PARTITION BY fldt_Code ORDER BY tmpd_Indice, tmpd_Id) AS n
+      FROM TempData WHERE tmpd_Key = `Key` AND tmpd_Selected AND tmpd_Id <> root) s CROSS JOIN (SELECT 0 AS half UNION ALL SELECT 0.5) h) f;
   PREPARE letter FROM @letter;
   EXECUTE letter;
   DEALLOCATE PREPARE letter;
@@ -162,7 +167,7 @@ END //
 CREATE OR REPLACE PROCEDURE MailCreanciersGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), affCode VARCHAR(50),
   crcType VARCHAR(20), FieldSelection TEXT)
 BEGIN
-  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+  CALL TempDataReset(`Key`);
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'crc', c.co_Code, c.co_Full
     FROM dbo.Creancier cr JOIN dbo.Contact c ON c.co_Code = cr.co_Code WHERE cr.aff_Code = affCode AND cr.crc_Type = crcType ORDER BY c.co_Full;
@@ -181,11 +186,6 @@ ALTER TABLE dbo.Contact ADD COLUMN IF NOT EXISTS co_Last_Name VARCHAR(100), ADD 
   ADD COLUMN IF NOT EXISTS co_Street VARCHAR(200), ADD COLUMN IF NOT EXISTS zip_Code VARCHAR(20), ADD COLUMN IF NOT EXISTS co_City VARCHAR(100);
 
 DELIMITER //
-CREATE OR REPLACE PROCEDURE TempDataReset(`Key` VARCHAR(100))
-BEGIN
-  DELETE FROM TempData WHERE tmpd_Key = `Key`;
-END //
-
 -- The root of a contacts mailing: the department that sends it.
 CREATE OR REPLACE PROCEDURE TempDataGetCabinet(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10))
 BEGIN
@@ -263,7 +263,7 @@ END //
 CREATE OR REPLACE PROCEDURE FactureGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), FieldSelection TEXT, sysYear VARCHAR(10),
   facJnl VARCHAR(20), facCode VARCHAR(20))
 BEGIN
-  DELETE FROM TempData WHERE tmpd_Key = `Key`;
+  CALL TempDataReset(`Key`);
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'fac', f.fac_Code, f.fac_Name FROM dbo.Facture f
     WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
   INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'cli', c.co_Code, c.co_Full FROM dbo.Facture f
