@@ -41,9 +41,7 @@ Public Class PickerTests
         Using MachineIni()
             Dim code = NewCase()
             Dim document = New Word.Application().Documents.Add()
-            Dim form As New FrmSaveDoc(code, "jsmith", "word", "000", "2026", "FR", document, False, "", "", "", "", "", "", "", False)
-            form.Show()
-            Pump()
+            Dim form = SaveWordTests.SaveDialog(code, document, False)
             WhenShown(Of FrmPwd)(
                 Sub(dialog)
                     Find(Of TextBox)(dialog, "txtPwd").Text = "s3cret"

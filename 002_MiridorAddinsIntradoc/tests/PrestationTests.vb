@@ -7,9 +7,7 @@ Public Class PrestationTests
         Using MachineIni()
             Dim code = NewCase()
             Dim document = New Word.Application().Documents.Add()
-            Dim form As New FrmSaveDoc(code, "jsmith", "word", "000", "2026", "FR", document, False, "", "", "", "", "", "", "", False)
-            form.Show()
-            Pump()
+            Dim form = SaveWordTests.SaveDialog(code, document, False)
             Find(Of CheckBox)(form, "cbxPrestation").Checked = True
             Find(Of Button)(form, "BtSave").PerformClick()
             Pump()

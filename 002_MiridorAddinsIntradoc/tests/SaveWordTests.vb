@@ -10,7 +10,7 @@ Public Class SaveWordTests
     End Function
 
     ''' <summary>The save dialog as the Word add-in opens it (ThisAddIn.ShowSaveIntradoc).</summary>
-    Private Shared Function SaveDialog(code As String, document As Word.Document, isPdf As Boolean) As FrmSaveDoc
+    Friend Shared Function SaveDialog(code As String, document As Word.Document, isPdf As Boolean) As FrmSaveDoc
         Dim form As New FrmSaveDoc(code, "jsmith", "word", "000", "2026", "FR", document, isPdf, "", "", "", "", "", "", "", False)
         form.Show()
         Pump()
