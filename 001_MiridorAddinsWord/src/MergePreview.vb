@@ -169,8 +169,9 @@ Public Class MergePreview
                 End Select
                 ' verify if dataSource contains all fields, if not I add it. to avoid the word warning about missing fields
                 BindDataSource()
-            Else
-                ' With no open document the grid is cleared and Datasource is left unchanged.
+            ElseIf Type <> MergeType.Agenda Then
+                ' With no open document the grid is cleared and Datasource is left unchanged; an
+                ' agenda merge starts with none open and keeps the templates that the grid shows.
                 dgPreview.DataSource = Nothing
             End If
         Catch ex As Exception
@@ -181,6 +182,8 @@ Public Class MergePreview
     Public Sub SetDataSource(ByVal ds As DataSet)
         Datasource = ds
         BindDataSource()
+        ' The navigator moves through the records, and the grid shows the current one.
+        dataBindingSource.DataSource = Datasource.Tables(0)
     End Sub
 
     Private Sub BindDataSource()
@@ -254,8 +257,10 @@ Public Class MergePreview
                         dtRowDetails.Rows.Add(dataRowDetails)
                     Next dc
                 End If
-                ' Set row details 
+                ' Set row details: the table brings its own columns, which FillContent turned off.
+                dgPreview.AutoGenerateColumns = True
                 dgPreview.DataSource = dtRowDetails
+
                 dgPreview.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.None
                 If Type <> MergeType.Agenda Then
                     dgPreview.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
@@ -497,8 +502,10 @@ Public Class MergePreview
     End Sub
 
     Private Sub dgPreview_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgPreview.CellFormatting
-        If e.ColumnIndex = 0 Then
+        ' After a merge or with the templates of an agenda, Datasource holds no content list.
+        If e.ColumnIndex = 0 AndAlso Datasource.Tables(0).Columns.Contains("ctt_Description") Then
             With dgPreview.Rows(e.RowIndex).Cells(0)
+
                 .ToolTipText = Datasource.Tables(0).Rows(e.RowIndex).Item("ctt_Description").ToString()
             End With
         End If

@@ -167,6 +167,7 @@ Public Class PelsaVan
         Dim mp As MergePane = Globals.ThisAddIn.ShowMergePane(MergeType.Agenda)
         Dim msa As MergeSourceAgenda = DirectCast(mp.SplitContainer.Panel1.Controls(0), MergeSourceAgenda)
         msa.Fixation(idNew)
+        mp.MergePreview.SetDataSource(msa.GetTemplates())
         Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorNormal
         My.Computer.Keyboard.SendKeys("{F6}")
     End Sub
@@ -176,6 +177,7 @@ Public Class PelsaVan
         Dim mp As MergePane = Globals.ThisAddIn.ShowMergePane(MergeType.Agenda)
         Dim msa As MergeSourceAgenda = DirectCast(mp.SplitContainer.Panel1.Controls(0), MergeSourceAgenda)
         msa.Remise(idNew, idOld)
+        mp.MergePreview.SetDataSource(msa.GetTemplates())
         Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorNormal
     End Sub
 

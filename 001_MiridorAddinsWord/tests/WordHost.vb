@@ -120,9 +120,13 @@ Public Module MergePaneUse
         Raise(tree, "OnAfterCheck", New TreeViewEventArgs(node, TreeViewAction.ByMouse))
     End Sub
 
-    ''' <summary>Merges from the pane, and closes the message that follows a merge on the Word stand-in.</summary>
+    ''' <summary>Merges from the pane, and closes the messages that follow a merge on the Word stand-in.</summary>
     Public Sub MergeFrom(pane As MergePane)
-        WhenShown(Of Form)(Sub(box) box.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub() Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(box) box.Close())
+        timer.Start()
         Find(Of Button)(pane, "btMerge").PerformClick()
+        timer.Stop()
     End Sub
+
 End Module

@@ -87,7 +87,8 @@ END //
 -- The rows loaded under a key, as the merge pane's tree reads them (the first is the root).
 CREATE OR REPLACE PROCEDURE TempDataTree(`Key` VARCHAR(100), Lg VARCHAR(10))
 BEGIN
-  SELECT t.tmpd_Id AS Id, t.fldt_Code, COALESCE(MIN(ft.fldt_Name), t.fldt_Code) AS fldt_Name, t.co_Name, t.tmpd_visible, t.co_Code AS tmpd_Tooltip
+  SELECT t.tmpd_Id AS Id, t.fldt_Code, COALESCE(MIN(ft.fldt_Name), t.fldt_Code) AS fldt_Name, t.co_Name, t.tmpd_visible, t.co_Code AS tmpd_Tooltip,
+    t.tmpd_template
   FROM TempData t LEFT JOIN FieldType ft ON ft.fldt_Code = t.fldt_Code AND ft.lg_Code = Lg
   WHERE t.tmpd_Key = `Key` GROUP BY t.tmpd_Id ORDER BY t.tmpd_Id;
 END //
@@ -284,5 +285,47 @@ BEGIN
   UPDATE dbo.Facture f SET f.fac_Document = facDocument, f.internal_Bank = internalBank, f.fac_FreeText = facFreeText
   WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
   SELECT ROW_COUNT();
+END //
+DELIMITER ;
+
+-- The hearings of the agenda, and the template of each kind of recipient of their letters, for a
+-- hearing fixed (F) or put off (R); a section of an agenda's tree carries its template.
+CREATE TABLE IF NOT EXISTS dbo.Agenda (ag_NumId INT NOT NULL PRIMARY KEY, aff_Code VARCHAR(50) NOT NULL, ag_Date DATETIME NOT NULL, ag_Lieu VARCHAR(200));
+CREATE TABLE IF NOT EXISTS AgendaTemplate (agt_Kind CHAR(1) NOT NULL, fldt_Code VARCHAR(20) NOT NULL, agt_Template VARCHAR(500) NOT NULL,
+  PRIMARY KEY (agt_Kind, fldt_Code));
+ALTER TABLE TempData ADD COLUMN IF NOT EXISTS tmpd_template VARCHAR(500);
+
+DELIMITER //
+-- The tree of an agenda letter: the hearing (root; the earlier one hidden for a remise), then the
+-- clients ("par") and creditors ("crc") of its case, each kind with its template, all checked.
+CREATE OR REPLACE PROCEDURE MailAgendaGetData(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), FieldSelection TEXT, agNumId INT,
+  agNumIdOld INT)
+BEGIN
+  CALL TempDataReset(`Key`);
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'ag', ag.ag_NumId, CONCAT(a.aff_Name, ' - ', DATE_FORMAT(ag.ag_Date, '%d/%m/%Y %H:%i'))
+    FROM dbo.Agenda ag JOIN dbo.Affaire a ON a.aff_Code = ag.aff_Code WHERE ag.ag_NumId = agNumId;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name, tmpd_visible) SELECT `Key`, 'agold', ag_NumId, ag_NumId, 0 FROM dbo.Agenda WHERE ag_NumId = agNumIdOld;
+  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name, tmpd_Selected, tmpd_template) SELECT `Key`, r.fldt_Code, c.co_Code, c.co_Full, 1, t.agt_Template
+    FROM dbo.Agenda ag JOIN (SELECT aff_Code, co_Code, 'par' AS fldt_Code FROM dbo.AffaireClient UNION ALL SELECT aff_Code, co_Code, 'crc' FROM dbo.Creancier) r
+    ON r.aff_Code = ag.aff_Code JOIN AgendaTemplate t ON t.fldt_Code = r.fldt_Code AND t.agt_Kind = IF(COALESCE(agNumIdOld, 0) = 0, 'F', 'R')
+    JOIN dbo.Contact c ON c.co_Code = r.co_Code WHERE ag.ag_NumId = agNumId ORDER BY r.fldt_Code, c.co_Full;
+  CALL TempDataTree(`Key`, Lg);
+END //
+
+-- One record per checked row of a kind (par1_Nom, par1_Code), with the case and the hearing
+-- (ag_Date, ag_Lieu, and ag_DateOld, the hearing put off).
+CREATE OR REPLACE PROCEDURE GetDataMailAgenda(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10), fieldType VARCHAR(20),
+  fieldIndice INT, FieldSelection TEXT)
+BEGIN
+  SET @agenda = CONCAT('SELECT a.aff_Code, a.aff_Name, DATE_FORMAT(ag.ag_Date, ''%d/%m/%Y %H:%i'') AS ag_Date, ag.ag_Lieu, ',
+    'DATE_FORMAT(o.ag_Date, ''%d/%m/%Y %H:%i'') AS ag_DateOld, t.co_Code AS `', fieldType, fieldIndice, '_Code`, t.co_Name AS `',
+    fieldType, fieldIndice, '_Nom` FROM TempData t JOIN TempData r ON r.tmpd_Key = t.tmpd_Key AND r.fldt_Code = ''ag''',
+    ' JOIN dbo.Agenda ag ON ag.ag_NumId = r.co_Code JOIN dbo.Affaire a ON a.aff_Code = ag.aff_Code',
+    ' LEFT JOIN TempData ro ON ro.tmpd_Key = t.tmpd_Key AND ro.fldt_Code = ''agold'' LEFT JOIN dbo.Agenda o ON o.ag_NumId = ro.co_Code',
+    ' WHERE t.tmpd_Key = ? AND t.fldt_Code = ? AND t.tmpd_Selected ORDER BY t.tmpd_Indice, t.tmpd_Id');
+  SET @agendaKey = `Key`, @agendaType = fieldType;
+  PREPARE agenda FROM @agenda;
+  EXECUTE agenda USING @agendaKey, @agendaType;
+  DEALLOCATE PREPARE agenda;
 END //
 DELIMITER ;

@@ -157,6 +157,8 @@ sealed class Session
                 long affected;
                 if (name.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
                     affected = Execute((string)parameters[0].Value, parameters.Skip(2).ToList(), w, DoneInProc);
+                else if (name.EndsWith("sp_procedure_params_100_managed]", StringComparison.OrdinalIgnoreCase))
+                    affected = ProcedureParameters(parameters, w);
                 else
                     affected = Call(name, parameters, w);
                 w.Done(DoneProc, (ushort)(more | (affected >= 0 ? TokenWriter.DoneCount : 0)), Math.Max(affected, 0));
@@ -231,6 +233,45 @@ sealed class Session
             }
         }
         return affected;
+    }
+
+    /// <summary>
+    /// sys.sp_procedure_params_100_managed, which SqlCommandBuilder.DeriveParameters calls: one row per
+    /// parameter of the procedure, the return value first, with its SqlDbType, size and direction.
+    /// </summary>
+    long ProcedureParameters(IReadOnlyList<Parameter> parameters, TokenWriter w)
+    {
+        string Argument(string name) => parameters.FirstOrDefault(p => p.Name.Equals(name, StringComparison.OrdinalIgnoreCase))?.Value as string;
+        var rows = new List<object[]> { new object[] { "@RETURN_VALUE", (short)4, (short)SqlDbType.Int, DBNull.Value, (short)10, (short)0 } };
+        using (var query = new MySqlCommand(
+            "SELECT PARAMETER_NAME, PARAMETER_MODE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE FROM information_schema.PARAMETERS " +
+            "WHERE SPECIFIC_SCHEMA = @schema AND SPECIFIC_NAME = @name AND ROUTINE_TYPE = 'PROCEDURE' AND ORDINAL_POSITION > 0 ORDER BY ORDINAL_POSITION", db))
+        {
+            query.Parameters.AddWithValue("@schema", (Argument("@procedure_schema") ?? "dbo").ToLowerInvariant());
+            query.Parameters.AddWithValue("@name", Argument("@procedure_name"));
+            using var reader = query.ExecuteReader();
+            while (reader.Read())
+            {
+                SqlDbType type = reader.GetString(2).ToLowerInvariant() switch
+                {
+                    "int" or "mediumint" => SqlDbType.Int, "bigint" => SqlDbType.BigInt, "smallint" => SqlDbType.SmallInt,
+                    "tinyint" or "bit" => SqlDbType.Bit, "decimal" => SqlDbType.Decimal, "float" or "double" => SqlDbType.Float,
+                    "date" => SqlDbType.Date, "datetime" or "timestamp" => SqlDbType.DateTime, _ => SqlDbType.NVarChar,
+                };
+                object length = reader.IsDBNull(3) ? DBNull.Value : (int)Math.Min(reader.GetInt64(3), 4001) is var n && n > 4000 ? 0 : n;
+                short direction = reader.GetString(1) switch { "OUT" => 3, "INOUT" => 2, _ => 1 };
+                rows.Add(new object[] { "@" + reader.GetString(0), direction, (short)type, length,
+                    (short)(reader.IsDBNull(4) ? 0 : reader.GetInt64(4)), (short)(reader.IsDBNull(5) ? 0 : reader.GetInt64(5)) });
+            }
+        }
+        string[] names = { "PARAMETER_NAME", "PARAMETER_TYPE", "MANAGED_DATA_TYPE", "CHARACTER_MAXIMUM_LENGTH", "NUMERIC_PRECISION", "NUMERIC_SCALE" };
+        Type[] types = { typeof(string), typeof(short), typeof(short), typeof(int), typeof(short), typeof(short) };
+        var columns = names.Select((n, i) => Column.For(n, types[i], rows.Select(r => r[i]))).ToList();
+        w.ColMetadata(columns);
+        foreach (var row in rows) w.Row(columns, row);
+        w.Done(DoneInProc, TokenWriter.DoneMore | TokenWriter.DoneCount, rows.Count, 0xC1);
+        w.ReturnStatus(0);
+        return rows.Count;
     }
 
     static long Send(MySqlCommand command, TokenWriter w, byte doneToken)
