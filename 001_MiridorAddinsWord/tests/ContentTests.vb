@@ -60,4 +60,30 @@ Public Class ContentTests
         Assert.Empty(Blocks(code))
     End Sub
 
+    <Fact>
+    Public Sub TagsOfTheTemplateAreReplacedByThePartiesCheckedAndTheContentBlock()
+        Dim code = NewCaseWithAdverseParty()
+        Dim db = TestDb.Database()
+        For Each param In {"FusionScript=True", "Regx={0}.*?{1}", "regxMultiline={0}(.|\n)*?{1}", "AllPartiesBegin=<#LIST", "AllPartiesEnd=#END#>", "FieldsBegin=<<", "FieldsEnd=>>"}
+            CabinetParamHelper.SetParam(db, "PelsaVan", param.Split("="c)(0), param.Substring(param.IndexOf("="c) + 1))
+        Next
+        Execute("insert into pelsavan.Content (sysDep, us_Code, ctt_Code, ctt_Label, ctt_Content) values ('000', 'nobody', @p0, 'Fin', 'Bien à vous')", code)
+        Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-content", code), "Tags.dotx",
+                                         "<#LIST par <<{ MERGEFIELD par1_Nom } ({ MERGEFIELD par1_Code })>> #END#>" & vbCrLf & "<#CONTENT " & code & "#>" & vbCrLf)
+        word.Word.Documents.Open(template)
+
+        CType(word.Host.AutomationObject, IPelsaVan).LetterCase(code)
+        Pump()
+        Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
+        Dim tree = Find(Of TreeView)(pane, "tvData")
+        For Each party As TreeNode In tree.Nodes(0).Nodes(0).Nodes
+            Tick(tree, party)
+        Next
+        MergeFrom(pane)
+        CabinetParamHelper.SetParam(db, "PelsaVan", "FusionScript", "False")
+
+        Assert.Equal("Adverse of " & code & " (D" & code & ")" & vbCr & "Client of " & code & " (C" & code & ")" & vbCrLf & "Bien à vous" & vbCrLf, word.Word.ActiveDocument.Text)
+    End Sub
+
+
 End Class

@@ -315,7 +315,11 @@ namespace Microsoft.Office.Interop.Word
             int first = Split(start), last = Split(end);
             Runs.RemoveRange(first, last - first);
             Runs.InsertRange(first, runs.Where(r => r.Field != null || r.Text.Length > 0));
+            // Text that now meets text is one run again, so that Find sees it whole.
+            for (int i = Runs.Count - 1; i > 0; i--)
+                if (Runs[i].Field == null && Runs[i - 1].Field == null) { Runs[i - 1].Text += Runs[i].Text; Runs.RemoveAt(i); }
             Document.Changed();
+
         }
 
         public IEnumerable<(Field Field, int Start)> FieldsBetween(int start, int end)

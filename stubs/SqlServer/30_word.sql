@@ -329,3 +329,21 @@ BEGIN
   DEALLOCATE PREPARE agenda;
 END //
 DELIMITER ;
+
+DELIMITER //
+-- The text of a tag of a template (cabinet parameter PelsaVan/FusionScript): "/CMD=LIST <#LIST kind
+-- ...#END#>" gives the checked rows of that kind loaded under the key, in the order of the tree, one
+-- per paragraph, each written as the fields given ("«par1_Nom» («par1_Code»)"); "/CMD=CONTENT
+-- <#CONTENT code#>" gives the content block of that code.
+CREATE OR REPLACE PROCEDURE TextFromTag(`Key` VARCHAR(100), Lg VARCHAR(10), sysDep VARCHAR(10), affCode VARCHAR(50), tagCmd TEXT, fusion TEXT)
+BEGIN
+  IF tagCmd LIKE '/CMD=CONTENT %' THEN
+    SELECT COALESCE(MAX(c.ctt_Content), '') FROM Content c
+    WHERE c.sysDep = sysDep AND c.ctt_Code = TRIM(REPLACE(SUBSTRING(tagCmd, LOCATE('<#CONTENT', tagCmd) + 9), '#>', ''));
+  ELSE
+    SELECT COALESCE(GROUP_CONCAT(REPLACE(REPLACE(fusion, CONCAT('«', t.fldt_Code, '1_Nom»'), t.co_Name), CONCAT('«', t.fldt_Code, '1_Code»'), t.co_Code)
+      ORDER BY t.tmpd_Indice, t.tmpd_Id SEPARATOR X'0D'), '') FROM TempData t
+    WHERE t.tmpd_Key = `Key` AND t.tmpd_Selected AND t.fldt_Code = SUBSTRING_INDEX(TRIM(SUBSTRING(tagCmd, LOCATE('<#LIST', tagCmd) + 6)), ' ', 1);
+  END IF;
+END //
+DELIMITER ;
