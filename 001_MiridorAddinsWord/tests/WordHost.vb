@@ -45,8 +45,10 @@ Public Class WordHost
         Next
         ' The add-in keeps the fields of the last document until they are read again.
         Dim unused = AddIn.FieldSelection(True)
-        ' An invoice's values stay in the add-in until the next save to Intradoc.
+        ' An invoice's values and the case stay in the add-in until the next save to Intradoc.
+        AddIn.GaffCode = String.Empty
         AddIn.AvoFacCode = String.Empty : AddIn.AvoFacDate = String.Empty : AddIn.AvoFacType = String.Empty
+
         AddIn.AvoFacSysDep = String.Empty : AddIn.AvoFacJnl = String.Empty : AddIn.AvoCoLgCode = String.Empty
     End Sub
 

@@ -145,7 +145,7 @@ Public Class PelsaVan
     Public Sub writetrace(msg As String, Optional infosuplem As String = "")
         Try
             Dim path As String
-            path = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Northbridge Soft\Miridor\PelsaVanTrace.log"
+            path = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Top System\Miridor\PelsaVanTrace.log"
 
             Dim fs As FileStream
             Dim b() As Byte

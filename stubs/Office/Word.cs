@@ -35,7 +35,12 @@ namespace Microsoft.Office.Interop.Word
         {
             Documents = new Documents(this);
             Selection = new Selection(this);
+            running.Add(this);
         }
+
+        /// <summary>The Word programs started and not quit, first started first: Word's entries in Windows' running object table.</summary>
+        public static IReadOnlyList<Application> Running => running;
+        static readonly List<Application> running = new List<Application>();
 
         public string Version => "16.0";
         public bool Visible { get; set; } = true;
@@ -60,7 +65,9 @@ namespace Microsoft.Office.Interop.Word
         public void Quit(object SaveChanges = null)
         {
             foreach (Document document in Documents) document.Close(SaveChanges);
+            running.Remove(this);
         }
+
 
         /// <summary>What the host does on a right click in the document; true when an add-in cancelled it.</summary>
         public bool RightClick()
