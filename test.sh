@@ -1,11 +1,15 @@
 #!/usr/bin/env bash
 # Builds every part, the stand-ins and the tests, starts the SQL Server stand-in (MariaDB behind a
-# TDS front), then runs all tests under Mono, with a display for the forms.
+# TDS front) and the web API stand-in of the document store, then runs all tests under Mono, with a
+# display for the forms.
+
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build Miridor.sln
 bash stubs/SqlServer/start.sh
+bash stubs/GedApi/start.sh
+
 # One test assembly at a time (-m:1): the tests of 003, 006 and the add-ins share this machine's avo.ini.
 timeout 1800 xvfb-run -a dotnet test Miridor.sln --no-build -m:1
 

@@ -12,7 +12,10 @@ namespace Miridor.Addins.OutlookV2
             set;
         }
 
+        internal Microsoft.Office.Tools.CustomTaskPaneCollection CustomTaskPanes;
+
         private global::System.Object missing = global::System.Type.Missing;
+
 
         [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
         [global::System.ComponentModel.EditorBrowsableAttribute(global::System.ComponentModel.EditorBrowsableState.Never)]
@@ -152,6 +155,12 @@ namespace Miridor.Addins.OutlookV2
         }
 
         #endregion
+    }
+
+    /// <summary>The designer ribbons of the add-in (none: its ribbon is MiridorRuban's XML).</summary>
+    internal sealed partial class ThisRibbonCollection : Microsoft.Office.Tools.Ribbon.RibbonCollectionBase
+    {
+        internal ThisRibbonCollection(Microsoft.Office.Tools.Ribbon.RibbonFactory factory) : base(factory) { }
     }
 }
 

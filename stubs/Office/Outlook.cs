@@ -19,6 +19,10 @@ namespace Microsoft.Office.Interop.Outlook
     public enum OlDefaultFolders { olFolderDeletedItems = 3, olFolderOutbox = 4, olFolderSentMail = 5, olFolderInbox = 6, olFolderCalendar = 9, olFolderContacts = 10, olFolderTasks = 13 }
     public enum OlSensitivity { olNormal = 0, olPersonal = 1, olPrivate = 2, olConfidential = 3 }
     public enum OlTaskStatus { olTaskNotStarted = 0, olTaskInProgress = 1, olTaskComplete = 2 }
+    public enum OlObjectClass { olNote = 44, olMail = 43, olReport = 46 }
+    public enum OlAttachmentType { olByValue = 1 }
+    public delegate void ItemsEvents_ItemAddEventHandler(object Item);
+
 
     public class Application : _Application { }
 
@@ -128,6 +132,8 @@ namespace Microsoft.Office.Interop.Outlook
     {
         internal MAPIFolder() { }
         public string StoreID => "MIRIDOR-STORE";
+        public string Name { get; set; } = "";
+        public Items Items { get; internal set; }
     }
 
     public class Folder : MAPIFolder
@@ -144,11 +150,9 @@ namespace Microsoft.Office.Interop.Outlook
             Items = new Items(application, this);
         }
 
-        public string Name { get; set; } = "";
         public Folder Parent { get; }
         public string EntryID { get; } = Guid.NewGuid().ToString("N").ToUpperInvariant();
         public OlItemType DefaultItemType { get; }
-        public Items Items { get; }
         public Folders Folders => new Folders(application, this, children);
         public string FolderPath => (Parent == null ? "" : Parent.FolderPath) + "\\" + Name;
     }
@@ -196,7 +200,11 @@ namespace Microsoft.Office.Interop.Outlook
         {
             Item.Place(item, folder);
             List.Add(item);
+            ItemAdd?.Invoke(item);
         }
+
+        /// <summary>Raised when an item comes into the folder (a mail sent, for the sent folder).</summary>
+        public event ItemsEvents_ItemAddEventHandler ItemAdd;
 
         /// <summary>The items whose properties meet a filter such as "[Start] >= '01/02/2026 08:00' And [End] <= '...'".</summary>
         public Items Restrict(string Filter)
@@ -301,7 +309,9 @@ namespace Microsoft.Office.Interop.Outlook
         public int Sensitivity { get; set; }
         public string Body { get; set; } = "";
         public bool Saved { get; private set; }
-        public object Parent => Folder;
+        public dynamic Parent => Folder;
+        public DateTime CreationTime { get; } = DateTime.Now;
+        public OlObjectClass Class => this is MailItem ? OlObjectClass.olMail : this is ReportItem ? OlObjectClass.olReport : OlObjectClass.olNote;
 
         public void Save()
         {
@@ -395,8 +405,13 @@ namespace Microsoft.Office.Interop.Outlook
         public string SenderName => Sender?.Name;
         public string SenderEmailAddress => Sender?.Address;
         public string To { get; set; } = "";
+        public string CC { get; set; } = "";
+        public string BCC { get; set; } = "";
         public string BillingInformation { get; set; } = "";
         public DateTime ReceivedTime { get; set; } = DateTime.Now;
+        public DateTime SentOn { get; set; } = DateTime.Now;
+        /// <summary>The size of the mail: its text and its attachments.</summary>
+        public int Size => Subject.Length + Body.Length + Attachments.Cast<Attachment>().Sum(a => a.Size);
         public Attachments Attachments { get; }
         public PropertyAccessor PropertyAccessor { get; } = new PropertyAccessor();
 
@@ -446,7 +461,17 @@ namespace Microsoft.Office.Interop.Outlook
         }
     }
 
+    /// <summary>A delivery or read report: a subject and attachments.</summary>
+    public class ReportItem : Item
+    {
+        public override string MessageClass { get; set; } = "REPORT.IPM.Note.DR";
+        public string Subject { get; set; } = "";
+        public int Size => Subject.Length + Body.Length;
+        public Attachments Attachments { get; } = new Attachments();
+    }
+
     public class Attachments : IEnumerable
+
     {
         readonly List<Attachment> items = new List<Attachment>();
 
@@ -485,6 +510,9 @@ namespace Microsoft.Office.Interop.Outlook
         public string FileName { get; }
         public string DisplayName { get; set; } = "";
         public int Index { get; internal set; }
+        public OlAttachmentType Type => OlAttachmentType.olByValue;
+        public int Size => content.Length;
+
 
         public void SaveAsFile(string Path)
         {

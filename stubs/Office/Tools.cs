@@ -29,8 +29,12 @@ namespace Microsoft.Office.Tools
         bool NeedsFill(object hostItem, string memberName);
     }
 
+    /// <summary>What gives the designer code its host item; this host hands none.</summary>
+    public interface IHostItemProvider { }
+
     public abstract class Factory
     {
+
         public CustomTaskPaneCollection CreateCustomTaskPaneCollection(IServiceProvider serviceProvider, object hostItemProvider, string primaryCookie, string identifier, object containerComponent) =>
             new CustomTaskPaneCollection();
 

@@ -50,14 +50,16 @@ namespace Miridor.Stubs.OfficeHost
         public event EventHandler RibbonChanged;
 
         /// <summary>
-        /// Loads the add-in as Office does at start. Word asks for the ribbon before the add-in's
-        /// Startup; Outlook asks when its explorer opens, after the add-ins have started.
+        /// Loads the add-in as Office does at start: it asks for the ribbon object before the
+        /// add-in's Startup; Word reads the ribbon XML at once, Outlook when its explorer opens,
+        /// after the add-ins have started.
         /// </summary>
         public void Start()
         {
             AddIn.HostInitialize();
-            if (Application is Microsoft.Office.Interop.Outlook.Application) { Startup(); LoadRibbon(); }
-            else { LoadRibbon(); Startup(); }
+            Ribbon = AddIn.HostRibbon();
+            if (Application is Microsoft.Office.Interop.Outlook.Application) { Startup(); ReadRibbon(); }
+            else { ReadRibbon(); Startup(); }
 
             AutomationObject = AddIn.HostAutomationObject();
             if (Application.GetType().GetProperty("COMAddIns")?.GetValue(Application) is COMAddIns addIns) addIns.Register(ProgId, AutomationObject);
@@ -66,9 +68,16 @@ namespace Miridor.Stubs.OfficeHost
         /// <summary>Asks the add-in for its ribbon, and hands it the ribbon through onLoad.</summary>
         public void LoadRibbon()
         {
-            Controls.Clear();
             Ribbon = AddIn.HostRibbon();
+            ReadRibbon();
+        }
+
+        /// <summary>Reads the ribbon XML of the ribbon object, and hands it the ribbon through onLoad.</summary>
+        void ReadRibbon()
+        {
+            Controls.Clear();
             if (Ribbon != null)
+
             {
                 var xml = XDocument.Parse(Ribbon.GetCustomUI(ProgId));
                 foreach (var tab in xml.Descendants().Where(e => e.Name.LocalName == "tab"))

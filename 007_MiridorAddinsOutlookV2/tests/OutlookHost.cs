@@ -1,0 +1,85 @@
+using System;
+using System.Data.SqlClient;
+using System.Linq;
+using System.Reflection;
+using System.Windows.Forms;
+using Miridor.Stubs.OfficeHost;
+using Xunit;
+using OutlookInterop = Microsoft.Office.Interop.Outlook;
+
+namespace Miridor.Addins.OutlookV2.Tests
+{
+    /// <summary>
+    /// Outlook with the add-in, started once for all the tests as the host program starts it, for
+    /// the user of this machine (JSMITH in the store), with the web API stand-in that the registry
+    /// of this machine names.
+    /// </summary>
+    public sealed class OutlookHost : IDisposable
+    {
+        public const string GedKey = @"HKEY_CURRENT_USER\SOFTWARE\Top System\GED";
+        public readonly OutlookInterop.Application Outlook = new OutlookInterop.Application();
+        public readonly Host Host;
+        public readonly HostForm Window;
+
+        public OutlookHost()
+        {
+            Execute("delete from Collabo where col_Code = 'JSMITH'");
+            Execute("insert into Collabo (col_Code, col_Name) values ('JSMITH', 'John Smith')");
+            Execute("replace into GedUser (us_Name, col_Code, sys_Year, col_Lg, refMail) values (@p0, 'JSMITH', '2026', 'FR', 'REF:')", Environment.UserName);
+            Host = new Host(Outlook, "Miridor.Addins.OutlookV2", new Microsoft.Office.Tools.Outlook.Factory(), typeof(ThisAddIn).Assembly);
+            Window = new HostForm(Host, new OutlookView(Outlook));
+            Window.Show();
+            Pump();
+        }
+
+        public ThisAddIn AddIn => (ThisAddIn)Host.AddIn;
+
+        public void Dispose() => Window.Close();
+
+        /// <summary>Runs a statement on the Miridor database as its administrator, with its values as @p0, @p1 ...</summary>
+        public static void Execute(string sql, params object[] values)
+        {
+            using (var connection = new SqlConnection("Server=localhost;Database=MIRIDOR;User Id=sa;Password=Miridor-sa-1"))
+            {
+                connection.Open();
+                var command = new SqlCommand(sql, connection);
+                for (int i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
+                command.ExecuteNonQuery();
+            }
+        }
+
+        public static string NewKey() => "T" + Guid.NewGuid().ToString("N").Substring(0, 12);
+
+        public static void Pump()
+        {
+            for (int i = 0; i < 5; i++) Application.DoEvents();
+        }
+
+        /// <summary>The control of that name below root.</summary>
+        public static T Find<T>(Control root, string name) where T : Control => (T)root.Controls.Find(name, true).Single();
+
+        /// <summary>Calls one of a control's protected On... methods, as the control does for a user's action.</summary>
+        public static void Raise(Control control, string method, EventArgs e)
+        {
+            control.GetType().GetMethod(method, BindingFlags.NonPublic | BindingFlags.Instance, null, new[] { e.GetType() }, null).Invoke(control, new object[] { e });
+            Pump();
+        }
+
+        /// <summary>Runs answer on the first open form of type T as soon as it shows, while the code under test waits in its ShowDialog.</summary>
+        public static void WhenShown<T>(Action<T> answer) where T : Form
+        {
+            var timer = new Timer { Interval = 100 };
+            timer.Tick += (s, e) =>
+            {
+                var form = Application.OpenForms.OfType<T>().LastOrDefault();
+                if (form == null) return;
+                timer.Stop();
+                answer(form);
+            };
+            timer.Start();
+        }
+    }
+
+    [CollectionDefinition("Outlook")]
+    public class OutlookCollection : ICollectionFixture<OutlookHost> { }
+}
