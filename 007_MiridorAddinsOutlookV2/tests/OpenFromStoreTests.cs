@@ -14,27 +14,27 @@ namespace Miridor.Addins.OutlookV2.Tests
         public OpenFromStoreTests(OutlookHost outlook) => this.outlook = outlook;
 
         [Fact]
-        public void DocumentTickedInTheDefaultFolderOfTheCaseIsAttachedToTheOpenMail()
+        public void DocumentTickedInAFolderOfTheCaseIsAttachedToTheOpenMail()
         {
-            string code = OutlookHost.NewKey(), root = Path.Combine(Path.GetTempPath(), "miridor-store");
-            OutlookHost.Execute("replace into CabinetParam (sys_dep, cabp_section, cabp_code, lg_code, cabp_value) values ('000', 'Intradoc', 'PathRoot', 'NA', @p0), " +
-                "('000', 'Intradoc', 'Path_Msg_oo', 'NA', 'Courrier\\Sortant')", root);
-            OutlookHost.Execute("delete from idt where idt_Code in ('T_COUR', 'T_OUT', 'T_IN', 'T_ANX')");
-            OutlookHost.Execute("insert into idt (idt_Code, idt_Relation, idt_Lib) values ('T_COUR', null, 'Courrier'), ('T_OUT', 'T_COUR', 'Sortant'), ('T_IN', 'T_COUR', 'Entrant')");
-            OutlookHost.Execute("insert into Affaire (aff_Code, aff_Name) values (@p0, @p1)", code, "Case " + code);
+            string code = OutlookHost.NewCase(), root = OutlookHost.StoreRoot;
             Directory.CreateDirectory(Path.Combine(root, code, "Courrier", "Sortant"));
             File.WriteAllText(Path.Combine(root, code, "Courrier", "Sortant", "Lettre.docx"), "Lettre de " + code);
             OutlookHost.Execute("insert into Intradoc (aff_code, id_location, id_filename, id_comment, dCreate, dUpdate) values (@p0, @p1, 'Lettre.docx', 'envoyée', now(), now())",
                 code, root + "\\" + code + "\\Courrier\\Sortant\\");
-            var inbox = (OutlookInterop.Folder)outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderInbox);
-            var mail = (OutlookInterop.MailItem)inbox.Items.Add(OutlookInterop.OlItemType.olMailItem);
+            var mail = outlook.NewMail("Lettre");
             outlook.Outlook.Open(mail);
+
 
             OutlookHost.WhenShown<OpenDocMails>(dialog =>
             {
+                OutlookHost.Find<ComboBox>(dialog, "ddlbEntity").Text = "affaire";
                 var caseCode = OutlookHost.Find<TextBox>(dialog, "txtAffaire");
+
                 caseCode.Text = code;
                 OutlookHost.Raise(caseCode, "OnLostFocus", System.EventArgs.Empty);
+                var folders = OutlookHost.Find<TreeView>(dialog, "intradocTree");
+                folders.SelectedNode = folders.Nodes.Find("T_OUT", true).Single();
+
                 var grid = OutlookHost.Find<DataGridView>(dialog, "dgvFilesGed");
                 OutlookHost.Raise(grid, "OnCellClick", new DataGridViewCellEventArgs(0, 0));
                 OutlookHost.Find<Button>(dialog, "btnAdd").PerformClick();

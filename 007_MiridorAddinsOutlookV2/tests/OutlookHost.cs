@@ -1,5 +1,6 @@
 using System;
 using System.Data.SqlClient;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
@@ -49,6 +50,41 @@ namespace Miridor.Addins.OutlookV2.Tests
         }
 
         public static string NewKey() => "T" + Guid.NewGuid().ToString("N").Substring(0, 12);
+
+        public static readonly string StoreRoot = Path.Combine(Path.GetTempPath(), "miridor-store");
+
+        /// <summary>A case of its own with a client, in 002's store: its folders Courrier, Sortant (the default for mails out) and Entrant.</summary>
+        public static string NewCase()
+        {
+            string code = NewKey();
+            Execute("replace into CabinetParam (sys_dep, cabp_section, cabp_code, lg_code, cabp_value) values ('000', 'Intradoc', 'PathRoot', 'NA', @p0), " +
+                "('000', 'Intradoc', 'Path_Msg_oo', 'NA', 'Courrier\\Sortant')", StoreRoot);
+            Execute("delete from idt where idt_Code in ('T_COUR', 'T_OUT', 'T_IN', 'T_ANX')");
+            Execute("insert into idt (idt_Code, idt_Relation, idt_Lib) values ('T_COUR', null, 'Courrier'), ('T_OUT', 'T_COUR', 'Sortant'), ('T_IN', 'T_COUR', 'Entrant')");
+            Execute("insert into Affaire (aff_Code, aff_Name) values (@p0, @p1)", code, "Case " + code);
+            Execute("insert into Contact (co_Code, co_Full) values (@p0, @p1)", "C" + code, "Client of " + code);
+            Execute("insert into AffaireClient (aff_Code, co_Code) values (@p0, @p1)", code, "C" + code);
+            return code;
+        }
+
+        /// <summary>A mail of the inbox, with attachments of the given names.</summary>
+        public OutlookInterop.MailItem NewMail(string subject, params string[] attachments)
+        {
+            var inbox = (OutlookInterop.Folder)Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderInbox);
+            var mail = (OutlookInterop.MailItem)inbox.Items.Add(OutlookInterop.OlItemType.olMailItem);
+            mail.Subject = subject;
+            mail.Body = "Bonjour,";
+            mail.Sender = new OutlookInterop.AddressEntry { Name = "Jane Client", Address = "jane@example.org" };
+            foreach (string name in attachments)
+            {
+                string file = Path.Combine(Path.GetTempPath(), NewKey(), name);
+                Directory.CreateDirectory(Path.GetDirectoryName(file));
+                File.WriteAllText(file, "content of " + name);
+                mail.Attachments.Add(file);
+            }
+            return mail;
+        }
+
 
         public static void Pump()
         {

@@ -98,7 +98,82 @@ app.MapPost("/api/miridor/getHelp", (HttpRequest request) =>
     return Results.Text(Uri.EscapeDataString(url));
 });
 
+// A mail or an attachment filed into a folder of a case's store: its file written there and its
+// row in dbo.Intradoc, replaced when the folder already holds a file of that name.
+app.MapPost("/api/miridor/saveDocument", (HttpRequest request) =>
+{
+    var form = request.ReadFormAsync().Result;
+    string affCode = form["affcode"], fileName = form["filename"];
+    string location = Param("PathRoot") + "\\" + affCode + "\\" + ((string)form["idfolder"]).Trim('\\') + "\\";
+    Directory.CreateDirectory(location.Replace('\\', '/'));
+    File.WriteAllBytes(Path.Combine(location.Replace('\\', '/'), fileName), Convert.FromBase64String(form["content"]));
+    var existing = Rows("SELECT id_Code FROM Intradoc WHERE id_location = @p0 AND id_filename = @p1", location, fileName).FirstOrDefault();
+    if (existing != null)
+        Rows("UPDATE Intradoc SET id_comment = @p1, us_code = @p2, dUpdate = NOW() WHERE id_Code = @p0", existing["id_Code"], (string)form["comment"], (string)form["user"]);
+    else
+        Rows("INSERT INTO Intradoc (aff_code, id_location, id_filename, id_comment, id_outlook, us_code, dCreate, dUpdate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, NOW(), NOW())",
+            affCode, location, fileName, (string)form["comment"], !string.IsNullOrEmpty(form["mail"]), (string)form["user"]);
+    var id = existing?["id_Code"] ?? Rows("SELECT id_Code FROM Intradoc WHERE id_location = @p0 AND id_filename = @p1", location, fileName)[0]["id_Code"];
+    return Results.Text(new JsonObject { ["existing"] = existing != null, ["document_uuid"] = id.ToString() }.ToJsonString(), "application/json");
+});
+
+// The services entry (002's procedures): the clients of a case, the collaborators, the pricing
+// methods, the form computed after a change, a line saved, the lines listed, a line deleted.
+app.MapGet("/api/miridor/clients/{affCode}", (string affCode) => Json(Rows(
+    "SELECT c.co_Code AS co_code, c.co_Full AS co_last_name, '' AS co_first_name, c.co_Full AS co_display, c.co_Code AS `key` " +
+    "FROM AffaireClient a JOIN Contact c ON c.co_Code = a.co_Code WHERE a.aff_Code = @p0 ORDER BY c.co_Full", affCode)));
+app.MapGet("/api/miridor/collabos", () => Json(Rows("SELECT col_Code AS col_code, col_Name AS col_name FROM Collabo ORDER BY col_Name")));
+app.MapGet("/api/miridor/methodesTarifs/{lg}", (string lg) => Json(Rows(
+    "SELECT mt_Code AS dd_code, mt_Label AS dd_label FROM pelsavan.MethodTarif " +
+    "WHERE lg_Code = IF(EXISTS (SELECT 1 FROM pelsavan.MethodTarif WHERE lg_Code = @p0), @p0, 'FR') ORDER BY mt_Code", lg.ToUpperInvariant())));
+app.MapPost("/api/miridor/formExecPres", (HttpRequest request) =>
+{
+    var f = request.ReadFormAsync().Result;
+    var prest = Rows("CALL pelsavan.PrestFormExecV2(@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15)",
+        (string)f["mode"], (string)f["itemChanged"], (string)f["sysDep"], (string)f["sysYear"], (string)f["affCode"], (string)f["coCode"], (string)f["colCode"],
+        (string)f["preDate"], (string)f["tarCode"], (string)f["MethodTarif"], (string)f["preMemo"], Number(f["preTarif"]), f["preUrgent"] == "Y",
+        Number(f["preQty"]), Number(f["preAmount"]), f["preToBill"] == "Y")[0];
+    string text(string column) => Convert.ToString(prest[column], System.Globalization.CultureInfo.InvariantCulture);
+    return Results.Text(new JsonObject
+    {
+        ["sys_Dep"] = (string)f["sysDep"], ["sys_Year"] = (string)f["sysYear"], ["aff_Code"] = (string)f["affCode"],
+        ["co_code"] = text("co_Code"), ["co_Full"] = text("co_Full"), ["col_Code"] = text("col_Code"),
+        ["pre_Date"] = ((DateTime)prest["pre_Date"]).ToString("yyyy-MM-dd"), ["tar_Code"] = text("tar_Code"),
+        ["tar_Name"] = (string)Rows("SELECT tar_Name FROM Tarif WHERE tar_Code = @p0", text("tar_Code")).FirstOrDefault()?["tar_Name"] ?? "",
+        ["tar_Unit"] = text("tar_Unit"), ["pre_Method_Tarif"] = text("pre_Method_Tarif"), ["pre_Method_Tarif_Lock"] = text("pre_Method_Tarif_Lock"),
+        ["pre_Tarif"] = text("pre_Tarif"), ["pre_Urgent"] = text("pre_Urgent") == "O" ? "Y" : "N", ["pre_Qty"] = text("pre_Qty"),
+        ["pre_Amount"] = text("pre_Amount"), ["pre_Memo"] = text("pre_Memo"), ["pre_to_Bill"] = text("pre_To_Bill") == "O" ? "Y" : "N",
+    }.ToJsonString(), "application/json");
+});
+app.MapPost("/api/miridor/savePrest", (HttpRequest request) =>
+{
+    var f = request.ReadFormAsync().Result;
+    Rows("CALL pelsavan.PrestFormInsert(@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14)",
+        (string)f["sysDep"], (string)f["sysYear"], (string)f["affCode"], (string)f["coCode"], (string)f["colCode"], (string)f["preDate"], (string)f["tarCode"],
+        Number(f["preTarif"]), f["preUrgent"] == "Y", Number(f["preUrgency"]), Number(f["preQty"]), Number(f["preAmount"]), (string)f["preMemo"],
+        f["preToBill"] == "Y", (string)f["preMethodTarif"]);
+    return Results.Text("{}", "application/json");
+});
+app.MapPost("/api/miridor/prestLines", (HttpRequest request) =>
+{
+    var f = request.ReadFormAsync().Result;
+    return Json(Rows("SELECT pre_Code AS Code, aff_Code AS Affaire, co_Code AS Client, DATE_FORMAT(pre_Date, '%Y-%m-%d') AS Date, IF(pre_To_Bill, 'Y', 'N') AS `à Facturer`, " +
+        "tar_Code AS Tarif, IF(pre_Urgent, 'Y', 'N') AS Urgent, pre_Qty AS `Quantité`, pre_Amount AS Total, COALESCE(pre_Memo, '') AS Memo FROM pelsavan.Prestation " +
+        "WHERE aff_Code = @p0 AND (@p1 = '' OR co_Code = @p1) AND (@p2 = '' OR col_Code = @p2) ORDER BY pre_Date, pre_Code",
+        (string)f["affCode"], (string)f["coCode"] ?? "", (string)f["colCode"] ?? ""));
+});
+app.MapPost("/api/miridor/deletePrest", (HttpRequest request) =>
+{
+    Rows("CALL pre_DeleteById(@p0)", (string)request.ReadFormAsync().Result["preCode"]);
+    return Results.Text("{}", "application/json");
+});
+
 app.Run(Environment.GetEnvironmentVariable("MIRIDOR_GED_URL") ?? "http://127.0.0.1:5108");
+
+// A number of the form, written with "." or ","; none is 0.
+decimal Number(string text) =>
+    decimal.TryParse((text ?? "").Replace(',', '.'), System.Globalization.NumberStyles.Number, System.Globalization.CultureInfo.InvariantCulture, out var n) ? n : 0;
+
 
 List<Dictionary<string, object>> Rows(string sql, params object[] values)
 {

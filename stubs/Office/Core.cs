@@ -131,16 +131,12 @@ namespace Microsoft.Office.Core
 namespace Microsoft.Office
 {
     /// <summary>
-    /// A Windows path as this machine writes it: backslashes become slashes, and a drive ("C:\")
-    /// stands for the root.
+    /// A Windows path as Mono's files take it: backslashes become slashes, and a drive ("C:\") is
+    /// a folder "C:" of the current one.
     /// </summary>
     internal static class WindowsPath
     {
-        public static string Local(string path)
-        {
-            if (System.IO.Path.DirectorySeparatorChar == '\\' || path == null) return path;
-            if (path.Length > 2 && char.IsLetter(path[0]) && path[1] == ':' && (path[2] == '\\' || path[2] == '/')) path = path.Substring(2);
-            return path.Replace('\\', '/');
-        }
+        public static string Local(string path) => System.IO.Path.DirectorySeparatorChar == '\\' || path == null ? path : path.Replace('\\', '/');
     }
+
 }

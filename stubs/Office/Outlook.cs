@@ -415,7 +415,17 @@ namespace Microsoft.Office.Interop.Outlook
         public Attachments Attachments { get; }
         public PropertyAccessor PropertyAccessor { get; } = new PropertyAccessor();
 
+        /// <summary>Sends the mail: it goes into the sent folder, sent now.</summary>
+        public void Send()
+        {
+            SentOn = DateTime.Now;
+            Folder?.Items.List.Remove(this);
+            ((Folder)Application.Session.GetDefaultFolder(OlDefaultFolders.olFolderSentMail)).Items.Adopt(this);
+            Application.OnChanged();
+        }
+
         /// <summary>Writes the mail as text: its headers, a blank line and the body (the .msg of this stand-in is the same text).</summary>
+
         public void SaveAs(string Path, object Type = null)
         {
             var text = new StringBuilder()
