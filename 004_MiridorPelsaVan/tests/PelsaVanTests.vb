@@ -61,21 +61,7 @@ Public Class PelsaVanTests
 
     <Fact>
     Public Sub HelloWorldShowsItsMessageThenTheAddInsOne()
-        Dim shown As New HashSet(Of Form)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                    shown.Add(box)
-                    box.Close()
-                Next
-            End Sub
-        timer.Start()
-
-        pelsaVan.HelloWorld()
-
-        timer.Stop()
-        Assert.Equal(2, shown.Count)
+        Assert.Equal(2, ClosingMessages(Sub() pelsaVan.HelloWorld()))
     End Sub
 
     <Fact>

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
@@ -38,16 +39,27 @@ namespace Miridor.Addins.OutlookV2.Tests
         public void Dispose() => Window.Close();
 
         /// <summary>Runs a statement on the Miridor database as its administrator, with its values as @p0, @p1 ...</summary>
-        public static void Execute(string sql, params object[] values)
+        public static void Execute(string sql, params object[] values) => Run(sql, values, command => command.ExecuteNonQuery());
+
+        /// <summary>The first column of what a query gives, as Execute runs it.</summary>
+        public static List<string> Column(string sql, params object[] values) => Run(sql, values, command =>
+        {
+            var column = new List<string>();
+            using (var reader = command.ExecuteReader()) while (reader.Read()) column.Add(reader.GetString(0));
+            return column;
+        });
+
+        private static T Run<T>(string sql, object[] values, Func<SqlCommand, T> action)
         {
             using (var connection = new SqlConnection("Server=localhost;Database=MIRIDOR;User Id=sa;Password=Miridor-sa-1"))
             {
                 connection.Open();
                 var command = new SqlCommand(sql, connection);
                 for (int i = 0; i < values.Length; i++) command.Parameters.AddWithValue("@p" + i, values[i]);
-                command.ExecuteNonQuery();
+                return action(command);
             }
         }
+
 
         public static string NewKey() => "T" + Guid.NewGuid().ToString("N").Substring(0, 12);
 

@@ -1,5 +1,4 @@
 using System.Collections.Generic;
-using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
@@ -14,19 +13,9 @@ namespace Miridor.Addins.OutlookV2.Tests
 
         public SaveTests(OutlookHost outlook) => this.outlook = outlook;
 
-        private static List<string> Filed(string code, string folder)
-        {
-            using (var connection = new SqlConnection("Server=localhost;Database=MIRIDOR;User Id=sa;Password=Miridor-sa-1"))
-            {
-                connection.Open();
-                var command = new SqlCommand("select id_filename from Intradoc where aff_code = @p0 and id_location = @p1 order by id_filename", connection);
-                command.Parameters.AddWithValue("@p0", code);
-                command.Parameters.AddWithValue("@p1", OutlookHost.StoreRoot + "\\" + code + "\\" + folder + "\\");
-                var names = new List<string>();
-                using (var reader = command.ExecuteReader()) while (reader.Read()) names.Add(reader.GetString(0));
-                return names;
-            }
-        }
+        private static List<string> Filed(string code, string folder) =>
+            OutlookHost.Column("select id_filename from Intradoc where aff_code = @p0 and id_location = @p1 order by id_filename",
+                code, OutlookHost.StoreRoot + "\\" + code + "\\" + folder + "\\");
 
         [Fact]
         public void SelectedMailAndItsTickedAttachmentAreFiledIntoTheCaseOfItsSubjectAndTheFolderChosen()

@@ -92,10 +92,7 @@ app.MapGet("/api/document/file/{id}", (int id) =>
 // The address of the help in the user's language: the cabinet parameter GED/HelpUrl, URL-encoded.
 app.MapPost("/api/miridor/getHelp", (HttpRequest request) =>
 {
-    var form = request.ReadFormAsync().Result;
-    string url = (string)Rows("SELECT cabp_value FROM CabinetParam WHERE cabp_section = 'GED' AND cabp_code = 'HelpUrl' ORDER BY lg_code <> @p0", (string)form["coLg"])
-        .FirstOrDefault()?["cabp_value"] ?? "";
-    return Results.Text(Uri.EscapeDataString(url));
+    return Results.Text(Uri.EscapeDataString(Param("HelpUrl", "GED", request.ReadFormAsync().Result["coLg"])));
 });
 
 // A mail or an attachment filed into a folder of a case's store: its file written there and its
@@ -105,16 +102,18 @@ app.MapPost("/api/miridor/saveDocument", (HttpRequest request) =>
     var form = request.ReadFormAsync().Result;
     string affCode = form["affcode"], fileName = form["filename"];
     string location = Param("PathRoot") + "\\" + affCode + "\\" + ((string)form["idfolder"]).Trim('\\') + "\\";
-    Directory.CreateDirectory(location.Replace('\\', '/'));
-    File.WriteAllBytes(Path.Combine(location.Replace('\\', '/'), fileName), Convert.FromBase64String(form["content"]));
-    var existing = Rows("SELECT id_Code FROM Intradoc WHERE id_location = @p0 AND id_filename = @p1", location, fileName).FirstOrDefault();
+    string folder = location.Replace('\\', '/');
+    Directory.CreateDirectory(folder);
+    File.WriteAllBytes(Path.Combine(folder, fileName), Convert.FromBase64String(form["content"]));
+    object Id() => Rows("SELECT id_Code FROM Intradoc WHERE id_location = @p0 AND id_filename = @p1", location, fileName).FirstOrDefault()?["id_Code"];
+    var existing = Id();
     if (existing != null)
-        Rows("UPDATE Intradoc SET id_comment = @p1, us_code = @p2, dUpdate = NOW() WHERE id_Code = @p0", existing["id_Code"], (string)form["comment"], (string)form["user"]);
+        Rows("UPDATE Intradoc SET id_comment = @p1, us_code = @p2, dUpdate = NOW() WHERE id_Code = @p0", existing, (string)form["comment"], (string)form["user"]);
     else
         Rows("INSERT INTO Intradoc (aff_code, id_location, id_filename, id_comment, id_outlook, us_code, dCreate, dUpdate) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, NOW(), NOW())",
             affCode, location, fileName, (string)form["comment"], !string.IsNullOrEmpty(form["mail"]), (string)form["user"]);
-    var id = existing?["id_Code"] ?? Rows("SELECT id_Code FROM Intradoc WHERE id_location = @p0 AND id_filename = @p1", location, fileName)[0]["id_Code"];
-    return Results.Text(new JsonObject { ["existing"] = existing != null, ["document_uuid"] = id.ToString() }.ToJsonString(), "application/json");
+    return Results.Text(new JsonObject { ["existing"] = existing != null, ["document_uuid"] = (existing ?? Id()).ToString() }.ToJsonString(), "application/json");
+
 });
 
 // The services entry (002's procedures): the clients of a case, the collaborators, the pricing
@@ -187,9 +186,12 @@ List<Dictionary<string, object>> Rows(string sql, params object[] values)
     return rows;
 }
 
-// A cabinet parameter of the store (section Intradoc), whatever its department and language.
-string Param(string code) =>
-    (string)Rows("SELECT cabp_value FROM CabinetParam WHERE cabp_section = 'Intradoc' AND cabp_code = @p0", code).FirstOrDefault()?["cabp_value"] ?? "";
+// A cabinet parameter (of the store's section Intradoc unless named), whatever its department; the
+// one of the language given first.
+string Param(string code, string section = "Intradoc", string lg = "") =>
+    (string)Rows("SELECT cabp_value FROM CabinetParam WHERE cabp_section = @p0 AND cabp_code = @p1 ORDER BY lg_code <> @p2", section, code, lg)
+        .FirstOrDefault()?["cabp_value"] ?? "";
+
 
 // Rows as a JSON array; a BOOLEAN column (tinyint) is a JSON boolean.
 IResult Json(List<Dictionary<string, object>> rows) => Results.Text(new JsonArray(rows.Select(r => (JsonNode)new JsonObject(r.Select(c =>

@@ -184,23 +184,7 @@ sealed class Session
     {
         var parts = name.Replace("[", "").Replace("]", "").Split('.');
         string procedure = parts[^1], schema = parts.Length > 1 && parts[^2].Length > 0 ? parts[^2] : "dbo";
-        var declared = new List<(string Name, string Mode)>();
-        using (var query = new MySqlCommand(
-            "SELECT p.PARAMETER_NAME, p.PARAMETER_MODE FROM information_schema.ROUTINES r LEFT JOIN information_schema.PARAMETERS p " +
-            "ON p.SPECIFIC_SCHEMA = r.ROUTINE_SCHEMA AND p.SPECIFIC_NAME = r.ROUTINE_NAME AND p.ROUTINE_TYPE = 'PROCEDURE' " +
-            "WHERE r.ROUTINE_SCHEMA = @schema AND r.ROUTINE_NAME = @name AND r.ROUTINE_TYPE = 'PROCEDURE' ORDER BY p.ORDINAL_POSITION", db))
-        {
-            query.Parameters.AddWithValue("@schema", schema.ToLowerInvariant());
-            query.Parameters.AddWithValue("@name", procedure);
-            using var reader = query.ExecuteReader();
-            bool found = false;
-            while (reader.Read())
-            {
-                found = true;
-                if (!reader.IsDBNull(0)) declared.Add((reader.GetString(0), reader.GetString(1)));
-            }
-            if (!found) throw new InvalidOperationException($"Could not find stored procedure '{name}'.");
-        }
+        var declared = Declared(schema, procedure) ?? throw new InvalidOperationException($"Could not find stored procedure '{name}'.");
         using var command = new MySqlCommand { Connection = db };
         var arguments = new List<string>();
         var outputs = new List<(int Ordinal, Parameter Parameter, string Variable)>();
@@ -243,26 +227,18 @@ sealed class Session
     {
         string Argument(string name) => parameters.FirstOrDefault(p => p.Name.Equals(name, StringComparison.OrdinalIgnoreCase))?.Value as string;
         var rows = new List<object[]> { new object[] { "@RETURN_VALUE", (short)4, (short)SqlDbType.Int, DBNull.Value, (short)10, (short)0 } };
-        using (var query = new MySqlCommand(
-            "SELECT PARAMETER_NAME, PARAMETER_MODE, DATA_TYPE, CHARACTER_MAXIMUM_LENGTH, NUMERIC_PRECISION, NUMERIC_SCALE FROM information_schema.PARAMETERS " +
-            "WHERE SPECIFIC_SCHEMA = @schema AND SPECIFIC_NAME = @name AND ROUTINE_TYPE = 'PROCEDURE' AND ORDINAL_POSITION > 0 ORDER BY ORDINAL_POSITION", db))
+        foreach (var p in Declared(Argument("@procedure_schema") ?? "dbo", Argument("@procedure_name")) ?? new())
         {
-            query.Parameters.AddWithValue("@schema", (Argument("@procedure_schema") ?? "dbo").ToLowerInvariant());
-            query.Parameters.AddWithValue("@name", Argument("@procedure_name"));
-            using var reader = query.ExecuteReader();
-            while (reader.Read())
+            SqlDbType type = p.Type.ToLowerInvariant() switch
             {
-                SqlDbType type = reader.GetString(2).ToLowerInvariant() switch
-                {
-                    "int" or "mediumint" => SqlDbType.Int, "bigint" => SqlDbType.BigInt, "smallint" => SqlDbType.SmallInt,
-                    "tinyint" or "bit" => SqlDbType.Bit, "decimal" => SqlDbType.Decimal, "float" or "double" => SqlDbType.Float,
-                    "date" => SqlDbType.Date, "datetime" or "timestamp" => SqlDbType.DateTime, _ => SqlDbType.NVarChar,
-                };
-                object length = reader.IsDBNull(3) ? DBNull.Value : (int)Math.Min(reader.GetInt64(3), 4001) is var n && n > 4000 ? 0 : n;
-                short direction = reader.GetString(1) switch { "OUT" => 3, "INOUT" => 2, _ => 1 };
-                rows.Add(new object[] { "@" + reader.GetString(0), direction, (short)type, length,
-                    (short)(reader.IsDBNull(4) ? 0 : reader.GetInt64(4)), (short)(reader.IsDBNull(5) ? 0 : reader.GetInt64(5)) });
-            }
+                "int" or "mediumint" => SqlDbType.Int, "bigint" => SqlDbType.BigInt, "smallint" => SqlDbType.SmallInt,
+                "tinyint" or "bit" => SqlDbType.Bit, "decimal" => SqlDbType.Decimal, "float" or "double" => SqlDbType.Float,
+                "date" => SqlDbType.Date, "datetime" or "timestamp" => SqlDbType.DateTime, _ => SqlDbType.NVarChar,
+            };
+            // A text longer than 4000 characters is sent as 0, which SqlClient takes for (max).
+            object length = p.Length is long n ? (n > 4000 ? 0 : (int)n) : DBNull.Value;
+            short direction = p.Mode switch { "OUT" => 3, "INOUT" => 2, _ => 1 };
+            rows.Add(new object[] { "@" + p.Name, direction, (short)type, length, (short)(p.Precision ?? 0), (short)(p.Scale ?? 0) });
         }
         string[] names = { "PARAMETER_NAME", "PARAMETER_TYPE", "MANAGED_DATA_TYPE", "CHARACTER_MAXIMUM_LENGTH", "NUMERIC_PRECISION", "NUMERIC_SCALE" };
         Type[] types = { typeof(string), typeof(short), typeof(short), typeof(int), typeof(short), typeof(short) };
@@ -273,6 +249,29 @@ sealed class Session
         w.ReturnStatus(0);
         return rows.Count;
     }
+
+    /// <summary>The parameters that a procedure declares, in order; null when there is no such procedure.</summary>
+    List<Declaration> Declared(string schema, string procedure)
+    {
+        using var query = new MySqlCommand(
+            "SELECT p.PARAMETER_NAME, p.PARAMETER_MODE, p.DATA_TYPE, p.CHARACTER_MAXIMUM_LENGTH, p.NUMERIC_PRECISION, p.NUMERIC_SCALE " +
+            "FROM information_schema.ROUTINES r LEFT JOIN information_schema.PARAMETERS p " +
+            "ON p.SPECIFIC_SCHEMA = r.ROUTINE_SCHEMA AND p.SPECIFIC_NAME = r.ROUTINE_NAME AND p.ROUTINE_TYPE = 'PROCEDURE' " +
+            "WHERE r.ROUTINE_SCHEMA = @schema AND r.ROUTINE_NAME = @name AND r.ROUTINE_TYPE = 'PROCEDURE' ORDER BY p.ORDINAL_POSITION", db);
+        query.Parameters.AddWithValue("@schema", schema.ToLowerInvariant());
+        query.Parameters.AddWithValue("@name", procedure);
+        using var reader = query.ExecuteReader();
+        List<Declaration> declared = null;
+        long? Number(int i) => reader.IsDBNull(i) ? null : Convert.ToInt64(reader.GetValue(i));
+        while (reader.Read())
+        {
+            declared ??= new();
+            if (!reader.IsDBNull(0)) declared.Add(new(reader.GetString(0), reader.GetString(1), reader.GetString(2), Number(3), Number(4), Number(5)));
+        }
+        return declared;
+    }
+
+    record Declaration(string Name, string Mode, string Type, long? Length, long? Precision, long? Scale);
 
     static long Send(MySqlCommand command, TokenWriter w, byte doneToken)
     {
