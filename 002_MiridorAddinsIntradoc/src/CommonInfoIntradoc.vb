@@ -117,9 +117,9 @@ Public Module CommonInfoIntradoc
                 End If
             Else
                 ' Keys here differ from panel children. For form "FrmList" and a Label "lblA", the
-                ' module is "FrmListControl" and the type is "System.Windows.Forms.Label", with an
-                ' empty default.
-                c.Text = TopMessageV2(_Db, _FormName & "Control", c.GetType.ToString, c.Name, _Lg, "")
+                ' module is "FrmListControl" and the type is "System.Windows.Forms.Label", with the
+                ' current text as the default.
+                c.Text = TopMessageV2(_Db, _FormName & "Control", c.GetType.ToString, c.Name, _Lg, c.Text)
             End If
 
         Next

@@ -115,9 +115,8 @@ Public Module CommonInfoIntradoc
                 End If
 
             Else
-                ' An empty default is sent here, unlike the panel path, which sends the current
-                ' text.
-                c.Text = TopMessageV2(_Db, _FormName & "Control", c.GetType.ToString, c.Name, _Lg, "", "TopPortal")
+                ' The current text is sent as the default, as on the panel path.
+                c.Text = TopMessageV2(_Db, _FormName & "Control", c.GetType.ToString, c.Name, _Lg, c.Text, "TopPortal")
             End If
         Next
     End Sub

@@ -39,7 +39,7 @@ Public Class CommonInfoIntradocTests
             TranslateFormV2(form, db, "FR")
 
             Assert.Equal("Dossier", label.Text)
-            Assert.Equal("", button.Text)
+            Assert.Equal("OK", button.Text)
             Assert.Equal("Intérieur", inner.Text)
             Assert.Equal("Keep", untranslated.Text)
         End Using

@@ -96,6 +96,8 @@ Partial Public Class fMiridorSync
 
         Dim translate As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynch", "SynchroStarted", Common.Lg, "", "TopPortal")
         strLog = String.Format(translate, dFrom.ToString("dd/MM/yy HH:mm:ss"))
+        CreateLogFile()
+        Trace.WriteLine(strLog)
         ' All three synchronizers are switched on before any of them runs. They then run in order:
         ' contacts, calendar, tasks.
         avContactSynchronizer.Init(True)
@@ -113,6 +115,7 @@ Partial Public Class fMiridorSync
 
         translate = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynch", "SynchroEnded", Common.Lg, "", "TopPortal")
         strLog = String.Format(translate, dTo.ToString("dd/MM/yy HH:mm:ss"), dtTotalTime.ToString("mm:ss.fff"))
+        Trace.WriteLine(strLog)
 
         If Not SilentMode Then
             translate = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "InfoSynchro", "InfoComplete", Common.Lg, "", "TopPortal")

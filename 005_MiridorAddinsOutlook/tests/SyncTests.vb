@@ -19,12 +19,13 @@ Public Class SyncTests
         UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Contactitems", "StoreId", "")
     End Sub
 
-    ''' <summary>Synchronises from the ribbon: the sync dialog, its Sync button, the closing message.</summary>
-    Private Sub Sync()
+    ''' <summary>Synchronises from the ribbon: the sync dialog, its Sync button, the closing message, then what the user does next in the dialog.</summary>
+    Private Sub Sync(Optional thenInDialog As Action(Of fMiridorSync) = Nothing)
         WhenShown(Of Form)(Sub(message) message.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
         WhenShown(Of fMiridorSync)(
             Sub(dialog)
                 Find(Of Button)(dialog, "btSync").PerformClick()
+                thenInDialog?.Invoke(dialog)
                 dialog.Close()
             End Sub)
         outlook.Host.Click("btSync")
@@ -65,6 +66,71 @@ Public Class SyncTests
         Loop While CStr(Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0)) <> "marie.durand@example.org" AndAlso Now < until
         Assert.Equal("marie.durand@example.org", Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0))
         Assert.Single(CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder).Items.Cast(Of OutlookInterop.ContactItem).Where(Function(c) CStr(c.UserProperties.Find("MiridorId")?.Value) = id))
+    End Sub
+
+    <Fact>
+    Public Sub AChangeInMiridorAloneIsCopiedToOutlookWithNoConflict()
+        Dim id = NewKey()
+        Execute("insert into miridorsync.Contact (MiridorId, MiridorUser, MiridorDupdate, MiridorLg, LastName) values (@p0, @p1, now() - interval 1 hour, 'FR', 'Leroy')", id, Environment.UserName)
+        Sync()
+        Assert.NotNull(Contact(id))
+
+        Threading.Thread.Sleep(1500)
+        Execute("update miridorsync.Contact set LastName = 'Leroux', MiridorDupdate = now() where MiridorId = @p0", id)
+        Dim conflict = False
+        WhenShown(Of fConflictManager)(Sub(dialog)
+                                           conflict = True
+                                           dialog.Close()
+                                       End Sub)
+        Sync()
+
+        Assert.NotNull(Contact(id, "Leroux"))
+        Assert.False(conflict)
+    End Sub
+
+    <Fact>
+    Public Sub ASyncWritesItsLogWhichTheDialogClears()
+        Dim title As String = Nothing, logged As String = Nothing, leftAfterClear As Boolean = True
+        Sync(Sub(dialog)
+                 title = dialog.Text
+                 Using reader As New IO.StreamReader(New IO.FileStream(dialog.Logfile, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
+                     logged = reader.ReadToEnd()
+                 End Using
+                 WhenShown(Of Form)(Sub(message) message.Close(), Function(f) f.GetType().Name = "MessageBoxForm")
+                 Find(Of Button)(dialog, "btClearLog").PerformClick()
+                 leftAfterClear = IO.File.Exists(dialog.Logfile)
+             End Sub)
+
+        Assert.StartsWith("Miridor - Synchronisation Outlook - Version ", title)
+        Assert.Matches("Synchronisation commencée le [0-9/]+ [0-9:]+", logged)
+        Assert.Matches("Synchronisation terminée le [0-9/]+ [0-9:]+ \(durée [0-9:.]+\)", logged)
+        Assert.False(leftAfterClear)
+    End Sub
+
+    <Fact>
+    Public Sub SyncOnStartRunsInOutlookStartedAsTheReadmeSays()
+        Dim root = New IO.DirectoryInfo(AppContext.BaseDirectory)
+        Do Until IO.File.Exists(IO.Path.Combine(root.FullName, "Miridor.sln"))
+            root = root.Parent
+        Loop
+        Dim log = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Top System\Miridor\syncavo.log"
+        IO.File.Delete(log)
+        Dim db = TestDb.Database()
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "SilentMode", "True")
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "SyncOnStart", "True")
+        Dim start As New ProcessStartInfo("mono", "stubs/OfficeHost/bin/Debug/net48/OfficeHost.exe outlook 005_MiridorAddinsOutlook/src/bin/Debug/net48/Miridor.Addins.Outlook.dll") With {.WorkingDirectory = root.FullName, .UseShellExecute = False}
+        Using outlook = Process.Start(start)
+            Try
+                Dim until = Now.AddSeconds(60)
+                Do Until (IO.File.Exists(log) AndAlso IO.File.ReadAllText(log).Contains("Synchronisation terminée")) OrElse Now > until
+                    Threading.Thread.Sleep(500)
+                Loop
+            Finally
+                outlook.Kill()
+                UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "SyncOnStart", "False")
+            End Try
+        End Using
+        Assert.Contains("Synchronisation terminée", IO.File.ReadAllText(log))
     End Sub
 
     <Fact>

@@ -304,7 +304,7 @@ namespace Microsoft.Office.Interop.Outlook
         public string EntryID { get; } = Guid.NewGuid().ToString("N").ToUpperInvariant();
         public abstract string MessageClass { get; set; }
         public UserProperties UserProperties { get; } = new UserProperties();
-        public DateTime LastModificationTime { get; internal set; } = DateTime.Now;
+        public DateTime LastModificationTime { get; internal set; } = Now();
         public string Categories { get; set; } = "";
         public int Sensitivity { get; set; }
         public string Body { get; set; } = "";
@@ -316,9 +316,12 @@ namespace Microsoft.Office.Interop.Outlook
         public void Save()
         {
             Saved = true;
-            LastModificationTime = DateTime.Now;
+            LastModificationTime = Now();
             Application?.OnChanged();
         }
+
+        /// <summary>The time now as Outlook gives it: to the millisecond, no finer.</summary>
+        static DateTime Now() { long ticks = DateTime.Now.Ticks; return new DateTime(ticks - ticks % TimeSpan.TicksPerMillisecond); }
 
         public void Delete()
         {

@@ -1,6 +1,7 @@
 // Stand-in for Word or Outlook as a program (stubs/OfficeHost): OfficeHost word <add-in assembly>, or
 // OfficeHost outlook <add-in assembly> [<store folder>] (see Outlook's Application.Load).
 using System;
+using System.IO;
 using System.Reflection;
 using System.Windows.Forms;
 
@@ -17,6 +18,16 @@ namespace Miridor.Stubs.OfficeHost
                 return 2;
             }
             Application.EnableVisualStyles();
+            // Office loads an add-in with its own folder as base: the assemblies it needs are found there.
+            string folder = Path.GetDirectoryName(Path.GetFullPath(args[1]));
+            AppDomain.CurrentDomain.AssemblyResolve += (s, e) =>
+            {
+                string file = Path.Combine(folder, new AssemblyName(e.Name).Name + ".dll");
+                return File.Exists(file) ? Assembly.LoadFrom(file) : null;
+            };
+            // An exception that escapes an add-in's form or pane is reported, and the program goes on.
+            Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException);
+            Application.ThreadException += (s, e) => MessageBox.Show(e.Exception.ToString(), "Unhandled exception", MessageBoxButtons.OK, MessageBoxIcon.Error);
             var addIn = Assembly.LoadFrom(args[1]);
             if (args[0] == "word")
             {
