@@ -216,8 +216,8 @@ Partial Public Class BaseControl
     End Property
 
     ''' <summary>
-    ''' FacFileName has no add-in fallback in PelsaVanProperty, so without a document the getter
-    ''' returns an empty string.
+    ''' Without a document the getter returns the add-in's copy (AvoFileNameInvoice), as
+    ''' PelsaVanProperty does for the other invoice keys.
     ''' </summary>
     Public Property Fac_FileName() As String
         Get

@@ -88,8 +88,8 @@ Module Common
             Dim prop As DocumentProperty = GetWordPropertyByName(propertyName)
             If Not IsNothing(prop) Then value = prop.Value
             Dim strpropertyName As String = propertyName.ToLower
-            ' An empty stored value falls back to the add-in copy for the case, invoice and
-            ' language keys. Every other key returns an empty string in that case.
+            ' An empty stored value falls back to the add-in copy for the case, invoice (file name
+            ' included) and language keys. Every other key returns an empty string in that case.
             If String.IsNullOrEmpty(value) And strpropertyName = "affcode" Then
                 value = Globals.ThisAddIn.GaffCode
             ElseIf String.IsNullOrEmpty(value) And strpropertyName = "faccode" Then
@@ -104,6 +104,8 @@ Module Common
                 value = Globals.ThisAddIn.AvoFacJnl
             ElseIf String.IsNullOrEmpty(value) And strpropertyName = "colgcode" Then
                 value = Globals.ThisAddIn.AvoCoLgCode
+            ElseIf String.IsNullOrEmpty(value) And strpropertyName = "facfilename" Then
+                value = Globals.ThisAddIn.AvoFileNameInvoice
             ElseIf String.IsNullOrEmpty(value) Then
                 value = ""
             End If

@@ -23,7 +23,7 @@ Friend Module DatasetExtension
 
             Next
             Dim result = sw.ToString
-            System.IO.File.WriteAllText(fileName, result)
+            System.IO.File.WriteAllText(fileName, result, New System.Text.UTF8Encoding(True))
         End If
     End Sub
 End Module

@@ -61,6 +61,10 @@ Partial Class MergeSourceInvoice
         Me.Split.Panel1.Controls.Add(Me.cbBic)
         Me.Split.Panel1.Controls.Add(Me.lblBank)
         Me.Split.Panel1.Controls.Add(Me.txtFacName)
+        '
+        'Split.Panel2
+        '
+        Me.Split.Panel2.Controls.Add(Me.tvData)
         Me.Split.Size = New System.Drawing.Size(350, 400)
         Me.Split.SplitterDistance = 160
         Me.Split.TabIndex = 5
@@ -197,7 +201,6 @@ Partial Class MergeSourceInvoice
     Friend WithEvents cbBic As System.Windows.Forms.ComboBox
     Friend WithEvents lblBank As System.Windows.Forms.Label
     Friend WithEvents txtFacName As System.Windows.Forms.TextBox
-    Private WithEvents Split As System.Windows.Forms.SplitContainer
     Friend WithEvents btOpen As System.Windows.Forms.Button
 
 End Class

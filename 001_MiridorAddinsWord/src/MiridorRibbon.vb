@@ -89,7 +89,7 @@ Public Class PelsaVan
     Sub LetterCase(ByVal affCode As String) Implements IPelsaVan.LetterCase
         ' Letter already catches its own failures inside its Try. This Try catches failures from
         ' the trace step that Letter runs before its Try.
-        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeginLetter", CommonInfoIntradoc._Lg, "", "TopPortal")
+        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeginLetter", Globals.ThisAddIn.Lg, "", "TopPortal")
         writetrace(msg)
         Try
             Letter(MergeType.LetterCase, affCode)
@@ -108,7 +108,7 @@ Public Class PelsaVan
     End Sub
 
     Private Sub Letter(ByVal type As MergeType, ByVal code As String)
-        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeforeLoad", CommonInfoIntradoc._Lg, "", "TopPortal")
+        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "BeforeLoad", Globals.ThisAddIn.Lg, "", "TopPortal")
         writetrace(msg)
         Try
             Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorWait
@@ -185,7 +185,7 @@ Public Class PelsaVan
 
 
     Public Sub HelloWorld() Implements IPelsaVan.HelloWorld
-        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "HelloWord", CommonInfoIntradoc._Lg, "", "TopPortal")
+        Dim msg As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "HelloWord", Globals.ThisAddIn.Lg, "", "TopPortal")
         ' The message text is used as a format string, with {0} receiving the current time. Any
         ' placeholder above {0} throws FormatException.
         MsgBox(String.Format(msg, Now.ToLongTimeString))

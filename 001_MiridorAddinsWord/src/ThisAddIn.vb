@@ -126,7 +126,7 @@ Partial Public NotInheritable Class ThisAddIn
 
             ' Empty values are never stored. Option Compare Text makes this comparison
             ' case-insensitive.
-            If Not String.IsNullOrEmpty(value) AndAlso value <> PathTemplate Then
+            If Not String.IsNullOrEmpty(value) AndAlso value <> PathTemplate(pathType) Then
 
                 Try
                     Miridor.Common.Library.CabinetParamHelper.SetParam(Common.Db, "Path", pathType, value)
@@ -771,8 +771,11 @@ Partial Public NotInheritable Class ThisAddIn
         Try
             Dim text As String
             Try
-                ' The text file is read as windows-1252, so it must be written in that code page.
-                text = System.IO.File.ReadAllText(txtFilePath, System.Text.Encoding.GetEncoding("windows-1252"))
+                ' A text file with a byte-order mark is read in its encoding (the add-in's own, UTF-8),
+                ' one without it as windows-1252 (the main application's).
+                Using reader As New System.IO.StreamReader(txtFilePath, System.Text.Encoding.GetEncoding("windows-1252"), True)
+                    text = reader.ReadToEnd()
+                End Using
                 ' The literal markers ~r~n and ~t become real line breaks and tabs before
                 ' splitting. A break inside a quoted value is then rejoined by the quote counting
                 ' below.

@@ -25,8 +25,13 @@ Public Class InvoiceTests
         Assert.Equal("Facture " & number, Find(Of TextBox)(pane, "txtFacName").Text)
         Assert.Equal("Client of " & code, Find(Of TextBox)(pane, "txtCoName").Text)
 
+        ' The template is chosen in the templates' folder: that folder becomes the invoices' one.
+        Dim db = TestDb.Database()
+        CabinetParamHelper.SetParam(db, "Path", "Path_Template", Path.GetDirectoryName(template))
+        CabinetParamHelper.SetParam(db, "Path", "Path_Invoice", Path.GetTempPath())
         WordHost.ChooseFile(template)
         Find(Of Button)(pane, "btOpen").PerformClick()
+        Assert.Equal(Path.GetDirectoryName(template), CabinetParamHelper.GetParam(db, "Path", "Path_Invoice"))
         Find(Of ComboBox)(pane, "cbBic").SelectedValue = "BQ2"
         Dim freeText = Find(Of TextBox)(pane, "txtFreeText")
         freeText.Text = "Merci"
@@ -34,12 +39,20 @@ Public Class InvoiceTests
         Assert.Equal({template & "|BQ2|Merci"}, Rows("select concat(fac_Document, '|', internal_Bank, '|', fac_FreeText) from Facture where fac_Code = @p0", number).Cast(Of DataRow).Select(Function(r) CStr(r(0))))
         Assert.Equal("2026_VEN_" & number, CType(pane.MergeSourceControl, MergeSourceInvoice).Fac_FileName)
 
+        ' The data tree lies in the pane's front container, its client ticked as it is shown.
         Dim tree = Find(Of TreeView)(pane, "tvData")
-        Dim client = tree.Nodes(0).Nodes(0).Nodes(0)
-        Tick(tree, client)
+        Assert.Same(pane.MergeSourceControl.Controls(0), tree.Parent.Parent)
         MergeFrom(pane)
 
         Assert.Equal("Facture " & number & " Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
+        Dim proposed As String = Nothing
+        WhenShown(Of Miridor.Addins.Intradoc.FrmSaveDoc)(
+            Sub(dialog)
+                proposed = Find(Of TextBox)(dialog, "txtFileName").Text
+                dialog.Close()
+            End Sub)
+        word.Host.Click("btSaveIntradoc")
+        Assert.Equal("2026_VEN_" & number, proposed)
     End Sub
 
 End Class

@@ -24,7 +24,7 @@ Public Class LetterTests
         Assert.Equal("Case " & code, tree.Nodes(0).Text)
         Dim parties = tree.Nodes(0).Nodes(0).Nodes
         Assert.Equal({"1 : Adverse of " & code, "2 : Client of " & code}, parties.Cast(Of TreeNode).Select(Function(n) n.Text))
-        Tick(tree, parties(1))
+        Tick(tree, parties(0), False)
         MergeFrom(pane)
 
         Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)

@@ -20,10 +20,6 @@ Public Class MailingTests
         Pump()
 
         Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
-        Dim tree = Find(Of TreeView)(pane, "tvData")
-        For Each party As TreeNode In tree.Nodes(0).Nodes(0).Nodes
-            Tick(tree, party)
-        Next
         MergeFrom(pane)
 
         Assert.Equal("Case " & code & ": Adverse of " & code & vbCrLf & vbFormFeed & "Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
@@ -49,8 +45,6 @@ Public Class MailingTests
         Find(Of ComboBox)(pane, "cbFilter").SelectedValue = "H"
         Assert.Equal({"1 : Adverse of " & code}, tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
         Find(Of ComboBox)(pane, "cbFilter").SelectedValue = "O"
-        Dim creditor = tree.Nodes(0).Nodes(0).Nodes.Cast(Of TreeNode).Single()
-        Tick(tree, creditor)
         MergeFrom(pane)
 
         Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
@@ -70,9 +64,6 @@ Public Class MailingTests
         Dim tree = Find(Of TreeView)(pane, "tvData")
         Dim contacts = tree.Nodes(0).Nodes(0).Nodes
         Assert.Equal({"1 : Dupont Jean", "2 : Martin Anne"}, contacts.Cast(Of TreeNode).Select(Function(n) n.Text))
-        For Each contact As TreeNode In contacts
-            Tick(tree, contact)
-        Next
         MergeFrom(pane)
 
         Assert.Equal("Dupont Jean" & vbCrLf & vbFormFeed & "Martin Anne" & vbCrLf, word.Word.ActiveDocument.Text)

@@ -116,9 +116,9 @@ Public Module MergePaneUse
         Return code
     End Function
 
-    ''' <summary>Ticks a node as a click does: Mono raises no AfterCheck when Checked is set by code.</summary>
-    Public Sub Tick(tree As TreeView, node As TreeNode)
-        node.Checked = True
+    ''' <summary>Ticks (or unticks) a node as a click does: Mono raises no AfterCheck when Checked is set by code.</summary>
+    Public Sub Tick(tree As TreeView, node As TreeNode, Optional checked As Boolean = True)
+        node.Checked = checked
         Raise(tree, "OnAfterCheck", New TreeViewEventArgs(node, TreeViewAction.ByMouse))
     End Sub
 

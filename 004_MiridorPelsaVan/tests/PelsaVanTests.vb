@@ -52,11 +52,12 @@ Public Class PelsaVanTests
         Dim folder = Path.Combine(Path.GetTempPath(), "miridor-pelsavan", NewKey())
         Dim template = WordHost.Template(folder, "Convocation.dotx", "Cher { MERGEFIELD Nom }." & vbCrLf)
         Dim data = Path.Combine(folder, "data.txt")
-        File.WriteAllText(data, """Nom""" & vbCrLf & """Dupont""" & vbCrLf)
+        ' The main application writes its data in windows-1252.
+        File.WriteAllText(data, """Nom""" & vbCrLf & """Dupré""" & vbCrLf, Text.Encoding.GetEncoding("windows-1252"))
 
         pelsaVan.MailMerge(data, template)
 
-        Assert.Equal("Cher Dupont." & vbCrLf, word.Word.ActiveDocument.Text)
+        Assert.Equal("Cher Dupré." & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
 
     <Fact>
@@ -75,6 +76,21 @@ Public Class PelsaVanTests
             Assert.Equal("1", pelsaVan.CheckWinWord())
             winword.Kill()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheAddInTracesItsMessagesInTheUsersLanguageFromTheFirstCall()
+        Dim trace = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Top System", "Miridor", "AddinWordTrace.log")
+        Directory.CreateDirectory(Path.GetDirectoryName(trace))
+        File.Delete(trace)
+        ' In a Word just started, no form has been translated yet.
+        CommonInfoIntradoc._Lg = Nothing
+        Dim code = NewCase()
+        word.Word.Documents.Open(WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-pelsavan", code), "Lettre.dotx", "{ MERGEFIELD par1_Nom }"))
+
+        pelsaVan.LetterCase(code)
+
+        Assert.Contains("Début de la lettre", File.ReadAllText(trace))
     End Sub
 
     <Fact>

@@ -48,7 +48,8 @@ END //
 DELIMITER ;
 
 -- The data of a merge: the parties of a case or a contact loaded under a key, as the tree of the
--- merge pane shows them (one section per kind of field), with the choice and order made there.
+-- merge pane shows them (one section per kind of field, every row checked), with the choice and
+-- order made there.
 CREATE TABLE IF NOT EXISTS TempData (tmpd_Id INT AUTO_INCREMENT PRIMARY KEY, tmpd_Key VARCHAR(100) NOT NULL,
   fldt_Code VARCHAR(20) NOT NULL, co_Code VARCHAR(50) NOT NULL, co_Name VARCHAR(200) NOT NULL,
   tmpd_visible BOOLEAN NOT NULL DEFAULT 1, tmpd_Selected BOOLEAN NOT NULL DEFAULT 0, tmpd_Indice INT NOT NULL DEFAULT 0,
@@ -77,10 +78,10 @@ CREATE OR REPLACE PROCEDURE LetParamGetData(`Key` VARCHAR(100), sysDep VARCHAR(1
   coCode VARCHAR(50), FieldSelection TEXT)
 BEGIN
   CALL TempDataReset(`Key`);
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'par', c.co_Code, c.co_Full
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'par', c.co_Code, c.co_Full
     FROM dbo.AffaireClient ac JOIN dbo.Contact c ON c.co_Code = ac.co_Code WHERE ac.aff_Code = affCode ORDER BY c.co_Full;
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'cont', co_Code, co_Full FROM dbo.Contact WHERE co_Code = coCode;
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'cont', co_Code, co_Full FROM dbo.Contact WHERE co_Code = coCode;
   CALL TempDataTree(`Key`, Lg);
 END //
 
@@ -169,8 +170,8 @@ CREATE OR REPLACE PROCEDURE MailCreanciersGetData(`Key` VARCHAR(100), sysDep VAR
   crcType VARCHAR(20), FieldSelection TEXT)
 BEGIN
   CALL TempDataReset(`Key`);
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'crc', c.co_Code, c.co_Full
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'aff', aff_Code, aff_Name FROM dbo.Affaire WHERE aff_Code = affCode;
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'crc', c.co_Code, c.co_Full
     FROM dbo.Creancier cr JOIN dbo.Contact c ON c.co_Code = cr.co_Code WHERE cr.aff_Code = affCode AND cr.crc_Type = crcType ORDER BY c.co_Full;
   CALL TempDataTree(`Key`, Lg);
 END //
@@ -190,7 +191,7 @@ DELIMITER //
 -- The root of a contacts mailing: the department that sends it.
 CREATE OR REPLACE PROCEDURE TempDataGetCabinet(`Key` VARCHAR(100), sysDep VARCHAR(10), Lg VARCHAR(10))
 BEGIN
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) VALUES (`Key`, 'cab', sysDep, sysDep);
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) VALUES (1, `Key`, 'cab', sysDep, sysDep);
 END //
 
 -- Adds the contacts that match a filter ("co_City = 'Namur'") as "cont" rows; without AddRow,
@@ -199,7 +200,7 @@ CREATE OR REPLACE PROCEDURE TempDataGetMailContacts(`Key` VARCHAR(100), sysDep V
 BEGIN
   SET @contactsKey = `Key`;
   IF AddRow THEN
-    SET @contacts = CONCAT('INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT ?, ''cont'', co_Code, co_Full FROM dbo.Contact WHERE ',
+    SET @contacts = CONCAT('INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, ?, ''cont'', co_Code, co_Full FROM dbo.Contact WHERE ',
       WhereClause, ' AND co_Code NOT IN (SELECT co_Code FROM TempData WHERE tmpd_Key = ? AND fldt_Code = ''cont'') ORDER BY co_Full');
     PREPARE contacts FROM @contacts;
     EXECUTE contacts USING @contactsKey, @contactsKey;
@@ -265,9 +266,9 @@ CREATE OR REPLACE PROCEDURE FactureGetData(`Key` VARCHAR(100), sysDep VARCHAR(10
   facJnl VARCHAR(20), facCode VARCHAR(20))
 BEGIN
   CALL TempDataReset(`Key`);
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'fac', f.fac_Code, f.fac_Name FROM dbo.Facture f
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'fac', f.fac_Code, f.fac_Name FROM dbo.Facture f
     WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
-  INSERT INTO TempData (tmpd_Key, fldt_Code, co_Code, co_Name) SELECT `Key`, 'cli', c.co_Code, c.co_Full FROM dbo.Facture f
+  INSERT INTO TempData (tmpd_Selected, tmpd_Key, fldt_Code, co_Code, co_Name) SELECT 1, `Key`, 'cli', c.co_Code, c.co_Full FROM dbo.Facture f
     JOIN dbo.Contact c ON c.co_Code = f.co_Code WHERE f.sysDep = sysDep AND f.sysYear = sysYear AND f.fac_Jnl = facJnl AND f.fac_Code = facCode;
   CALL TempDataTree(`Key`, Lg);
 END //
