@@ -19,7 +19,7 @@ Public Class FieldsDisplay
         If Not Me.DesignMode AndAlso Not String.IsNullOrEmpty(lg) Then
             Dim cmd As System.Data.SqlClient.SqlCommand = DirectCast(Common.Db.GetStoredProcCommand("[PelsaVan].[GetFieldUsed]"), System.Data.SqlClient.SqlCommand)
             Common.Db.AddInParameter(cmd, "@Lg", Data.DbType.String, Me.lg)
-            Common.Db.AddInParameter(cmd, "@FieldSelection", Data.DbType.String, Me.FieldSelection)
+            Common.Db.AddInParameter(cmd, "@FieldSelection", Data.DbType.String, Me.FieldSelection(True))
             Dim ds = Common.Db.ExecuteDataSet(cmd)
 
             Me.dgFields.DataSource = ds.Tables(0)

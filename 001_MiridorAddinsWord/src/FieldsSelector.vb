@@ -81,8 +81,10 @@ Public Class FieldsSelector
 
     Private Sub GetLanguages()
         ' Removing the previous binding lets this method run on every language change without
-        ' stacking a second SelectedValue binding.
+        ' stacking a second SelectedValue binding. Mono keeps a removed binding listening to the
+        ' combo box, so it is first told to write no more into lg.
         If cbLg.DataBindings.Count > 0 Then
+            cbLg.DataBindings(cbLg.DataBindings.Count - 1).DataSourceUpdateMode = DataSourceUpdateMode.Never
             cbLg.DataBindings.RemoveAt(cbLg.DataBindings.Count - 1)
         End If
         Dim cmd As SqlClient.SqlCommand = DirectCast(Common.Db.GetStoredProcCommand("[PelsaVan].[GetLg]"), SqlClient.SqlCommand)
@@ -92,6 +94,9 @@ Public Class FieldsSelector
             Me.cbLg.DisplayMember = "Name"
             Me.cbLg.ValueMember = "Code"
             Me.cbLg.DataSource = dsLg.Tables(0)
+            ' The language is shown before the binding is added: Mono's binding, when it shows it,
+            ' writes it back into lg, which would load everything again.
+            Me.cbLg.SelectedValue = lg
             Me.cbLg.DataBindings.Add("SelectedValue", Me, "lg", False, DataSourceUpdateMode.OnPropertyChanged)
         End If
     End Sub

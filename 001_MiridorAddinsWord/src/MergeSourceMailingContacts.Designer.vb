@@ -137,7 +137,7 @@ Partial Class MergeSourceMailingContacts
         Me.txtFirstName.Name = "txtFirstName"
         Me.txtFirstName.Size = New System.Drawing.Size(100, 20)
         Me.txtFirstName.TabIndex = 24
-        Me.txtFirstName.Tag = "co_First_Name]"
+        Me.txtFirstName.Tag = "co_First_Name"
         '
         'lblFirstName
         '

@@ -12,6 +12,7 @@ Public Class FieldsTests
     Public Sub FieldsPaneListsTheFieldsInsertsTheOneDoubleClickedAndShowsThoseUsed()
         Dim document = word.Word.Documents.Add()
         document.Text = "Bonjour "
+        document.Fields.Add(document.Range(8, 8), Microsoft.Office.Interop.Word.WdFieldType.wdFieldMergeField, "par1_Ville")
         word.Word.Selection.Start = 8
 
         word.Host.Click("btShowFieldsPane")
@@ -28,12 +29,28 @@ Public Class FieldsTests
         Raise(fields, "OnDoubleClick", EventArgs.Empty)
 
         Assert.Equal(" MERGEFIELD par2_Nom ", document.Fields(1).Code.Text)
-        Assert.Equal("Bonjour «par2_Nom»", document.Text)
+        Assert.Equal("Bonjour «par2_Nom»«par1_Ville»", document.Text)
 
         word.Host.Click("btShowFieldsPane")
         Dim used = Find(Of DataGridView)(word.Panes().Single().Control, "FieldsDisplay1.dgFields")
-        Assert.Equal({"par2_Nom"}, used.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
-        Assert.Equal("Nom de la partie", used.Rows(0).Cells(1).Value)
+        Assert.Equal({"par1_Ville", "par2_Nom"}, used.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)))
+        Assert.Equal("Nom de la partie", used.Rows(1).Cells(1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub ALanguageChosenInTheFieldsPaneListsItsSourcesAndFields()
+        word.Word.Documents.Add()
+        word.Host.Click("btShowFieldsPane")
+        Dim pane = word.Panes().Single().Control
+        Dim languages = Find(Of ComboBox)(pane, "cbLg")
+
+        languages.SelectedValue = "NL"
+        Pump()
+
+        Assert.Equal("NL", languages.SelectedValue)
+        Assert.Equal({"Partijen"}, Find(Of ComboBox)(pane, "FieldsSelector1.cbFieldSource").Items.Cast(Of DataRowView).Select(Function(r) CStr(r("Name"))))
+        Assert.Equal({"par1_Naam"}, Find(Of DataGridView)(pane, "FieldsSelector1.dgFields").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("Code").Value)))
+        languages.SelectedValue = "FR"
     End Sub
 
     <Fact>
@@ -43,6 +60,7 @@ Public Class FieldsTests
         document.Fields.Add(document.Range(5, 5), Microsoft.Office.Interop.Word.WdFieldType.wdFieldMergeField, "par1_Nom")
         document.Content.InsertAfter(" de ")
         document.Fields.Add(document.Range(document.Content.End, document.Content.End), Microsoft.Office.Interop.Word.WdFieldType.wdFieldMergeField, "par1_Ville")
+        document.Content.InsertAfter(" (par)")
 
         word.Host.Click("btReplaceFields")
         Dim pane = word.Panes().Single(Function(p) p.DockPosition = Microsoft.Office.Core.MsoCTPDockPosition.msoCTPDockPositionFloating).Control
@@ -52,6 +70,7 @@ Public Class FieldsTests
         Find(Of Button)(pane, "btReplace").PerformClick()
 
         Assert.Equal({" MERGEFIELD cont1_Nom ", " MERGEFIELD cont1_Ville "}, document.MailMerge.Fields.Cast(Of Microsoft.Office.Interop.Word.MailMergeField).Select(Function(f) f.Code.Text))
+        Assert.EndsWith(" (cont)", document.Text)
 
     End Sub
 

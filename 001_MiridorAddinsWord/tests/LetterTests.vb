@@ -30,4 +30,20 @@ Public Class LetterTests
         Assert.Equal("Case " & code & ": Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
 
+    <Fact>
+    Public Sub LetterForAContactFoundInTheContactBox()
+        Dim code = NewCase()
+        word.Word.Documents.Open(WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-letters", code), "Contact.dotx", "{ MERGEFIELD cont1_Nom }" & vbCrLf))
+        word.Host.Click("btLetter")
+        Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
+        Dim search = Find(Of TopSystem.Windows.Forms.Search)(pane, "txtCoCode")
+
+        search.Search.Text = "C" & code
+        Raise(search.Search, "OnLeave", EventArgs.Empty)
+        Raise(search, "OnValidating", New ComponentModel.CancelEventArgs())
+        MergeFrom(pane)
+
+        Assert.Equal("Client of " & code & vbCrLf, word.Word.ActiveDocument.Text)
+    End Sub
+
 End Class

@@ -53,20 +53,21 @@ Public Class MailingTests
     <Fact>
     Public Sub MailingToContactsTakesThoseThatTheFilterFinds()
         Dim city = "City " & NewKey()
-        Execute("insert into Contact (co_Code, co_Full, co_City) values (@p0, 'Dupont Jean', @p2), (@p1, 'Martin Anne', @p2)", "A" & city, "B" & city, city)
+        Dim firstName = "Anne " & NewKey()
+        Execute("insert into Contact (co_Code, co_Full, co_First_Name, co_City) values (@p0, 'Dupont Jean', 'Jean', @p2), (@p1, 'Martin Anne', @p3, @p2)", "A" & city, "B" & city, city, firstName)
         Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-mailings", city), "Contacts.dotx", "{ MERGEFIELD cont1_Nom }" & vbCrLf)
         word.Word.Documents.Open(template)
 
         word.Host.Click("btMailingContacts")
         Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
-        Find(Of TextBox)(pane, "txtCity").Text = city
+        Find(Of TextBox)(pane, "txtFirstName").Text = firstName
         Find(Of Button)(pane, "btOk").PerformClick()
         Dim tree = Find(Of TreeView)(pane, "tvData")
         Dim contacts = tree.Nodes(0).Nodes(0).Nodes
-        Assert.Equal({"1 : Dupont Jean", "2 : Martin Anne"}, contacts.Cast(Of TreeNode).Select(Function(n) n.Text))
+        Assert.Equal({"1 : Martin Anne"}, contacts.Cast(Of TreeNode).Select(Function(n) n.Text))
         MergeFrom(pane)
 
-        Assert.Equal("Dupont Jean" & vbCrLf & vbFormFeed & "Martin Anne" & vbCrLf, word.Word.ActiveDocument.Text)
+        Assert.Equal("Martin Anne" & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
 
 End Class

@@ -101,7 +101,7 @@ Public Module FieldData
                 "('1', 'FR', 'par', 'Parties', 3), ('2', 'FR', 'cont', 'Contacts', 2), ('1', 'NL', 'par', 'Partijen', 3)")
         Execute("delete from pelsavan.Field where fldt_Code in ('par', 'cont')")
         Execute("insert into pelsavan.Field (fld_Code, lg_Code, fldt_Code, fld_Label, fld_Description) values " &
-                "('par#_Nom', 'FR', 'par', 'Nom de la partie', 'Nom'), ('par#_Ville', 'FR', 'par', 'Ville de la partie', 'Ville'), " &
+                "('par#_Nom', 'FR', 'par', 'Nom de la partie', 'Nom'), ('par#_Ville', 'FR', 'par', 'Ville de la partie', 'Ville'), ('par#_Naam', 'NL', 'par', 'Naam van de partij', 'Naam'), " &
                 "('cont#_Nom', 'FR', 'cont', 'Nom du contact', 'Nom')")
     End Sub
 End Module

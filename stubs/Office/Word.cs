@@ -525,7 +525,7 @@ namespace Microsoft.Office.Interop.Word
             {
                 if (run.Field == null)
                 {
-                    int i = run.Text.IndexOf(find, Math.Max(0, from - at), comparison);
+                    int i = run.Text.IndexOf(find, Math.Min(run.Text.Length, Math.Max(0, from - at)), comparison);
                     while (i >= 0 && at + i + find.Length <= to)
                     {
                         if (at + i >= from) return at + i;

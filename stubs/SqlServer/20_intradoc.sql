@@ -37,6 +37,11 @@ BEGIN
   SELECT aff_Code, aff_Name FROM Affaire
   WHERE aff_Code LIKE CONCAT(value, '%') OR aff_Name LIKE CONCAT('%', value, '%') ORDER BY aff_Code;
 END //
+CREATE OR REPLACE PROCEDURE `PELSAVAN-CO`(value VARCHAR(200), Lg VARCHAR(10), `User` VARCHAR(50), SysDep VARCHAR(10))
+BEGIN
+  SELECT co_Code, co_Full FROM Contact
+  WHERE co_Code LIKE CONCAT(value, '%') OR co_Full LIKE CONCAT('%', value, '%') ORDER BY co_Code;
+END //
 CREATE OR REPLACE PROCEDURE `PELSAVAN-TAR`(value VARCHAR(200), Lg VARCHAR(10), `User` VARCHAR(50), SysDep VARCHAR(10))
 BEGIN
   SELECT tar_Code, tar_Name, tar_Unit FROM Tarif
