@@ -239,14 +239,15 @@ Public Class FrmListAdv
         Try
             'Chargement de la liste
             DgvMails.AutoGenerateColumns = False
-            DgvMails.DataSource = LoadListMail()
             ' Same positional binding for the mail grid: subject, case, path, comment, attachment
-            ' flag.
+            ' flag. The columns are bound before the list is set, as Mono binds the cells of the
+            ' rows when they are made: the cells then show and write the mails' values.
             DgvMails.Columns(0).DataPropertyName = "MailSubject"
             DgvMails.Columns(1).DataPropertyName = "Affaire"
             DgvMails.Columns(2).DataPropertyName = "Path"
             DgvMails.Columns(3).DataPropertyName = "Comment"
             DgvMails.Columns(4).DataPropertyName = "Attach"
+            DgvMails.DataSource = LoadListMail()
 
         Catch ex As Exception
         End Try

@@ -20,6 +20,17 @@ Public Class PrestationTests
             tariff.Text = "TAR" & code
             tariff.validateAffCode()
             Dim units = Find(Of TextBox)(form, "txtNbrUnit")
+            ' No units: the form refuses the line.
+            units.Text = "0"
+            Raise(units, "OnLostFocus", EventArgs.Empty)
+            Dim refused = False
+            WhenShown(Of Form)(Sub(box)
+                                   refused = True
+                                   box.Close()
+                               End Sub, Function(f) f.GetType().Name = "MessageBoxForm")
+            Find(Of Button)(form, "btAdd").PerformClick()
+            Assert.True(refused)
+            Assert.Equal(0, Rows("select pre_Code from pelsavan.Prestation where aff_Code = @p0", code).Count)
             units.Text = "2"
             Raise(units, "OnLostFocus", EventArgs.Empty)
             Assert.Equal(100D, CDec(Find(Of TextBox)(form, "txtAmount").Text))

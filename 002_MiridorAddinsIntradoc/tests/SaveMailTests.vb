@@ -41,12 +41,12 @@ Public Class SaveMailTests
             Pump()
 
             Dim mailFolder = CaseFolder(code, "Courrier", "Sortant")
-            Assert.Contains("Subject: AFF " & code & " Contrat signé", File.ReadAllText(Path.Combine(mailFolder, "AFF " & code & " Contrat signé.msg")))
-            Assert.True(File.Exists(Path.Combine(mailFolder, "AFF " & code & " Contrat signé.txt")))
+            Assert.Contains("Subject: AFF " & code & " Contrat signé", File.ReadAllText(Path.Combine(mailFolder, code & "_Contrat signé.msg")))
+            Assert.True(File.Exists(Path.Combine(mailFolder, code & "_Contrat signé.txt")))
             Assert.Equal("content of contract.pdf", File.ReadAllText(Path.Combine(CaseFolder(code, "Courrier", "Annexes"), "contract.pdf")))
             Assert.False(File.Exists(Path.Combine(CaseFolder(code, "Courrier", "Annexes"), "photo.png")))
             Dim records = Rows("select id_filename, id_outlook from Intradoc where aff_code = @p0 order by id_filename", code)
-            Assert.Equal({"AFF " & code & " Contrat signé.msg", "AFF " & code & " Contrat signé.txt", "contract.pdf"}, records.Cast(Of DataRow).Select(Function(r) CStr(r("id_filename"))))
+            Assert.Equal({"contract.pdf", code & "_Contrat signé.msg", code & "_Contrat signé.txt"}, records.Cast(Of DataRow).Select(Function(r) CStr(r("id_filename"))))
             Assert.True(records.Cast(Of DataRow).All(Function(r) CBool(r("id_outlook"))))
         End Using
     End Sub

@@ -19,20 +19,42 @@ Public Class IntradocTests
         WhenShown(Of FrmSaveDoc)(
             Sub(dialog)
                 Find(Of CheckBox)(dialog, "cbxPrestation").Checked = False
-                Dim folders = Find(Of System.Windows.Forms.TreeView)(dialog, "TrvFolders")
-                Dim folder = folders.SelectedNode
-                folders.SelectedNode = Nothing
-                folders.SelectedNode = folder
                 Find(Of Button)(dialog, "BtSave").PerformClick()
             End Sub)
 
         outlook.Host.Click("btSaveIntradoc")
 
         Dim folderOnDisk = CaseFolder(code, "Courrier", "Entrant")
-        Assert.True(File.Exists(Path.Combine(folderOnDisk, "AFF " & code & " Contrat.msg")))
-        Assert.True(File.Exists(Path.Combine(folderOnDisk, "AFF " & code & " Annexe.msg")))
+        ' The folder shown (the default one of received mails), each mail named from its subject.
+        Assert.True(File.Exists(Path.Combine(folderOnDisk, "Contrat.msg")))
+        Assert.True(File.Exists(Path.Combine(folderOnDisk, "Annexe.msg")))
         Assert.True(first.Saved)
         Assert.True(second.Saved)
+    End Sub
+
+    <Fact>
+    Public Sub ASecondFilingProposesTheNameOfItsOwnMail()
+        Dim first = NewCase(), code = NewCase()
+        Dim proposed As New List(Of String)
+        For Each subject In {"AFF " & first & " Contrat de bail", "Relance loyer"}
+            outlook.Outlook.ActiveExplorer().Select(outlook.NewMail(subject))
+            WhenShown(Of FrmSaveDoc)(
+                Sub(dialog)
+                    Find(Of CheckBox)(dialog, "cbxPrestation").Checked = False
+                    Dim search = Find(Of TopSystem.Windows.Forms.Search)(dialog, "SAffaire")
+                    If search.Text = "" Then
+                        ' The mail without a case code: the user searches the case.
+                        search.Text = code
+                        search.validateAffCode()
+                    End If
+                    proposed.Add(Find(Of TextBox)(dialog, "txtFileName").Text)
+                    Find(Of Button)(dialog, "BtSave").PerformClick()
+                End Sub)
+            outlook.Host.Click("btSaveIntradoc")
+        Next
+
+        Assert.Equal({first & "_Contrat de bail", code & "_Relance loyer"}, proposed)
+        Assert.True(File.Exists(Path.Combine(CaseFolder(code, "Courrier", "Entrant"), code & "_Relance loyer.msg")))
     End Sub
 
     <Fact>

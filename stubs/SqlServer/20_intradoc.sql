@@ -94,7 +94,7 @@ CREATE OR REPLACE PROCEDURE PrestFormExecV2(mode VARCHAR(10), itemChanged VARCHA
 BEGIN
   DECLARE client VARCHAR(50) DEFAULT NULLIF(coCode, '');
   DECLARE method VARCHAR(10) DEFAULT COALESCE(NULLIF(MethodTarif, ''), '1');
-  DECLARE qty DECIMAL(12,2) DEFAULT IF(itemChanged = 'init' OR COALESCE(preQty, 0) = 0, 1, preQty);
+  DECLARE qty DECIMAL(12,2) DEFAULT COALESCE(preQty, 0);
   DECLARE price DECIMAL(12,2) DEFAULT COALESCE((SELECT tar_Price FROM dbo.Tarif WHERE tar_Code = tarCode), 0);
   IF client IS NULL THEN
     SELECT MIN(co_Code) INTO client FROM dbo.AffaireClient WHERE aff_Code = affCode;
