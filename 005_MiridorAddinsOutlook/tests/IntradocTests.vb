@@ -33,11 +33,14 @@ Public Class IntradocTests
     End Sub
 
     <Fact>
-    Public Sub ASecondFilingProposesTheNameOfItsOwnMail()
+    Public Sub ASecondFilingProposesTheNameAndFolderOfItsOwnMail()
         Dim first = NewCase(), code = NewCase()
         Dim proposed As New List(Of String)
         For Each subject In {"AFF " & first & " Contrat de bail", "Relance loyer"}
-            outlook.Outlook.ActiveExplorer().Select(outlook.NewMail(subject))
+            Dim mail = outlook.NewMail(subject)
+            ' The second one is a mail sent: it came through no transport.
+            If subject = "Relance loyer" Then mail.PropertyAccessor.SetProperty("http://schemas.microsoft.com/mapi/proptag/0x007D001E", "")
+            outlook.Outlook.ActiveExplorer().Select(mail)
             WhenShown(Of FrmSaveDoc)(
                 Sub(dialog)
                     Find(Of CheckBox)(dialog, "cbxPrestation").Checked = False
@@ -54,7 +57,7 @@ Public Class IntradocTests
         Next
 
         Assert.Equal({first & "_Contrat de bail", code & "_Relance loyer"}, proposed)
-        Assert.True(File.Exists(Path.Combine(CaseFolder(code, "Courrier", "Entrant"), code & "_Relance loyer.msg")))
+        Assert.True(File.Exists(Path.Combine(CaseFolder(code, "Courrier", "Sortant"), code & "_Relance loyer.msg")))
     End Sub
 
     <Fact>

@@ -78,10 +78,11 @@ Public Class SyncTests
         Threading.Thread.Sleep(1500)
         Execute("update miridorsync.Contact set LastName = 'Leroux', MiridorDupdate = now() where MiridorId = @p0", id)
         Dim conflict = False
+        ' Only a conflict on this contact is answered: no other test's dialog is taken.
         WhenShown(Of fConflictManager)(Sub(dialog)
                                            conflict = True
                                            dialog.Close()
-                                       End Sub)
+                                       End Sub, Function(dialog) AllGrids(dialog).Any(Function(g) g.Rows.Cast(Of DataGridViewRow).Any(Function(r) r.Cells.Cast(Of DataGridViewCell).Any(Function(c) CStr(c.Value) = id))))
         Sync()
 
         Assert.NotNull(Contact(id, "Leroux"))
