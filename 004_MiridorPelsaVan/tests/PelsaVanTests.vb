@@ -78,11 +78,17 @@ Public Class PelsaVanTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub TheAddInTracesItsMessagesInTheUsersLanguageFromTheFirstCall()
-        Dim trace = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Top System", "Miridor", "AddinWordTrace.log")
+    ''' <summary>A trace log of the user's Miridor folder, which the test starts without.</summary>
+    Private Shared Function EmptyTrace(name As String) As String
+        Dim trace = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Top System", "Miridor", name)
         Directory.CreateDirectory(Path.GetDirectoryName(trace))
         File.Delete(trace)
+        Return trace
+    End Function
+
+    <Fact>
+    Public Sub TheAddInTracesItsMessagesInTheUsersLanguageFromTheFirstCall()
+        Dim trace = EmptyTrace("AddinWordTrace.log")
         ' In a Word just started, no form has been translated yet.
         CommonInfoIntradoc._Lg = Nothing
         Dim code = NewCase()
@@ -95,9 +101,7 @@ Public Class PelsaVanTests
 
     <Fact>
     Public Sub CallThatFailsIsWrittenToTheTraceLog()
-        Dim trace = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Top System", "Miridor", "PelsaVanTrace.log")
-        Directory.CreateDirectory(Path.GetDirectoryName(trace))
-        File.Delete(trace)
+        Dim trace = EmptyTrace("PelsaVanTrace.log")
         word.Word.Documents.Add()
         ' The agenda needs every document closed; the user keeps his, so the add-in opens no pane.
         WhenShown(Of Form)(Sub(box) box.Controls.OfType(Of Button).Last().PerformClick(), Function(f) f.GetType().Name = "MessageBoxForm")
