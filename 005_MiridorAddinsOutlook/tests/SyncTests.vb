@@ -7,6 +7,8 @@ Public Class SyncTests
     Public Sub New(outlook As OutlookHost)
         Me.outlook = outlook
         outlook.Outlook.Open(Nothing)
+        ' Each test syncs only the contacts that it makes, not those that earlier runs left in the database.
+        Execute("delete from miridorsync.Contact where MiridorUser = @p0", Environment.UserName)
         Dim db = TestDb.Database()
         UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Contactitems", "Enabled", "True")
         UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync_Agendaitems", "Enabled", "False")
@@ -155,7 +157,14 @@ Public Class SyncTests
                 Raise(grid, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(0, row.Index, 0, 0, New MouseEventArgs(MouseButtons.Left, 2, 0, 0, 0)))
                 Find(Of Button)(dialog, "btSync").PerformClick()
             End Sub)
+        Dim changed = Rows("select MiridorDupdate from miridorsync.Contact where MiridorId = @p0", id)(0)(0)
         Sync()
+        ' The sync saves both sides at the next whole second: a sync started before that would see the conflict again.
+        Dim until = Now.AddSeconds(10)
+        Do While Rows("select MiridorDupdate from miridorsync.Contact where MiridorId = @p0", id)(0)(0).Equals(changed) AndAlso Now < until
+            Pump()
+            Threading.Thread.Sleep(100)
+        Loop
 
         Assert.Contains("LastName", conflicts)
         Assert.Contains("Email1Address", conflicts)

@@ -283,16 +283,20 @@ namespace Microsoft.Office.Interop.Outlook
     {
         readonly List<UserProperty> list = new List<UserProperty>();
         public int Count => list.Count;
-        public UserProperty Find(string Name, object Custom = null) => list.FirstOrDefault(p => p.Name.Equals(Name, StringComparison.OrdinalIgnoreCase));
+        // Outlook runs a call made from another thread (the sync's timers save items) on its own thread: the lock keeps such calls apart here.
+        public UserProperty Find(string Name, object Custom = null) { lock (list) return list.FirstOrDefault(p => p.Name.Equals(Name, StringComparison.OrdinalIgnoreCase)); }
 
         public UserProperty Add(string Name, OlUserPropertyType Type, object AddToFolderFields = null, object DisplayFormat = null)
         {
-            var property = Find(Name) ?? new UserProperty(Name, Type);
-            if (!list.Contains(property)) list.Add(property);
-            return property;
+            lock (list)
+            {
+                var property = Find(Name) ?? new UserProperty(Name, Type);
+                if (!list.Contains(property)) list.Add(property);
+                return property;
+            }
         }
 
-        public IEnumerator GetEnumerator() => list.GetEnumerator();
+        public IEnumerator GetEnumerator() { lock (list) return list.ToArray().GetEnumerator(); }
     }
 
     /// <summary>What every item has: its id and folder, user properties, the time of its last change.</summary>
