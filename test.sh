@@ -11,5 +11,6 @@ bash stubs/SqlServer/start.sh
 bash stubs/GedApi/start.sh
 
 # One test assembly at a time (-m:1): the tests of 003, 006 and the add-ins share this machine's avo.ini.
-timeout 1800 xvfb-run -a dotnet test Miridor.sln --no-build -m:1
+# -noreset: the display stays up between one test assembly and the next (a reset under load refuses the next one's forms).
+timeout 1800 xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" dotnet test Miridor.sln --no-build -m:1
 
