@@ -33,17 +33,25 @@ Public Class SyncTests
         outlook.Host.Click("btSync")
     End Sub
 
-    ''' <summary>The Outlook contact of a Miridor id, once the sync has saved it (the sync saves at the next whole second).</summary>
-    Private Function Contact(id As String, Optional lastName As String = Nothing) As OutlookInterop.ContactItem
-        Dim folder = CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder)
+    ''' <summary>Lets Outlook and the sync's timers run until done holds, for at most 10 seconds (the sync saves at the next whole second).</summary>
+    Private Shared Sub WaitFor(done As Func(Of Boolean))
         Dim until = Now.AddSeconds(10)
         Do
             Pump()
-            Dim found = folder.Items.Cast(Of OutlookInterop.ContactItem).FirstOrDefault(Function(c) c.Saved AndAlso CStr(c.UserProperties.Find("MiridorId")?.Value) = id AndAlso (lastName Is Nothing OrElse c.LastName = lastName))
-            If found IsNot Nothing Then Return found
+            If done() Then Return
             Threading.Thread.Sleep(100)
         Loop While Now < until
-        Return Nothing
+    End Sub
+
+    ''' <summary>The Outlook contact of a Miridor id, once the sync has saved it.</summary>
+    Private Function Contact(id As String, Optional lastName As String = Nothing) As OutlookInterop.ContactItem
+        Dim folder = CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder)
+        Dim found As OutlookInterop.ContactItem = Nothing
+        WaitFor(Function()
+                    found = folder.Items.Cast(Of OutlookInterop.ContactItem).FirstOrDefault(Function(c) c.Saved AndAlso CStr(c.UserProperties.Find("MiridorId")?.Value) = id AndAlso (lastName Is Nothing OrElse c.LastName = lastName))
+                    Return found IsNot Nothing
+                End Function)
+        Return found
     End Function
 
     <Fact>
@@ -61,11 +69,7 @@ Public Class SyncTests
         created.Email1Address = "marie.durand@example.org"
         created.Save()
         Sync()
-        Dim until = Now.AddSeconds(10)
-        Do
-            Pump()
-            Threading.Thread.Sleep(100)
-        Loop While CStr(Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0)) <> "marie.durand@example.org" AndAlso Now < until
+        WaitFor(Function() CStr(Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0)) = "marie.durand@example.org")
         Assert.Equal("marie.durand@example.org", Rows("select Email1Address from miridorsync.Contact where MiridorId = @p0", id)(0)(0))
         Assert.Single(CType(outlook.Outlook.Session.GetDefaultFolder(OutlookInterop.OlDefaultFolders.olFolderContacts), OutlookInterop.Folder).Items.Cast(Of OutlookInterop.ContactItem).Where(Function(c) CStr(c.UserProperties.Find("MiridorId")?.Value) = id))
     End Sub
@@ -160,11 +164,7 @@ Public Class SyncTests
         Dim changed = Rows("select MiridorDupdate from miridorsync.Contact where MiridorId = @p0", id)(0)(0)
         Sync()
         ' The sync saves both sides at the next whole second: a sync started before that would see the conflict again.
-        Dim until = Now.AddSeconds(10)
-        Do While Rows("select MiridorDupdate from miridorsync.Contact where MiridorId = @p0", id)(0)(0).Equals(changed) AndAlso Now < until
-            Pump()
-            Threading.Thread.Sleep(100)
-        Loop
+        WaitFor(Function() Not Rows("select MiridorDupdate from miridorsync.Contact where MiridorId = @p0", id)(0)(0).Equals(changed))
 
         Assert.Contains("LastName", conflicts)
         Assert.Contains("Email1Address", conflicts)
@@ -208,11 +208,7 @@ Public Class SyncTests
         Assert.Equal(12, UserParamHelper.GetParam(Of Integer)(db, user, "MiridorSync", "FilterDaysBefore", 0))
         Assert.True(UserParamHelper.GetParam(Of Boolean)(db, user, "MiridorSync", "IncludePrivateItems", False))
         Assert.Equal(clients.EntryID, UserParamHelper.GetParam(db, user, "MiridorSync_Contactitems", "EntryId"))
-        Dim until = Now.AddSeconds(10)
-        Do
-            Pump()
-            Threading.Thread.Sleep(100)
-        Loop Until clients.Items.Cast(Of OutlookInterop.ContactItem).Any(Function(c) c.Saved AndAlso CStr(c.UserProperties.Find("MiridorId")?.Value) = id) OrElse Now > until
+        WaitFor(Function() clients.Items.Cast(Of OutlookInterop.ContactItem).Any(Function(c) c.Saved AndAlso CStr(c.UserProperties.Find("MiridorId")?.Value) = id))
         Assert.Equal("Lambert", clients.Items.Cast(Of OutlookInterop.ContactItem).Single(Function(c) CStr(c.UserProperties.Find("MiridorId")?.Value) = id).LastName)
 
         Assert.False(Application.OpenForms.OfType(Of fMiridorSync).Any())
