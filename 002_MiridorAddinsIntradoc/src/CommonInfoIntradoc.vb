@@ -16,8 +16,8 @@ Public Module CommonInfoIntradoc
 
     ''' <summary>
     ''' Looks up one caption by application code "000", module, type, code and language, and passes
-    ''' value as the default text. Any exception, including a null scalar result, returns "Error
-    ''' Hello" instead of throwing.
+    ''' value as the default text. Any exception, including a null scalar result, returns that
+    ''' default instead of throwing.
     ''' </summary>
     Public Function TopMessageV2(ByVal db As Database, ByVal appModule As String,
                                ByVal type As String,
@@ -53,7 +53,7 @@ Public Module CommonInfoIntradoc
 
             Return message
         Catch ex As Exception
-            Return "Error Hello"
+            Return value
         End Try
 
     End Function
@@ -107,7 +107,7 @@ Public Module CommonInfoIntradoc
 
     ''' <summary>
     ''' Controls are late bound. A container is handled only when it is a TableLayoutPanel, and
-    ''' other containers keep their text.
+    ''' other containers keep their text; other controls only when they are of the type given.
     ''' </summary>
     Public Sub TranslateControls(controls As IEnumerable(Of Object), ByVal type As Type)
         For Each c In controls.ToList
@@ -115,7 +115,7 @@ Public Module CommonInfoIntradoc
                 If c.GetType.Name = "TableLayoutPanel" Then
                     TranslateSubControlPanel(c)
                 End If
-            Else
+            ElseIf type.IsInstanceOfType(c) Then
                 ' Keys here differ from panel children. For form "FrmList" and a Label "lblA", the
                 ' module is "FrmListControl" and the type is "System.Windows.Forms.Label", with the
                 ' current text as the default.

@@ -47,7 +47,7 @@ Public Class CabinetParamHelper
             ' 0 to 255.
             db.AddInParameter(cmd, "@cabParam", DbType.Byte, cabParam)
 
-            val = db.ExecuteScalar(cmd)
+            val = Convert.ToString(db.ExecuteScalar(cmd))
 
             If String.IsNullOrEmpty(val) Then
                 val = Convert.ChangeType(defVal, GetType(String))
@@ -90,7 +90,7 @@ Public Class CabinetParamHelper
             db.AddInParameter(cmd, "@cabpCode", DbType.String, key)
             db.AddInParameter(cmd, "@lgCode", DbType.String, lg)
 
-            val = db.ExecuteScalar(cmd)
+            val = Convert.ToString(db.ExecuteScalar(cmd))
 
             If String.IsNullOrEmpty(val) Then
                 val = Convert.ChangeType(defVal, GetType(String))

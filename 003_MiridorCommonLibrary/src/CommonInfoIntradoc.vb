@@ -108,13 +108,13 @@ Public Module CommonInfoIntradoc
     Sub TranslateControls(ByVal controls As IEnumerable(Of Object), ByVal type As Type)
         For Each c As Object In controls.ToList
             ' These are late-bound calls. Controls with children other than a TableLayoutPanel are
-            ' skipped, along with their children.
+            ' skipped, along with their children; other controls only when they are of the type given.
             If c.HasChildren Then
                 If c.GetType.Name = "TableLayoutPanel" Then
                     TranslateSubControlPanel(c)
                 End If
 
-            Else
+            ElseIf type.IsInstanceOfType(c) Then
                 ' The current text is sent as the default, as on the panel path.
                 c.Text = TopMessageV2(_Db, _FormName & "Control", c.GetType.ToString, c.Name, _Lg, c.Text, "TopPortal")
             End If

@@ -21,8 +21,8 @@ Public Class DbHelper
     Public ReadOnly Property IsValidConnection As Boolean
         Get
             ' Holds a result only after ConnectionString has been read, because that is the only
-            ' code that triggers a login attempt.
-            Return CBool(_isValidConnection)
+            ' code that triggers a login attempt; before that it is False.
+            Return _isValidConnection.GetValueOrDefault()
         End Get
     End Property
 

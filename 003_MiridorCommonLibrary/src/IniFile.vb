@@ -4,22 +4,22 @@ Imports miridor.Common.Library.dMAX.core
 Public Class IniFile
     ''' <summary>
     ''' Sections are the lines that start with "[" and end with "]", with the brackets removed. When
-    ''' Path is empty, the StreamReader throws.
+    ''' Path is empty, the StreamReader throws. The file is read once, at the first call.
     ''' </summary>
     ReadOnly Property Sections() As List(Of String)
         Get
             If IsNothing(_sections) Then
                 _sections = New List(Of String)
+                Using sr As StreamReader = New StreamReader(IniFile.Path)
+                    While Not sr.EndOfStream
+                        Dim value As String = sr.ReadLine
+                        If value.StartsWith("[") And value.EndsWith("]") Then
+                            _sections.Add(value.TrimStart("[".ToCharArray).TrimEnd("]".ToCharArray))
+                        End If
+                    End While
+                    sr.Close()
+                End Using
             End If
-            Using sr As StreamReader = New StreamReader(IniFile.Path)
-                While Not sr.EndOfStream
-                    Dim value As String = sr.ReadLine
-                    If value.StartsWith("[") And value.EndsWith("]") Then
-                        _sections.Add(value.TrimStart("[".ToCharArray).TrimEnd("]".ToCharArray))
-                    End If
-                End While
-                sr.Close()
-            End Using
             Return _sections
         End Get
     End Property

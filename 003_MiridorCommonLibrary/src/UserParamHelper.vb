@@ -50,10 +50,10 @@ Public Class UserParamHelper
 			db.AddInParameter(cmd, "@usCode", DbType.String, user)
 			db.AddInParameter(cmd, "@uspSection", DbType.String, section)
 			db.AddInParameter(cmd, "@uspCode", DbType.String, key)
-			db.AddInParameter(cmd, "@lgCode", DbType.String, "NA") ' fixed to NA
+			db.AddInParameter(cmd, "@lgCode", DbType.String, lg)
 			db.AddInParameter(cmd, "@cabParam", DbType.Boolean, True)
 
-			retVal = CStr(db.ExecuteScalar(cmd))
+			retVal = Convert.ToString(db.ExecuteScalar(cmd))
 
 			If String.IsNullOrEmpty(retVal) Then
 
@@ -84,9 +84,10 @@ Public Class UserParamHelper
 			End If
 
 		Catch ex As Exception
-			' Errors are shown to the user and not rethrown, and the conversion below still runs
-			' on retVal.
+			' Errors are shown to the user and not rethrown; the conversion below then runs on
+			' defVal.
 			MsgBox(ex.Message & vbCrLf & ex.StackTrace)
+			retVal = CType(Convert.ChangeType(defVal, GetType(String)), String)
 
 		End Try
 

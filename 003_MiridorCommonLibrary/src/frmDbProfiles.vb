@@ -41,9 +41,8 @@ Public Class frmDbProfiles
     Private Sub InitItems()
         For Each p As DbProfile In Profiles
             Dim name As String = p.Name
-            ' TrimStart removes any leading characters from the set D,a,t,b,s,e, not the literal
-            ' prefix. "DatabaseSales" gives "Sales", but "Databasebeta" gives "".
-            Dim name2 As String = CType(name.TrimStart("Database".ToCharArray), String)
+            ' The "Database" prefix is removed: "DatabaseSales" gives "Sales".
+            Dim name2 As String = CType(name.Substring("Database".Length), String)
             Dim item As New ListViewItem(name2)
             ' The Tag keeps the full section name, which is what gets matched and returned.
             item.Tag = name

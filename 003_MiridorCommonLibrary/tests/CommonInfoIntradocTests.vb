@@ -32,8 +32,10 @@ Public Class CommonInfoIntradocTests
             Dim untranslated As New CheckBox With {.Name = "cbKeep", .Text = "Keep"}
             panel.Controls.Add(inner)
             panel.Controls.Add(untranslated)
-            form.Controls.AddRange({label, button, panel})
+            Dim input As New TextBox With {.Name = "txtCase", .Text = "A-1"}
+            form.Controls.AddRange({label, button, panel, input})
             Store(db, form.Name & "Control", "System.Windows.Forms.Label", "lblCase", "Dossier")
+            Store(db, form.Name & "Control", "System.Windows.Forms.TextBox", "txtCase", "Dossier")
             Store(db, form.Name & "_Control", "Label", "lblInner", "Intérieur")
 
             TranslateFormV2(form, db, "FR")
@@ -42,6 +44,7 @@ Public Class CommonInfoIntradocTests
             Assert.Equal("OK", button.Text)
             Assert.Equal("Intérieur", inner.Text)
             Assert.Equal("Keep", untranslated.Text)
+            Assert.Equal("A-1", input.Text)
         End Using
     End Sub
 

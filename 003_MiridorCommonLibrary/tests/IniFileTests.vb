@@ -7,7 +7,10 @@ Public Class IniFileTests
         Using New AvoIni("[Settings]", "[DatabaseProd]", "ServerName=srv01", "DataBase=miridor", "IntegratedLogin=1",
                          "[DatabaseTest]", "ServerName=srv02", "DataBase=test", "IntegratedLogin=0",
                          "[DatabaseEmpty]", "DataBase=none", "IntegratedLogin=1", "[Other]", "ServerName=srv03")
-            Dim profiles = New IniFile().DbProfiles
+            Dim ini = New IniFile()
+            Assert.Equal(5, ini.Sections.Count)
+            Dim profiles = ini.DbProfiles
+            Assert.Equal(5, ini.Sections.Count)
 
             Assert.Equal({"DatabaseProd", "DatabaseTest", "DatabaseEmpty"}, profiles.Select(Function(p) p.Name))
             Dim prod = profiles.FindByName("DatabaseProd")

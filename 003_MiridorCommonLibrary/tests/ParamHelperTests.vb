@@ -40,6 +40,9 @@ Public Class ParamHelperTests
         Assert.Equal("Weeks", UserParamHelper.GetParam(db, "jsmith", "001", section, "FilterType"))
         Assert.Equal("Weeks", UserParamHelper.GetParam(db, "jsmith", "001", section, "FilterType", "NA"))
         Assert.Equal("", UserParamHelper.GetParam(db, "jsmith", section, "FilterType"))
+        ' A value of one language is read in that language.
+        Assert.True(UserParamHelper.SetParam(db, "jsmith", "001", section, "Title", "FR", "Maître"))
+        Assert.Equal("Maître", UserParamHelper.GetParam(db, "jsmith", "001", section, "Title", "FR"))
     End Sub
 
 End Class

@@ -12,4 +12,9 @@ Public Class SqlcaTests
         Assert.Equal(logPass, sqlca.LogPass)
     End Sub
 
+    <Fact>
+    Public Sub ConnectionIsNotValidBeforeAnyLogin()
+        Assert.False(New DbHelper(TestDb.Profile(), False).IsValidConnection)
+    End Sub
+
 End Class

@@ -1,6 +1,6 @@
 -- Stand-in for the Miridor SQL Server database (stubs/SqlServer): the objects that the common library
--- (003) calls, written from their callers. A value that is not stored reads as '' (the callers then
--- take their default).
+-- (003) calls, written from their callers. A parameter that is not stored reads as NULL (the callers
+-- then take their default).
 USE dbo;
 
 -- Cabinet (organisation-wide) parameters: CabinetParamHelper.GetParam / SetParam.
@@ -11,8 +11,8 @@ CREATE TABLE IF NOT EXISTS CabinetParam (
 
 CREATE OR REPLACE FUNCTION GetCabinetParamV2(sysDep VARCHAR(10), cabpSection VARCHAR(100), cabpCode VARCHAR(100), lgCode VARCHAR(10))
 RETURNS TEXT READS SQL DATA
-RETURN COALESCE((SELECT cabp_value FROM CabinetParam
-  WHERE sys_dep = sysDep AND cabp_section = cabpSection AND cabp_code = cabpCode AND lg_code = lgCode), '');
+RETURN (SELECT cabp_value FROM CabinetParam
+  WHERE sys_dep = sysDep AND cabp_section = cabpSection AND cabp_code = cabpCode AND lg_code = lgCode);
 
 DELIMITER //
 CREATE OR REPLACE PROCEDURE SetCabinetParamV2(sysDep VARCHAR(10), cabpSection VARCHAR(100), cabpCode VARCHAR(100), lgCode VARCHAR(10), cabpValue TEXT)
@@ -34,7 +34,7 @@ CREATE OR REPLACE FUNCTION GetApp_UserParam(sysDep VARCHAR(10), usCode VARCHAR(1
 RETURNS TEXT READS SQL DATA
 RETURN COALESCE((SELECT usp_value FROM App_UserParam
   WHERE sys_dep = sysDep AND us_code = usCode AND usp_section = uspSection AND usp_code = uspCode AND lg_code = lgCode),
-  IF(cabParam, GetCabinetParamV2(sysDep, uspSection, uspCode, lgCode), ''));
+  IF(cabParam, GetCabinetParamV2(sysDep, uspSection, uspCode, lgCode), NULL));
 
 DELIMITER //
 CREATE OR REPLACE PROCEDURE SetApp_UserParam(sysDep VARCHAR(10), usCode VARCHAR(100), uspSection VARCHAR(100), uspCode VARCHAR(100), lgCode VARCHAR(10), cabpValue TEXT)
