@@ -26,6 +26,7 @@ Public Class FrmKeyWords
 
   
     Private Sub lstkeyWords_DoubleClick(sender As Object, e As EventArgs) Handles lstkeyWords.DoubleClick
+        If lstkeyWords.SelectedItem Is Nothing Then Return
         value = lstkeyWords.SelectedItem.ToString
         Me.Close()
     End Sub

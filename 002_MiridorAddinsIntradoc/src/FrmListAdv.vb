@@ -42,8 +42,7 @@ Public Class FrmListAdv
         Dim AllSubForm As System.Windows.Forms.FormCollection = Application.OpenForms
         Dim ind As Integer
         If AllSubForm.Count >= 1 Then
-            For ind = 0 To AllSubForm.Count - 1 Step 1
-                Dim openForm As System.Windows.Forms.Form = Application.OpenForms.Item(ind)
+            For Each openForm As System.Windows.Forms.Form In AllSubForm.Cast(Of System.Windows.Forms.Form).ToList()
                 openForm.Close()
             Next
         End If
@@ -424,14 +423,14 @@ Public Class FrmListAdv
                 End If
             Else
                 result_value.Result = Nothing
-                DgvMails.SelectedCells(0).Value = result_value.Result("aff_Name").Trim()
+                DgvMails.SelectedCells(0).Value = String.Empty
                 DgvMails.Refresh()
                 result = False
             End If
         Else
             Dim result_value As New ResultEventArgs
             result_value.Result = Nothing
-            DgvMails.SelectedCells(0).Value = result_value.Result("aff_Name").Trim()
+            DgvMails.SelectedCells(0).Value = String.Empty
             DgvMails.Refresh()
             result = False
         End If
@@ -527,10 +526,10 @@ Public Class FrmListAdv
 
     'mode edition Attachements
     Private Sub DgvAttachements_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DgvAttachements.CellClick
-        If e.ColumnIndex = 0 Then 'db_Check
+        If e.ColumnIndex = 0 AndAlso e.RowIndex > -1 Then 'db_Check
             Dim value As Boolean = CType(DgvAttachements.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, Boolean)
-            ' Needs a whole mail row selected in DgvMails.
-            Dim RowMailIndex As Integer = DgvMails.SelectedRows(0).Index
+            ' The attachments shown are those of the current mail row.
+            Dim RowMailIndex As Integer = DgvMails.CurrentRow.Index
             ' Value still holds the state before this click, hence the inversion.
             ListMail(RowMailIndex).MailAttachements(e.RowIndex).Selected = Not value
         End If
@@ -558,6 +557,9 @@ Public Class FrmListAdv
         'to avoid error when write is empty
     End Sub
     Private Sub DgvMails_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles DgvMails.EditingControlShowing
+        ' The grid reuses one editing text box for its text columns: the comment's handler is taken
+        ' off before it is added again for the comment column.
+        RemoveHandler e.Control.TextChanged, AddressOf tb_TextChanged
         If DgvMails.CurrentCell.ColumnIndex = 3 And
            DgvMails.CurrentRow.Index > -1 Then
             ' Column 3 is a text box column, so its editing control is a TextBox.

@@ -91,33 +91,37 @@ Public Class FrmOpenDoc
                                                        StringSplitOptions.RemoveEmptyEntries)
                 For i As Integer = 0 To Folders.Length - 1
                     Dim folder As String = Folders(i)
+                    ' A folder's key is its path below the case ("Courrier\Sortant"), so folders of
+                    ' the same name at different levels stay apart.
+                    Dim key As String = String.Join("\", Folders, 0, i + 1)
+                    ParentKey = String.Join("\", Folders, 0, i)
                     If (folder.Trim <> "") And i = 0 Then
-                        ' Find searches the whole tree by key, so a folder name already present
-                        ' anywhere is not added again.
-                        Dim nodef As TreeNode() = TrvFolders.Nodes.Find(folder, True)
+                        ' Find searches the whole tree by key, so a folder already present is not
+                        ' added again.
+                        Dim nodef As TreeNode() = TrvFolders.Nodes.Find(key, True)
                         If nodef.Length = 0 Then
-                            Root.Nodes.Add(folder, folder)
+                            Root.Nodes.Add(key, folder)
                         End If
                     ElseIf (folder.Trim <> "") And i > 0 Then
-                        Dim Noded As TreeNode() = TrvFolders.Nodes.Find(folder, True)
+                        Dim Noded As TreeNode() = TrvFolders.Nodes.Find(key, True)
                         If Noded.Length = 0 Then
-                            Dim Nodep As TreeNode() = TrvFolders.Nodes.Find(Folders(i - 1), True)
+                            Dim Nodep As TreeNode() = TrvFolders.Nodes.Find(ParentKey, True)
                             If Nodep.Length = 0 Then
-                                ' If the parent name is not in the tree yet, the folder is added
-                                ' at top level, beside the case root.
-                                TrvFolders.Nodes.Add(folder, folder)
+                                ' If the parent is not in the tree yet, the folder is added at
+                                ' top level, beside the case root.
+                                TrvFolders.Nodes.Add(key, folder)
                             Else
 
-                                Nodep(0).Nodes.Add(folder, folder)
+                                Nodep(0).Nodes.Add(key, folder)
                             End If
 
                         Else
 
-                            Dim NodeP As TreeNode() = TrvFolders.Nodes.Find(Folders(i - 1), True)
+                            Dim NodeP As TreeNode() = TrvFolders.Nodes.Find(ParentKey, True)
                             If NodeP.Length > 0 Then
 
-                                If NodeP(0).Nodes.Find(folder, True).Length = 0 Then
-                                    NodeP(0).Nodes.Add(folder, folder)
+                                If NodeP(0).Nodes.Find(key, True).Length = 0 Then
+                                    NodeP(0).Nodes.Add(key, folder)
                                 End If
                             End If
 
@@ -152,24 +156,23 @@ Public Class FrmOpenDoc
             Dim RowQuery As IEnumerable(Of DataRow)
             Select Case gestdoc.App
                 Case "word"
-                    ' The extension is everything after the first dot. "report.v2.docx" gives
-                    ' "v2.docx", so names with more than one dot never pass these filters.
+                    ' The extension is the part after the last dot: "report.v2.docx" gives "docx".
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
                            Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(ssub), "", ssub & "\")) And
-                           ([String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("docx") Or
-                           [String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("doc") Or
-                           [String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("dot") Or
-                           [String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("dotx"))
+                           (IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("docx") Or
+                           IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("doc") Or
+                           IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("dot") Or
+                           IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("dotx"))
                 Case "excel"
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
                            Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(ssub), "", ssub & "\")) And
-                           ([String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("xlsx") Or
-                           [String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("xls"))
+                           (IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("xlsx") Or
+                           IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("xls"))
                 Case "powerpoint"
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
                           Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(ssub), "", ssub & "\")) And
-                          ([String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("pptx") Or
-                          [String].Join(".", row("id_filename").ToString.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower().Equals("ppt"))
+                          (IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("pptx") Or
+                          IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("ppt"))
                 Case Else
                     ' This is the only branch that lowercases both sides before comparing id_path.
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
@@ -187,7 +190,7 @@ Public Class FrmOpenDoc
 
             For Each we In Filefound.ToList()
                 Dim Icon As Bitmap = My.Resources.txt
-                Select Case [String].Join(".", we.id_filename.Split(New Char() {CChar(".")}).Skip(1)).Trim().ToLower()
+                Select Case IO.Path.GetExtension(we.id_filename).TrimStart("."c).Trim().ToLower()
                     Case "txt"
 
                         Icon = My.Resources.txt
@@ -289,7 +292,7 @@ Public Class FrmOpenDoc
             If gestdoc.App = "outlook" Then
             End If
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
     End Sub
@@ -307,9 +310,9 @@ Public Class FrmOpenDoc
     End Sub
 
     Private Sub BtAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtAdd.Click
-        ' FullPath is the last clicked file. FileInfo.Length throws if that file does not exist.
+        ' FullPath is the last clicked file; Outlook adds the checked files whatever it is.
         Dim fichier As New FileInfo(FullPath)
-        If fichier.Length > 0 Then
+        If gestdoc.App.ToLower() = "outlook" OrElse (fichier.Exists AndAlso fichier.Length > 0) Then
             Select Case gestdoc.App.ToLower()
                 Case "outlook"
                     ' The attachments come from the checked list, not from FullPath.

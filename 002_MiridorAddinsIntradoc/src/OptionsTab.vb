@@ -35,7 +35,8 @@ Public Class OptionsTab
     End Sub
 
     Private Sub Tabs_Selecting(sender As Object, e As TabControlCancelEventArgs) Handles Tabs.Selecting
-        If e.TabPageIndex = 0 Then
+        ' The disabled tab can't be chosen: the services before a save, the save after it.
+        If Not e.TabPage.Enabled Then
             e.Cancel = True
         End If
     End Sub

@@ -37,7 +37,7 @@ Partial Public Class Prestation
             CmbClient.SelectedValue = prest.coCode.Trim()
             lblCoFull.Text = prest.coFull.Trim()
         End If
-        If Not prest.colCode Is Nothing And CmbCollabo.SelectedValue <> prest.coCode Then
+        If Not prest.colCode Is Nothing And CmbCollabo.SelectedValue <> prest.colCode Then
             CmbCollabo.SelectedValue = prest.colCode.Trim().ToUpper()
         End If
         ' This reset runs after PrestFormExec, so the zeroed quantity and amount are what the
@@ -108,6 +108,7 @@ Partial Public Class Prestation
 
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -255,7 +256,7 @@ Partial Public Class Prestation
         Try
             If Not firstLoad And Not itemChanging Then
                 prest.isBillable = cbxFact.Checked
-                UpdateData("pre_Urgent")
+                UpdateData("pre_To_Bill")
             End If
 
         Catch ex As Exception
@@ -312,6 +313,7 @@ Partial Public Class Prestation
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
 

@@ -24,8 +24,8 @@ Public Class Save
 
     ''' <summary>
     ''' In Outlook the mode is worked out again on every read from the first mail in the list. Any
-    ''' other message class gives "oi"; a mail item gives "oo" when its sender has no SMTP address,
-    ''' else "oi". With an empty list, or outside Outlook, the getter returns whatever was last
+    ''' other message class gives "oi"; a mail item gives "oo" when it has no transport headers (a
+    ''' mail sent), else "oi". With an empty list, or outside Outlook, the getter returns whatever was last
     ''' assigned.
     ''' </summary>
     Public Property mode() As String
@@ -43,13 +43,18 @@ Public Class Save
 
                 If olItem IsNot Nothing Then
                     Dim PA As Outlook.PropertyAccessor
-                    ' MAPI property tag for the sender's SMTP address, read through the
-                    ' PropertyAccessor.
+                    ' MAPI property tag of the transport headers, read through the
+                    ' PropertyAccessor: a mail received has them, a mail sent has none.
                     Dim PR_SMTP_ADDRESS As String = _
                         "http://schemas.microsoft.com/mapi/proptag/0x007D001E"
                     PA = olItem.PropertyAccessor
 
-                    Dim strSmtpSender As String = PA.GetProperty(PR_SMTP_ADDRESS)
+                    Dim strSmtpSender As String = ""
+                    Try
+                        strSmtpSender = PA.GetProperty(PR_SMTP_ADDRESS)
+                    Catch ex As Exception
+                        ' Outlook fails to read a property that the mail does not have.
+                    End Try
 
                     If strSmtpSender = "" Then _mode = "oo" Else _mode = "oi"
                 ElseIf gestdoc.App = "excel" Then
@@ -130,7 +135,7 @@ Public Class Save
             Me.ParentForm.ActiveControl = SAffaire.Search
 
         Catch ex As Exception
-
+            MsgBox(ex.ToString)
         End Try
 
     End Sub
@@ -439,7 +444,7 @@ Public Class Save
                 SAffaire.ForeColor = Color.Red
             End If
 
-            If gestdoc.App = "outlook" Then
+            If gestdoc.App = "outlook" AndAlso ev.Result IsNot Nothing Then
                 Dim frmListAdv As FrmListAdv = DirectCast(Me.ParentForm, FrmSaveDoc).frmListAdv
                 For i As Integer = 0 To frmListAdv.DgvMails.Rows.Count - 1
                     If frmListAdv.DgvMails.Rows(i).Cells(1).Value IsNot Nothing Then

@@ -20,7 +20,7 @@ Public Class OpenDocTests
         search.Text = code
         search.validateAffCode()
         Dim tree = Find(Of System.Windows.Forms.TreeView)(form, "TrvFolders")
-        tree.SelectedNode = tree.Nodes.Find("Sortant", True).Single()
+        tree.SelectedNode = tree.Nodes.Find("Courrier\Sortant", True).Single()
         Pump()
         Dim files = Find(Of DataGridView)(form, "DGFolder")
         If column = 0 Then
@@ -43,12 +43,18 @@ Public Class OpenDocTests
             Dim code = NewCase()
             Dim path = StoredFile(code, "Contrat.docx")
             StoredFile(code, "Notes.txt")
+            StoredFile(code, "Contrat.v2.docx")
+            ' A folder Sortant of the case itself, beside Courrier\Sortant.
+            Execute("insert into Intradoc (aff_code, id_location, id_filename, id_comment, id_outlook, dCreate, dUpdate) values (@p0, @p1, 'Avis.docx', '', 0, now(), now())",
+                    code, Root & "\" & code & "\Sortant\")
             Dim form As New FrmOpenDoc("jsmith", "word", "000", "2026", "FR", New Word.Application().Documents.Add(), ".doc;.docx;.dot;.dotx")
             form.Show()
             Pump()
 
             Dim files = PickFile(form, code, 1)
-            Assert.Equal({"Contrat.docx"}, files.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+            Assert.Equal({"Contrat.docx", "Contrat.v2.docx"}, files.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(1).Value)))
+            Dim tree = Find(Of System.Windows.Forms.TreeView)(form, "TrvFolders")
+            Assert.Equal({"Courrier", "Sortant"}, tree.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
             Find(Of Button)(form, "BtAdd").PerformClick()
             Pump()
 

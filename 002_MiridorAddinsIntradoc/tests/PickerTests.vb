@@ -28,6 +28,10 @@ Public Class PickerTests
             Pump()
             Dim list = Find(Of ListBox)(keywords, "lstkeyWords")
             Assert.Equal({"Lettre", "Rappel"}, list.Items.Cast(Of Object).Select(Function(i) i.ToString))
+            ' A double-click with nothing chosen keeps the list open.
+            list.SelectedIndex = -1
+            Raise(list, "OnDoubleClick", EventArgs.Empty)
+            Assert.True(keywords.Visible)
             list.SelectedIndex = 1
             Raise(list, "OnDoubleClick", EventArgs.Empty)
 

@@ -26,6 +26,10 @@ Public Class SaveWordTests
 
             Assert.Equal("Courrier\Sortant", Find(Of System.Windows.Forms.TreeView)(form, "TrvFolders").SelectedNode.FullPath)
             Assert.True(Find(Of Button)(form, "BtSave").Enabled)
+            ' The options' second tab is disabled: it can't be chosen, and the first stays.
+            Dim tabs = Find(Of TabControl)(form, "Tabs")
+            tabs.SelectedIndex = 1
+            Assert.Equal(0, tabs.SelectedIndex)
             ' The dialog keeps the services choice of the last save.
             Find(Of CheckBox)(form, "cbxPrestation").Checked = False
             Find(Of TextBox)(form, "txtFileName").Text = "Lettre 1"

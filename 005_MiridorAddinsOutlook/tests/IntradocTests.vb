@@ -38,8 +38,8 @@ Public Class IntradocTests
         Dim proposed As New List(Of String)
         For Each subject In {"AFF " & first & " Contrat de bail", "Relance loyer"}
             Dim mail = outlook.NewMail(subject)
-            ' The second one is a mail sent: it came through no transport.
-            If subject = "Relance loyer" Then mail.PropertyAccessor.SetProperty("http://schemas.microsoft.com/mapi/proptag/0x007D001E", "")
+            ' The second one is a mail sent: it came through no transport, so it has no headers.
+            If subject = "Relance loyer" Then mail.PropertyAccessor.DeleteProperty("http://schemas.microsoft.com/mapi/proptag/0x007D001E")
             outlook.Outlook.ActiveExplorer().Select(mail)
             WhenShown(Of FrmSaveDoc)(
                 Sub(dialog)
@@ -75,7 +75,7 @@ Public Class IntradocTests
                 Dim search = Find(Of TopSystem.Windows.Forms.Search)(dialog, "SAffaire")
                 search.validateAffCode()
                 Dim tree = Find(Of System.Windows.Forms.TreeView)(dialog, "TrvFolders")
-                tree.SelectedNode = tree.Nodes.Find("Sortant", True).Single()
+                tree.SelectedNode = tree.Nodes.Find("Courrier\Sortant", True).Single()
                 Dim files = Find(Of DataGridView)(dialog, "DGFolder")
                 files.CurrentCell = files.Rows(0).Cells(0)
                 files.BeginEdit(False)

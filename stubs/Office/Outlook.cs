@@ -80,12 +80,14 @@ namespace Microsoft.Office.Interop.Outlook
         public string Address { get; set; } = "";
     }
 
-    /// <summary>MAPI properties by their schema name; one that is not set reads as "".</summary>
+    /// <summary>MAPI properties by their schema name; reading one that is not set fails, as in Outlook.</summary>
     public class PropertyAccessor
     {
         internal readonly Dictionary<string, object> Values = new Dictionary<string, object>(StringComparer.OrdinalIgnoreCase);
-        public object GetProperty(string SchemaName) => Values.TryGetValue(SchemaName, out var value) ? value : "";
+        public object GetProperty(string SchemaName) => Values.TryGetValue(SchemaName, out var value) ? value
+            : throw new System.Runtime.InteropServices.COMException("The property \"" + SchemaName + "\" is unknown or cannot be found.");
         public void SetProperty(string SchemaName, object Value) => Values[SchemaName] = Value;
+        public void DeleteProperty(string SchemaName) => Values.Remove(SchemaName);
     }
 
     public class NameSpace : _NameSpace
