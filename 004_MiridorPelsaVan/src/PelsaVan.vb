@@ -33,8 +33,15 @@ Public Class PelsaVan
                     End If
                 End Try
             Else
-                ' Every later access brings the cached instance to the front.
-                _word.Activate()
+                ' Every later access brings the cached instance to the front. A Word closed since
+                ' then fails here: the running one (or a new one) and its add-in are taken instead.
+                Try
+                    _word.Activate()
+                Catch ex As COMException
+                    _word = Nothing
+                    _WordAddin = Nothing
+                    Return word
+                End Try
             End If
             Return _word
         End Get
@@ -114,11 +121,12 @@ Public Class PelsaVan
     Protected Property WordAddin() As IPelsaVan
         Get
             Try
-                ' The add-in object is fetched once and cached. If the lookup fails, the error is
-                ' logged and Nothing is returned, so the caller's own handler logs the null
-                ' dereference that follows.
+                ' The add-in object is fetched once and cached, until its Word is closed (word
+                ' then drops it). If the lookup fails, the error is logged and Nothing is
+                ' returned, so the caller's own handler logs the null dereference that follows.
+                Dim runningWord = word
                 If IsNothing(_WordAddin) Then
-                    Dim WordComAddin As COMAddIn = word.COMAddIns.Item("Miridor.Addins.Word")
+                    Dim WordComAddin As COMAddIn = runningWord.COMAddIns.Item("Miridor.Addins.Word")
                     _WordAddin = WordComAddin.Object
                 End If
             Catch ex As Exception

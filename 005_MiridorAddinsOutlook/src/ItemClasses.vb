@@ -41,12 +41,12 @@ Public Class ItemCloner
     For Each el As ItemValues In _values
       ' Compared case-insensitively, ignoring surrounding spaces. Rows with no business value
       ' never count as different.
-      If Not IsNothing(el.MiridorValue) AndAlso Not String.Equals(el.MiridorValue.ToString.ToLower.Trim, el.OutlookValue.ToString.ToLower.Trim) Then diff.Add(el)
+      If Not IsNothing(el.MiridorValue) AndAlso Not String.Equals(el.MiridorValue.ToString.ToLower.Trim, Convert.ToString(el.OutlookValue).ToLower.Trim) Then diff.Add(el)
     Next
     If diff.Count > 0 Then
 
       ' The dialog only appears when no fixed direction was given.
-      If (_syncSource = UpdateSource.MiridorAndOutlook) And ((Not _synchAll) Or (Not _skipAll)) Then
+      If (_syncSource = UpdateSource.MiridorAndOutlook) And ((Not _synchAll) And (Not _skipAll)) Then
         Dim f As New fConflictManager(_values)
         Dim res As System.Windows.Forms.DialogResult
         res = f.ShowDialog

@@ -16,10 +16,10 @@ Partial Public Class ProgressStatusBar
             Dim rc As RectangleF = Me.ClientRectangle
 
             With rc
-                ' Filled width is ClientRectangle width scaled by Value/Maximum. For example,
-                ' width 200 with Value 30 and Maximum 100 gives 60 pixels drawn in the overlay
-                ' color.
-                .Width = .Width * Me.Value / Me.Maximum
+                ' Filled width is ClientRectangle width scaled by the part of the range reached.
+                ' For example, width 200 with Value 30 of 0 to 100 gives 60 pixels drawn in the
+                ' overlay color.
+                .Width = .Width * (Me.Value - Me.Minimum) / (Me.Maximum - Me.Minimum)
             End With
 
             Dim progressArea = New Region(rc)

@@ -124,8 +124,9 @@ Public Class SynchronizerControl
         ' The parent form stays hidden while the folder dialog is open and is shown again
         ' after it closes.
         Me.ParentForm.Hide()
-        Dim wndChoose As New fChooseFolder(Me)
-        wndChoose.ShowDialog(Common.outlookWindow)
+        Using wndChoose As New fChooseFolder(Me)
+            wndChoose.ShowDialog(Common.outlookWindow)
+        End Using
         Me.ParentForm.Show()
     End Sub
 

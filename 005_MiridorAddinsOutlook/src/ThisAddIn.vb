@@ -457,16 +457,17 @@ Partial Public NotInheritable Class ThisAddIn
                 Dim ext As String = ""
                 If attachments.Count > 0 Then
 
-                    For Each attachment As Microsoft.Office.Interop.Outlook.Attachment In attachments
+                    ' The attachments are listed first, as the loop replaces them on the mail.
+                    For Each attachment As Microsoft.Office.Interop.Outlook.Attachment In attachments.Cast(Of Microsoft.Office.Interop.Outlook.Attachment).ToList()
                         ext = System.IO.Path.GetExtension(attachment.FileName).ToString.ToLower
                         Dim attachmentName As String = System.IO.Path.GetFileName(attachment.FileName)
                         Select Case ext
                             Case ".doc", ".docx"
                                 ' enregistrer le fichier en pdf'
 
-                                PathApp = "C:\Program Files (x86)\Top System\Miridor\"
-                                ' Each Word or Excel attachment is written to a fixed folder
-                                ' under Program Files before conversion. The PDF is created in
+                                PathApp = System.IO.Path.GetTempPath()
+                                ' Each Word or Excel attachment is written to the user's
+                                ' temporary folder before conversion. The PDF is created in
                                 ' the same folder, named from the attachment's DisplayName.
                                 attachment.SaveAsFile(PathApp & attachmentName)
                                 ' Each attachment starts its own Word instance and quits it
@@ -482,7 +483,7 @@ Partial Public NotInheritable Class ThisAddIn
                                 Mail.Attachments.Remove(attachment.Index)
                                 Mail.Attachments.Add(PathApp & System.IO.Path.GetFileNameWithoutExtension(attachment.DisplayName) & ".pdf")
                             Case ".xls", ".xlsx"
-                                PathApp = "C:\Program Files (x86)\Top System\Miridor\"
+                                PathApp = System.IO.Path.GetTempPath()
                                 attachment.SaveAsFile(PathApp & attachmentName)
                                 Dim excel As New Microsoft.Office.Interop.Excel.Application
                                 Dim wb As Microsoft.Office.Interop.Excel.Workbook = excel.Workbooks.Add(PathApp & attachmentName)

@@ -119,6 +119,8 @@ Public Class fConflictManager
   End Sub
 
   Private Sub DataGridView1_CellMouseDoubleClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
+    ' A double-click on a column header switches nothing.
+    If e.RowIndex < 0 Then Exit Sub
     Dim row As DataGridViewRow = DataGridView1.Rows(e.RowIndex)
     Dim item As ItemValues = CType(row.DataBoundItem, ItemValues)
 

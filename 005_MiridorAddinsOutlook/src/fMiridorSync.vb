@@ -74,11 +74,14 @@ Partial Public Class fMiridorSync
 
     Private Sub BtnSync_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSync.Click
         Try
-            ' Any exception is discarded here. If one synchronizer throws, the ones after it and
-            ' the Init(False) calls are skipped.
+            ' If one synchronizer throws, the ones after it are skipped; the error is shown and
+            ' the synchronizers are switched off.
             Synchronize()
         Catch ex As Exception
-
+            MsgBox(ex.Message)
+            avContactSynchronizer.Init(False)
+            avAppointmentSynchronizer.Init(False)
+            avTaskSynchronizer.Init(False)
         End Try
     End Sub
 
@@ -492,8 +495,8 @@ Partial Public Class fMiridorSync
 
     Private Sub Init()
 
-        ' Every failure lands in the empty Catch below. An unknown stored FilterType, or a day
-        ' count outside 0..10000, stops Init at that step, so the dialog is never shown.
+        ' Every failure lands in the Catch below, which shows it. An unknown stored FilterType, or
+        ' a day count outside 0..10000, stops Init at that step, so the dialog is never shown.
         Try
             IsAdvanced = Me.Settings.IsAdvanced
 
@@ -527,7 +530,7 @@ Partial Public Class fMiridorSync
             End If
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
 
 

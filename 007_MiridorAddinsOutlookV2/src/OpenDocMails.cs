@@ -196,7 +196,7 @@ namespace Miridor.Addins.OutlookV2
                     // The form is disabled while the modal search dialog is open and re-enabled
                     // afterwards, whatever the result.
                     this.Enabled = false;
-                    var search = new Search();
+                    using var search = new Search();
                     DialogResult result = search.ShowDialog();
 
                     if (result == DialogResult.OK)
@@ -246,7 +246,7 @@ namespace Miridor.Addins.OutlookV2
                         {
                             Globals.ThisAddIn.searchTxt = this.txtAffaire.Text.Trim();
                             this.Enabled = false;
-                            var search = new Search();
+                            using var search = new Search();
                             DialogResult result = search.ShowDialog();
 
                             if (result == DialogResult.OK)
@@ -280,7 +280,7 @@ namespace Miridor.Addins.OutlookV2
 
             Globals.ThisAddIn.searchTxt = this.txtAffaire.Text.Trim();
             this.Enabled = false;
-            var search = new Search();
+            using var search = new Search();
             DialogResult result = search.ShowDialog();
 
             if (result == DialogResult.OK)

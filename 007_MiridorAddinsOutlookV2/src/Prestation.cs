@@ -248,7 +248,7 @@ namespace Miridor.Addins.OutlookV2
         {
             if (!firstLoad)
             {
-                execFormPrest("pre_Urgent");
+                execFormPrest("pre_To_Bill");
             }
         }
         private void txtNumTarif_TextChanged(object sender, EventArgs e)
@@ -321,8 +321,9 @@ namespace Miridor.Addins.OutlookV2
             catch (Exception ex)
             {
                 // Network, parse and validation failures all end here as a message box, and the
-                // form stays open.
+                // form stays open, its change handlers live again.
                 MessageBox.Show(ex.Message);
+                firstLoad = false;
             }
             
         }
@@ -426,71 +427,77 @@ namespace Miridor.Addins.OutlookV2
                     Globals.ThisAddIn.openEntite = "tarif";
                     Globals.ThisAddIn.searchTxt = txtPrest.Text;
                     // The form is disabled while the lookup or the modal search runs, and
-                    // re-enabled at the end of the branch.
+                    // re-enabled at the end of the branch, also when they fail.
                     this.Enabled = false;
-                    // An empty code goes straight to the search dialog instead of querying the
-                    // server.
-                    if (string.IsNullOrEmpty(txtPrest.Text))
+                    try
                     {
-                        Search s = new Search();
-                        DialogResult dialog = s.ShowDialog();
-                        if (dialog == DialogResult.OK)
+                        // An empty code goes straight to the search dialog instead of querying the
+                        // server.
+                        if (string.IsNullOrEmpty(txtPrest.Text))
                         {
-                            txtPrest.Text = s.code;
-                            lblTarName.Text = s.name;
-                            if (!firstLoad)
+                            Search s = new Search();
+                            DialogResult dialog = s.ShowDialog();
+                            if (dialog == DialogResult.OK)
                             {
-                                if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
+                                txtPrest.Text = s.code;
+                                lblTarName.Text = s.name;
+                                if (!firstLoad)
                                 {
-                                     execFormPrest("tar_Code");
-                                }
-                            }
-                            lblTarName.Text = s.name;
-                        }
-                    }
-                    else
-                    {
-                        using (WebClient webClient = new WebClient())
-                        {
-                            webClient.Headers.Add("x-token", Globals.ThisAddIn.token);
-                            // When the code returns matches, the first one is used. When it
-                            // returns none, the search dialog opens instead.
-                            var response = webClient.DownloadData(Globals.ThisAddIn.smacUrl + "api/miridor/tarif/" + txtPrest.Text);
-                            string json = Encoding.UTF8.GetString(response);
-                            List<Tarif> donnesJson = JsonConvert.DeserializeObject<List<Tarif>>(json);
-                            if (donnesJson.Count > 0)
-                            {
-                                txtPrest.Text = donnesJson[0].tar_code;
-                                lblTarName.Text = donnesJson[0].tar_name;
-                                // The server is asked to recalculate only when the tariff really
-                                // differs from the one prest holds.
-                                if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
-                                {
-                                     execFormPrest("tar_Code");
-                                }
-                                lblTarName.Text = donnesJson[0].tar_name;
-                            }
-                            else
-                            {
-                                Search s = new Search();
-                                DialogResult dialog = s.ShowDialog();
-                                if (dialog == DialogResult.OK)
-                                {
-                                    txtPrest.Text = s.code;
-                                    lblTarName.Text = s.name;
-                                    if (!firstLoad)
+                                    if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
                                     {
-                                        if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
-                                        {
-                                             execFormPrest("tar_Code");
-                                        }
+                                         execFormPrest("tar_Code");
                                     }
-                                    lblTarName.Text = s.name;
+                                }
+                                lblTarName.Text = s.name;
+                            }
+                        }
+                        else
+                        {
+                            using (WebClient webClient = new WebClient())
+                            {
+                                webClient.Headers.Add("x-token", Globals.ThisAddIn.token);
+                                // When the code returns matches, the first one is used. When it
+                                // returns none, the search dialog opens instead.
+                                var response = webClient.DownloadData(Globals.ThisAddIn.smacUrl + "api/miridor/tarif/" + txtPrest.Text);
+                                string json = Encoding.UTF8.GetString(response);
+                                List<Tarif> donnesJson = JsonConvert.DeserializeObject<List<Tarif>>(json);
+                                if (donnesJson.Count > 0)
+                                {
+                                    txtPrest.Text = donnesJson[0].tar_code;
+                                    lblTarName.Text = donnesJson[0].tar_name;
+                                    // The server is asked to recalculate only when the tariff really
+                                    // differs from the one prest holds.
+                                    if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
+                                    {
+                                         execFormPrest("tar_Code");
+                                    }
+                                    lblTarName.Text = donnesJson[0].tar_name;
+                                }
+                                else
+                                {
+                                    Search s = new Search();
+                                    DialogResult dialog = s.ShowDialog();
+                                    if (dialog == DialogResult.OK)
+                                    {
+                                        txtPrest.Text = s.code;
+                                        lblTarName.Text = s.name;
+                                        if (!firstLoad)
+                                        {
+                                            if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
+                                            {
+                                                 execFormPrest("tar_Code");
+                                            }
+                                        }
+                                        lblTarName.Text = s.name;
+                                    }
                                 }
                             }
                         }
                     }
-                    this.Enabled = true;
+                    finally
+                    {
+                        this.Enabled = true;
+                    }
                 }
             }
         }
@@ -503,21 +510,27 @@ namespace Miridor.Addins.OutlookV2
             Globals.ThisAddIn.openEntite = "tarif";
             Globals.ThisAddIn.searchTxt = txtPrest.Text;
             this.Enabled = false;
-            Search s = new Search();
-            DialogResult dialog = s.ShowDialog();
-            if (dialog == DialogResult.OK)
+            try
             {
-                txtPrest.Text = s.code;
-                lblTarName.Text = s.name;
-                // This compares with prest directly, because firstLoad is true here by design.
-                if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
+                Search s = new Search();
+                DialogResult dialog = s.ShowDialog();
+                if (dialog == DialogResult.OK)
                 {
-                     execFormPrest("tar_Code");
+                    txtPrest.Text = s.code;
+                    lblTarName.Text = s.name;
+                    // This compares with prest directly, because firstLoad is true here by design.
+                    if (prest.tar_Code.Trim() != txtPrest.Text.Trim())
+                    {
+                         execFormPrest("tar_Code");
+                    }
+                    lblTarName.Text = s.name;
                 }
-                lblTarName.Text = s.name;
             }
-            this.Enabled = true;
-            firstLoad = false;
+            finally
+            {
+                this.Enabled = true;
+                firstLoad = false;
+            }
         }
 
         protected override bool ProcessCmdKey(ref Message msg, Keys keyData)

@@ -74,6 +74,8 @@ namespace Miridor.Addins.OutlookV2
         private void SentEmail_ItemAdd(object Item)
         {
             Outlook.MailItem m = Item as Outlook.MailItem;
+            // A meeting request or another item that is not a mail is not filed.
+            if (m == null) return;
             // The SaveMails form reads these shared lists, so stale entries from an earlier filing
             // must go before the new mail is added.
             mails.Clear();
@@ -123,16 +125,16 @@ namespace Miridor.Addins.OutlookV2
                 // the case code "A123" and the stored subject "Offer signed ".
                 if (m.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
                 {
-                    string subject = m.Subject.ToString().Substring(0, m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                    string subject = m.Subject.ToString().Substring(0, m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
 
-                    string[] parts = (m.Subject.ToString().Substring((m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim())) + Globals.ThisAddIn.user.refMail.Trim().Length + 1)).Split(' ');
+                    string[] parts = (m.Subject.ToString().Substring(Math.Min(m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, m.Subject.ToString().Length))).Split(' ');
                     // This overwrites the add-in-wide filtered case code, so the last parsed mail
                     // wins. A subject without the marker leaves the previous value in place.
                     Globals.ThisAddIn.filtredAffCode = parts[0];
 
                     // The stored subject keeps only the text before the marker, so the case code
                     // and anything after it are not filed as part of the subject.
-                    emailData.id_mailsubject = m.Subject.ToString().Substring(0, m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                    emailData.id_mailsubject = m.Subject.ToString().Substring(0, m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                 }
                 else
                 {
@@ -334,11 +336,11 @@ namespace Miridor.Addins.OutlookV2
                                     {
                                         if (reportItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                         {
-                                            string subject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
-                                            string[] parts = (reportItem.Subject.ToString().Substring((reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim())) + Globals.ThisAddIn.user.refMail.Trim().Length + 1)).Split(' ');
+                                            string subject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                                            string[] parts = (reportItem.Subject.ToString().Substring(Math.Min(reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, reportItem.Subject.ToString().Length))).Split(' ');
 
                                             Globals.ThisAddIn.filtredAffCode = parts[0];
-                                            emailData.id_mailsubject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                                            emailData.id_mailsubject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                         }
                                         else
                                         {
@@ -401,12 +403,12 @@ namespace Miridor.Addins.OutlookV2
                                     {
                                         if (mailItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                         {
-                                            string subject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                                            string subject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
 
-                                            string[] parts = (mailItem.Subject.ToString().Substring((mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim())) + Globals.ThisAddIn.user.refMail.Trim().Length + 1)).Split(' ');
+                                            string[] parts = (mailItem.Subject.ToString().Substring(Math.Min(mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, mailItem.Subject.ToString().Length))).Split(' ');
 
                                             Globals.ThisAddIn.filtredAffCode = parts[0];
-                                            emailData.id_mailsubject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                                            emailData.id_mailsubject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                         }
                                         else
                                         {
@@ -562,11 +564,11 @@ namespace Miridor.Addins.OutlookV2
                                 {
                                     if (reportItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                     {
-                                        string subject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
-                                        string[] parts = (reportItem.Subject.ToString().Substring((reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim())) + Globals.ThisAddIn.user.refMail.Trim().Length + 1)).Split(' ');
+                                        string subject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                                        string[] parts = (reportItem.Subject.ToString().Substring(Math.Min(reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, reportItem.Subject.ToString().Length))).Split(' ');
 
                                         Globals.ThisAddIn.filtredAffCode = parts[0];
-                                        emailData.id_mailsubject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                                        emailData.id_mailsubject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                     }
                                     else
                                     {
@@ -645,12 +647,12 @@ namespace Miridor.Addins.OutlookV2
                                 {
                                     if (mailItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                     {
-                                        string subject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                                        string subject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
 
-                                        string[] parts = (mailItem.Subject.ToString().Substring((mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim())) + Globals.ThisAddIn.user.refMail.Trim().Length + 1)).Split(' ');
+                                        string[] parts = (mailItem.Subject.ToString().Substring(Math.Min(mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, mailItem.Subject.ToString().Length))).Split(' ');
 
                                         Globals.ThisAddIn.filtredAffCode = parts[0];
-                                        emailData.id_mailsubject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail));
+                                        emailData.id_mailsubject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                     }
                                     else
                                     {

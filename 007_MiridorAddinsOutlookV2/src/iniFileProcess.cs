@@ -85,9 +85,8 @@ namespace Miridor.Addins.OutlookV2
                 }
                 else if (currentDatabase != null)
                 {
-                    // Values containing '=' split into more than two parts and are silently
-                    // ignored, so a password with '=' is never read.
-                    var keyValue = line.Split('=');
+                    // The key ends at the first '=', so a value (a password) may hold '=' too.
+                    var keyValue = line.Split(new[] { '=' }, 2);
                     if (keyValue.Length == 2)
                     {
                         // Keys are matched case-insensitively; unknown keys are skipped.

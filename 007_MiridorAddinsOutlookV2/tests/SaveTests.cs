@@ -105,9 +105,12 @@ namespace Miridor.Addins.OutlookV2.Tests
             timer.Start();
 
             mail.Send();
+            // A subject that ends with the marker names no case.
+            outlook.NewMail("Relance REF:").Send();
 
             timer.Stop();
             Assert.Contains("Réponse |" + code, shown);
+            Assert.Contains(shown, s => s.StartsWith("Relance |"));
         }
     }
 }

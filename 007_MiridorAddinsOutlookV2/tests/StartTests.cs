@@ -20,6 +20,14 @@ namespace Miridor.Addins.OutlookV2.Tests
         }
 
         [Fact]
+        public void PasswordOfTheIniMayHoldAnEqualsSign()
+        {
+            string ini = System.IO.Path.GetTempFileName();
+            System.IO.File.WriteAllLines(ini, new[] { "[Settings]", "DataBase=DatabaseProd", "[DatabaseProd]", "ServerName=srv01", "LogId=avjsmith", "LogPass=a=b" });
+            Assert.Equal("a=b", new ConfigParser(ini).Databases.Single().LogPass);
+        }
+
+        [Fact]
         public void StoreThatDoesNotAnswerGivesNoRibbonAndTheOfflineAlertUntilItIsTurnedOff()
         {
             string url = (string)Registry.GetValue(OutlookHost.GedKey, "url", null);

@@ -517,7 +517,11 @@ namespace Microsoft.Office.Interop.Outlook
             for (int i = 0; i < items.Count; i++) items[i].Index = i + 1;
         }
 
-        public IEnumerator GetEnumerator() => items.ToList().GetEnumerator();
+        /// <summary>Goes through the attachments by position, as Outlook's collection does: one removed meanwhile moves the next back.</summary>
+        public IEnumerator GetEnumerator()
+        {
+            for (int i = 0; i < items.Count; i++) yield return items[i];
+        }
     }
 
     public class Attachment
