@@ -10,14 +10,15 @@ Friend Module DatasetExtension
             Next
 
 
-            Dim header = String.Join(",", hearderList.ToArray.Select(Function(f) String.Format("""{0}""", f)))
+            ' A quote inside a name or a value is doubled, as the reader expects.
+            Dim header = String.Join(",", hearderList.ToArray.Select(Function(f) String.Format("""{0}""", f.Replace("""", """"""))))
             sw.WriteLine(header)
 
             Dim row As String
             For Each dr As Data.DataRow In ds.Tables(0).Rows
                 ' Every value is quoted as text, so 1 and Smith give "1","Smith". A DBNull
                 ' gives "".
-                row = String.Join(",", dr.ItemArray.Select(Function(f) String.Format("""{0}""", f)))
+                row = String.Join(",", dr.ItemArray.Select(Function(f) String.Format("""{0}""", f.ToString.Replace("""", """"""))))
                 sw.WriteLine(row)
 
 

@@ -63,7 +63,10 @@ Public Class FieldsSelector
     Public ReadOnly Property FileName() As String
         Get
             If String.IsNullOrEmpty(_fileName) Then
-                _fileName = IO.Path.GetTempFileName.Replace(".tmp", ".txt")
+                ' GetTempFileName creates the file: it goes, as only its name is kept.
+                Dim tempFile As String = IO.Path.GetTempFileName
+                IO.File.Delete(tempFile)
+                _fileName = tempFile.Replace(".tmp", ".txt")
             End If
             Return _fileName
         End Get
@@ -165,8 +168,8 @@ Public Class FieldsSelector
 
     Private Sub dgFields_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgFields.DoubleClick
         Try
-            ' With no row selected, this throws and the Catch below takes it, so nothing is
-            ' inserted.
+            ' With no row selected, nothing is inserted.
+            If dgFields.SelectedRows.Count = 0 Then Exit Sub
             Dim Row As DataGridViewRow = dgFields.SelectedRows(0)
             If IsNothing(Row) = False Then
                 Dim RowInfo As DataRow = (DirectCast(Row.DataBoundItem, DataRowView)).Row
@@ -181,7 +184,7 @@ Public Class FieldsSelector
             End If
 
         Catch ex As Exception
-            Debugger.Break()
+            MsgBox(ex.Message)
         End Try
     End Sub
 

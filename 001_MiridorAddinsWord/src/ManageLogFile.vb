@@ -16,9 +16,9 @@ Module ManageLogFile
         If Not IsNothing(pNotepad) Then
             If Not pNotepad.HasExited Then
                 pNotepad.Kill()
-                pNotepad.Dispose()
-                pNotepad = Nothing
             End If
+            pNotepad.Dispose()
+            pNotepad = Nothing
         End If
         ' Listeners are closed and cleared only when exactly one is registered. Any other count
         ' leaves them untouched.

@@ -17,8 +17,8 @@ Public Class MergePreview
 
     ''' <summary>
     ''' Holds either the content-block list from FillContent or merge data from GetDatasource and
-    ''' SetDataSource; its meaning depends on which ran last, while CellFormatting and the
-    ''' double-click read it as the content list.
+    ''' SetDataSource; its meaning depends on which ran last, so CellFormatting and the
+    ''' double-click read the content list from the grid.
     ''' </summary>
     Dim Datasource As DataSet
     Private WithEvents dataBindingSource As BindingSource
@@ -182,8 +182,6 @@ Public Class MergePreview
     Public Sub SetDataSource(ByVal ds As DataSet)
         Datasource = ds
         BindDataSource()
-        ' The navigator moves through the records, and the grid shows the current one.
-        dataBindingSource.DataSource = Datasource.Tables(0)
     End Sub
 
     Private Sub BindDataSource()
@@ -191,6 +189,8 @@ Public Class MergePreview
         If Not IsNothing(Datasource) Then
             ' FieldSelection here is the class member, not the local list built in GetDatasource.
             AddEmptyFields(FieldSelection)
+            ' The navigator moves through the records, and the grid shows the current one.
+            If Datasource.Tables.Count > 0 Then dataBindingSource.DataSource = Datasource.Tables(0)
         End If
     End Sub
 
@@ -361,7 +361,7 @@ Public Class MergePreview
                     ' A CONTENT tag with an empty body is replaced with ctt_Content from the first
                     ' row of Datasource, which at this point still holds what was loaded before
                     ' this click.
-                    If matchesTag.Count = 1 And Not String.IsNullOrWhiteSpace(matchesTag.Item(0).ToString) Then
+                    If matchesTag.Count = 1 AndAlso Not String.IsNullOrWhiteSpace(matchesTag.Item(0).ToString) Then
                         tagCmd = "/CMD=CONTENT " & matchesTag.Item(0).ToString
                     Else
                         Dim what As Object = Microsoft.Office.Interop.Word.WdReplace.wdReplaceOne
@@ -431,19 +431,17 @@ Public Class MergePreview
                         .Execute(
                             Replace:=Microsoft.Office.Interop.Word.WdReplace.wdReplaceAll)
                     Else
-                        Dim what As Object = Microsoft.Office.Interop.Word.WdReplace.wdReplaceOne
+                        ' The tag is found and selected, then the selection takes the text.
+                        Dim what As Object = Microsoft.Office.Interop.Word.WdReplace.wdReplaceNone
                         Dim replace As Object = System.Reflection.Missing.Value
                         Globals.ThisAddIn.Application.Selection.Find.ClearFormatting()
                         Globals.ThisAddIn.Application.Selection.Find.Replacement.ClearFormatting()
                         Globals.ThisAddIn.Application.Selection.GoTo(What:=Microsoft.Office.Interop.Word.WdGoToDirection.wdGoToFirst)
-                        With Globals.ThisAddIn.Application.Selection.Range.Find
+                        With Globals.ThisAddIn.Application.Selection.Find
                             .Execute(tagFusion, False, False, False, False, False, True, 1, _
                                      False, replace, CType(what, Microsoft.Office.Interop.Word.WdReplace))
                         End With
                         tagFusion = what
-                        ' WholeStory selects the entire main text, so a result of 250 characters
-                        ' or more takes the place of the whole body, not only the tag.
-                        Globals.ThisAddIn.Application.Selection.WholeStory()
                         Globals.ThisAddIn.Application.Selection.Text = textrep
 
                     End If
@@ -502,18 +500,23 @@ Public Class MergePreview
     End Sub
 
     Private Sub dgPreview_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgPreview.CellFormatting
-        ' After a merge or with the templates of an agenda, Datasource holds no content list.
-        If e.ColumnIndex = 0 AndAlso Datasource.Tables(0).Columns.Contains("ctt_Description") Then
+        ' The content list is the table that the grid shows: after a merge, or with the templates
+        ' of an agenda, the grid shows a record instead.
+        Dim contents As DataTable = TryCast(dgPreview.DataSource, DataTable)
+        If e.ColumnIndex = 0 AndAlso contents IsNot Nothing AndAlso contents.Columns.Contains("ctt_Description") Then
             With dgPreview.Rows(e.RowIndex).Cells(0)
 
-                .ToolTipText = Datasource.Tables(0).Rows(e.RowIndex).Item("ctt_Description").ToString()
+                .ToolTipText = contents.Rows(e.RowIndex).Item("ctt_Description").ToString()
             End With
         End If
     End Sub
 
     Private Sub dgPreview_DoubleClick(sender As Object, e As EventArgs) Handles dgPreview.DoubleClick
+        ' Only a content block of the list that the grid shows is opened.
+        Dim contents As DataTable = TryCast(dgPreview.DataSource, DataTable)
+        If contents Is Nothing OrElse Not contents.Columns.Contains("ctt_ID") Then Exit Sub
         Dim dataview As DataView
-        dataview = New DataView(Datasource.Tables(0))
+        dataview = New DataView(contents)
         ' The hidden id column, index 1, gives a numeric filter such as "ctt_ID=42".
         Dim filtre As String = "ctt_ID=" + dgPreview.SelectedRows(0).Cells(1).Value.ToString()
         dataview.RowFilter = filtre

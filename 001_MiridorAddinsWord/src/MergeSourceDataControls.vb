@@ -12,8 +12,7 @@ Partial Public Class MergeSourceMailingCreditors
         ' Données du contrôle de recherche
         Me.txtAffCode.DataBindings.Add("Text", Me, "affCode")
         txtAffCode.PSName = "PELSAVAN-AFF"
-        ' SysDep is copied only here. A later sysdep change re-queries the case but does not
-        ' update the search control.
+        ' SysDep is copied here, and again on each sysdep change.
         txtAffCode.SysDep = sysdep
         txtAffCode.User = Environment.UserName
 
@@ -119,6 +118,7 @@ Partial Public Class MergeSourceMailingCreditors
         Select Case e.PropertyName
             ' The summary label is refreshed before the data, so both reflect the same case.
             Case "sysdep", "lg", "affCode"
+                txtAffCode.SysDep = sysdep
                 LoadAffaire()
                 LoadData()
             Case "filter", "fieldSelection"
@@ -213,6 +213,7 @@ Partial Public Class MergeSourceMailingParties
     Protected Overrides Sub MergeSourcePropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs)
         Select Case e.PropertyName
             Case "sysdep", "lg", "affCode"
+                txtAffCode.SysDep = sysdep
                 LoadAffaire()
                 LoadData()
             ' There is no filter here, so only fieldSelection triggers a reload on its own.

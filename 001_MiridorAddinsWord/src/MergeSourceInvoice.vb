@@ -221,15 +221,16 @@ Public Class MergeSourceInvoice
         Fac_FileName = GetFileNameForInvoice(sysdep, SysYear, JnlCode, FacCode, facOrigine)
     End Sub
     ''' <summary>
-    ''' This runs on every edit, including the assignment in btOpen_Click. It stores the folder and
-    ''' reloads data, but it does not write to the database.
+    ''' This runs on every edit, including the assignment in btOpen_Click. It stores the folder of
+    ''' a document that exists (not of a path partly typed) and reloads data, but it does not write
+    ''' to the database.
     ''' </summary>
     Private Sub txtFacDoc_TextChanged(sender As System.Object, e As System.EventArgs) Handles txtFacDoc.TextChanged
-        Globals.ThisAddIn(KeyPath) = IO.Path.GetDirectoryName(txtFacDoc.Text)
+        If IO.File.Exists(txtFacDoc.Text) Then Globals.ThisAddIn(KeyPath) = IO.Path.GetDirectoryName(txtFacDoc.Text)
         LoadData()
     End Sub
     Private Sub txtFacDoc_LostFocus(sender As Object, e As System.EventArgs) Handles txtFacDoc.LostFocus
-        Globals.ThisAddIn(KeyPath) = IO.Path.GetDirectoryName(txtFacDoc.Text)
+        If IO.File.Exists(txtFacDoc.Text) Then Globals.ThisAddIn(KeyPath) = IO.Path.GetDirectoryName(txtFacDoc.Text)
         ' The choices are saved before LoadData, so the reloaded merge data includes them.
         FactureFormSetData()
         LoadData()

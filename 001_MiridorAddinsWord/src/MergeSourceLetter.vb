@@ -108,6 +108,8 @@ Public Class MergeSourceLetter
             ' and not passed to the caller.
             Select Case e.PropertyName
                 Case "sysdep", "lg"
+                    Me.txtAffCode.SysDep = Me.sysdep
+                    Me.txtCoCode.SysDep = Me.sysdep
                     Me.LoadAffaire()
                     Me.LoadContact()
                     Me.LoadData()

@@ -37,10 +37,12 @@ Public Class MergeSourceMailingContacts
 
         If (Not String.IsNullOrEmpty(textBox.Text)) Then
             Dim AddRowBeforeProcess As Boolean
+            ' The first box filled adds the contacts it finds; each next one keeps those it finds
+            ' among them.
             If isFirstValue Then
-                IsFirstValue = True
                 AddRowBeforeProcess = False
             Else
+                IsFirstValue = True
                 AddRowBeforeProcess = True
             End If
 

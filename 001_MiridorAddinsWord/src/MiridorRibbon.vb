@@ -130,6 +130,7 @@ Public Class PelsaVan
             ' F6 is the Word key that moves keyboard focus between the document and its panes.
             My.Computer.Keyboard.SendKeys("{F6}")
         Catch ex As Exception
+            Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorNormal
             writetrace(ex.Message & vbCrLf & ex.StackTrace)
             MsgBox(ex.Message)
         End Try
@@ -137,14 +138,17 @@ Public Class PelsaVan
 
     ''' <summary>
     ''' Nothing is caught here, so a Nothing pane or an unexpected control type raises an exception
-    ''' to the COM caller.
+    ''' to the COM caller, once the cursor is back.
     ''' </summary>
     Sub Invoice(sysDep As String, sysYear As String, jnlCode As String, ByVal facCode As String) Implements IPelsaVan.Invoice
         Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorWait
-        Dim mp As MergePane = Globals.ThisAddIn.MergeFromMiridor(MergeType.Invoice)
-        Dim msi As MergeSourceInvoice = DirectCast(mp.SplitContainer.Panel1.Controls(0), MergeSourceInvoice)
-        msi.InitializeInvoice(sysDep, sysYear, jnlCode, facCode)
-        Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorNormal
+        Try
+            Dim mp As MergePane = Globals.ThisAddIn.MergeFromMiridor(MergeType.Invoice)
+            Dim msi As MergeSourceInvoice = DirectCast(mp.SplitContainer.Panel1.Controls(0), MergeSourceInvoice)
+            msi.InitializeInvoice(sysDep, sysYear, jnlCode, facCode)
+        Finally
+            Globals.ThisAddIn.Application.System.Cursor = Microsoft.Office.Interop.Word.WdCursorType.wdCursorNormal
+        End Try
         My.Computer.Keyboard.SendKeys("{F6}")
     End Sub
 

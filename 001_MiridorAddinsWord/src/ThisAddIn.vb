@@ -158,8 +158,11 @@ Partial Public NotInheritable Class ThisAddIn
         Get
             If String.IsNullOrEmpty(_dataSourcefileName) Then
                 ' The name is made once and reused until it is set to Nothing or empty.
-                ' GetTempFileName creates a .tmp file; only the .txt name derived from it is kept.
-                _dataSourcefileName = IO.Path.GetTempFileName.Replace(".tmp", ".txt")
+                ' GetTempFileName creates a .tmp file: it goes, as only the .txt name derived from
+                ' it is kept.
+                Dim tempFile As String = IO.Path.GetTempFileName
+                IO.File.Delete(tempFile)
+                _dataSourcefileName = tempFile.Replace(".tmp", ".txt")
             End If
             Return _dataSourcefileName
         End Get
@@ -298,6 +301,7 @@ Partial Public NotInheritable Class ThisAddIn
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
@@ -575,7 +579,7 @@ Partial Public NotInheritable Class ThisAddIn
             pane.Height = 130
             pane.Visible = True
         Catch ex As Exception
-            Stop
+            MsgBox(ex.Message)
         End Try
     End Sub
     Private Sub ShowOpenIntradoc()
@@ -934,7 +938,7 @@ Partial Public NotInheritable Class ThisAddIn
             MsgBox(messageAlert)
 
         Catch ex As Exception
-
+            MsgBox(ex.Message)
         End Try
     End Sub
 #End Region

@@ -67,7 +67,9 @@ Public Class ContentTests
         For Each param In {"FusionScript=True", "Regx={0}.*?{1}", "regxMultiline={0}(.|\n)*?{1}", "AllPartiesBegin=<#LIST", "AllPartiesEnd=#END#>", "FieldsBegin=<<", "FieldsEnd=>>"}
             CabinetParamHelper.SetParam(db, "PelsaVan", param.Split("="c)(0), param.Substring(param.IndexOf("="c) + 1))
         Next
-        Execute("insert into pelsavan.Content (sysDep, us_Code, ctt_Code, ctt_Label, ctt_Content) values ('000', 'nobody', @p0, 'Fin', 'Bien à vous')", code)
+        ' A block of 250 characters or more takes the place of its tag alone.
+        Dim closing = "Bien à vous," & String.Concat(Enumerable.Repeat(" cordialement", 20))
+        Execute("insert into pelsavan.Content (sysDep, us_Code, ctt_Code, ctt_Label, ctt_Content) values ('000', 'nobody', @p0, 'Fin', @p1)", code, closing)
         Dim template = WordHost.Template(Path.Combine(Path.GetTempPath(), "miridor-content", code), "Tags.dotx",
                                          "<#LIST par <<{ MERGEFIELD par1_Nom } ({ MERGEFIELD par1_Code })>> #END#>" & vbCrLf & "<#CONTENT " & code & "#>" & vbCrLf)
         word.Word.Documents.Open(template)
@@ -82,7 +84,7 @@ Public Class ContentTests
         MergeFrom(pane)
         CabinetParamHelper.SetParam(db, "PelsaVan", "FusionScript", "False")
 
-        Assert.Equal("Adverse of " & code & " (D" & code & ")" & vbCr & "Client of " & code & " (C" & code & ")" & vbCrLf & "Bien à vous" & vbCrLf, word.Word.ActiveDocument.Text)
+        Assert.Equal("Adverse of " & code & " (D" & code & ")" & vbCr & "Client of " & code & " (C" & code & ")" & vbCrLf & closing & vbCrLf, word.Word.ActiveDocument.Text)
     End Sub
 
 

@@ -38,6 +38,14 @@ Public Class InvoiceTests
         Raise(freeText, "OnLostFocus", EventArgs.Empty)
         Assert.Equal({template & "|BQ2|Merci"}, Rows("select concat(fac_Document, '|', internal_Bank, '|', fac_FreeText) from Facture where fac_Code = @p0", number).Cast(Of DataRow).Select(Function(r) CStr(r(0))))
         Assert.Equal("2026_VEN_" & number, CType(pane.MergeSourceControl, MergeSourceInvoice).Fac_FileName)
+        ' A document path cleared or partly typed is no folder of the invoices.
+        Dim document = Find(Of TextBox)(pane, "txtFacDoc")
+        document.Text = ""
+        document.Text = "/tm"
+        Raise(document, "OnLostFocus", EventArgs.Empty)
+        Assert.Equal(Path.GetDirectoryName(template), CabinetParamHelper.GetParam(db, "Path", "Path_Invoice"))
+        document.Text = template
+        Raise(document, "OnLostFocus", EventArgs.Empty)
 
         ' The data tree lies in the pane's front container, its client ticked as it is shown.
         Dim tree = Find(Of TreeView)(pane, "tvData")

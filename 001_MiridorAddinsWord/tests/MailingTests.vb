@@ -39,6 +39,10 @@ Public Class MailingTests
         word.Host.Click("btMailingCreditors")
         Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
         Dim search = Find(Of Control)(pane, "txtAffCode")
+        ' The case is searched in the department of the pane, also once it changes.
+        pane.MergeSourceControl.sysdep = "001"
+        Assert.Equal("001", CType(search, TopSystem.Windows.Forms.Search).SysDep)
+        pane.MergeSourceControl.sysdep = "000"
         search.Text = code
         Raise(search, "OnValidating", New ComponentModel.CancelEventArgs())
         Dim tree = Find(Of TreeView)(pane, "tvData")
@@ -60,6 +64,8 @@ Public Class MailingTests
 
         word.Host.Click("btMailingContacts")
         Dim pane = CType(word.AddIn.PelsaVanPane.Control, MergePane)
+        ' Both boxes filled: the contacts that both find.
+        Find(Of TextBox)(pane, "txtCity").Text = city
         Find(Of TextBox)(pane, "txtFirstName").Text = firstName
         Find(Of Button)(pane, "btOk").PerformClick()
         Dim tree = Find(Of TreeView)(pane, "tvData")
