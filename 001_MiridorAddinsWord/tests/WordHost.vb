@@ -127,22 +127,6 @@ Public Module MergePaneUse
         ClosingMessages(Sub() Find(Of Button)(pane, "btMerge").PerformClick())
     End Sub
 
-    ''' <summary>Runs an action and closes every message box that it shows; gives the number of boxes closed.</summary>
-    Public Function ClosingMessages(action As Action) As Integer
-        Dim closed As New HashSet(Of Form)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
-                    closed.Add(box)
-                    box.Close()
-                Next
-            End Sub
-        timer.Start()
-        action()
-        timer.Stop()
-        Return closed.Count
-    End Function
 
 
 End Module

@@ -75,7 +75,11 @@ Public Class OpenDocTests
             Pump()
 
             Assert.Equal(code, Find(Of Control)(form, "SAffaire").Text)
-            PickFile(form, code, 0)
+            ' A file listed in the store but gone from the disk, clicked last.
+            Execute("insert into Intradoc (aff_code, id_location, id_filename, id_comment, id_outlook, dCreate, dUpdate) values (@p0, @p1, 'Perdu.docx', '', 0, now(), now())",
+                    code, Root & "\" & code & "\Courrier\Sortant\")
+            Dim files = PickFile(form, code, 0)
+            Raise(files, "OnCellClick", New DataGridViewCellEventArgs(1, 1))
             Find(Of Button)(form, "BtAdd").PerformClick()
             Pump()
 

@@ -27,6 +27,13 @@ Public Class SaveMailTests
             Pump()
 
             Assert.Equal(code, Find(Of Control)(form, "Save1.SAffaire").Text)
+            ' A case that the search does not find forbids the save, and leaves the mails alone.
+            Dim search = Find(Of TopSystem.Windows.Forms.Search)(form, "Save1.SAffaire")
+            search.Text = "X" & code
+            Assert.Equal(0, ClosingMessages(Sub() search.validateAffCode()))
+            Assert.False(Find(Of Button)(form, "BtSave").Enabled)
+            search.Text = code
+            search.validateAffCode()
             ' The user confirms the folder of the mails.
             Dim folders = Find(Of System.Windows.Forms.TreeView)(form, "TrvFolders")
             Dim outgoing = folders.SelectedNode
@@ -37,6 +44,13 @@ Public Class SaveMailTests
             Find(Of CheckBox)(form, "cbxAttached").Checked = True
             Find(Of CheckBox)(form.frmListAdv, "cbxPathAttachment").Checked = True
             Pump()
+            ' A tick after a plain click in the mail grid, which selects no row.
+            Dim attachments = Find(Of DataGridView)(form.frmListAdv, "DgvAttachements")
+            Find(Of DataGridView)(form.frmListAdv, "DgvMails").ClearSelection()
+            Raise(attachments, "OnCellClick", New DataGridViewCellEventArgs(0, 1))
+            Dim photo = form.frmListAdv.ListMail(0).MailAttachements(1)
+            Assert.True(photo.Selected)
+            photo.Selected = False
             Find(Of Button)(form, "BtSave").PerformClick()
             Pump()
 

@@ -84,6 +84,23 @@ Public Module Store
         Pump()
     End Sub
 
+    ''' <summary>Runs an action and closes every message box that it shows; gives the number of boxes closed.</summary>
+    Public Function ClosingMessages(action As Action) As Integer
+        Dim closed As New HashSet(Of Form)
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each box In Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                    closed.Add(box)
+                    box.Close()
+                Next
+            End Sub
+        timer.Start()
+        action()
+        timer.Stop()
+        Return closed.Count
+    End Function
+
     ''' <summary>
     ''' Runs answer on the first open form of type T as soon as it shows, while the code under test
     ''' waits in its ShowDialog.
