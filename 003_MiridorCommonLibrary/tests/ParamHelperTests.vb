@@ -31,6 +31,25 @@ Public Class ParamHelperTests
     End Sub
 
     <Fact>
+    Public Sub UserParamThatCanNotBeReadGivesTheDefaultAfterTheMessage()
+        Dim db As New Microsoft.Practices.EnterpriseLibrary.Data.Sql.SqlDatabase("Server=localhost;Database=MIRIDOR;User Id=nobody;Password=wrong")
+        Dim messages = 0
+        Dim timer As New Windows.Forms.Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   For Each box In Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).ToList()
+                                       messages += 1
+                                       box.Close()
+                                   Next
+                               End Sub
+        timer.Start()
+        Dim value = UserParamHelper.GetParam(Of Integer)(db, "jsmith", NewKey(), "FilterDaysBefore", 7)
+        timer.Stop()
+
+        Assert.Equal(7, value)
+        Assert.Equal(1, messages)
+    End Sub
+
+    <Fact>
     Public Sub UserParamOfADepartmentIsReadBackByTheStringOverloads()
         Dim db = TestDb.Database()
         Dim section = NewKey()

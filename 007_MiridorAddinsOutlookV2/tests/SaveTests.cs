@@ -55,6 +55,7 @@ namespace Miridor.Addins.OutlookV2.Tests
             outlook.Outlook.ActiveExplorer().Select(outlook.NewMail("Rendez-vous REF: " + code + " x"));
             var totals = new List<string>();
             int linesAfterDelete = -1;
+            bool enabledAfterFailedLookup = false;
 
             OutlookHost.WhenShown<SaveMails>(dialog =>
             {
@@ -62,6 +63,10 @@ namespace Miridor.Addins.OutlookV2.Tests
                 OutlookHost.WhenShown<Prestation>(services =>
                 {
                     var tariff = OutlookHost.Find<TextBox>(services, "txtPrest");
+                    // A tariff lookup that the web API refuses leaves the form usable.
+                    tariff.Text = "TAR/" + code;
+                    try { OutlookHost.Raise(tariff, "OnLostFocus", System.EventArgs.Empty); } catch (System.Reflection.TargetInvocationException) { }
+                    enabledAfterFailedLookup = services.Enabled;
                     tariff.Text = "TAR" + code;
                     OutlookHost.Raise(tariff, "OnLostFocus", System.EventArgs.Empty);
                     OutlookHost.Find<Button>(services, "btnAdd").PerformClick();
@@ -83,6 +88,7 @@ namespace Miridor.Addins.OutlookV2.Tests
                 outlook.Host.LoadRibbon();
             }
 
+            Assert.True(enabledAfterFailedLookup);
             Assert.Equal(new[] { "50.00" }, totals);
             Assert.Equal(0, linesAfterDelete);
         }
