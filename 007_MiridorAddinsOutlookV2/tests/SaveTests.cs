@@ -109,10 +109,20 @@ namespace Miridor.Addins.OutlookV2.Tests
                 }
             };
             timer.Start();
-
-            mail.Send();
-            // A subject that ends with the marker names no case.
-            outlook.NewMail("Relance REF:").Send();
+            // The user's marker written with a space after it.
+            OutlookHost.Execute("update GedUser set refMail = 'REF: ' where col_Code = 'JSMITH'");
+            outlook.Host.LoadRibbon();
+            try
+            {
+                mail.Send();
+                // A subject that ends with the marker names no case.
+                outlook.NewMail("Relance REF:").Send();
+            }
+            finally
+            {
+                OutlookHost.Execute("update GedUser set refMail = 'REF:' where col_Code = 'JSMITH'");
+                outlook.Host.LoadRibbon();
+            }
 
             timer.Stop();
             Assert.Contains("Réponse |" + code, shown);
