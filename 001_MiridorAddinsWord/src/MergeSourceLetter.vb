@@ -143,13 +143,13 @@ Public Class MergeSourceLetter
     End Sub
 
     Private Sub txtCoCode_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCoCode.Leave
-        ' permet de quitter ce champs et de passer au suivant
+        ' permet de quitter ce champs et de passer au suivant: one Tab, to the next control only
         Dim count As Integer = 0
 
         Do
             My.Computer.Keyboard.SendKeys("{TAB}")
             count += 1
-        Loop While count <= 3
+        Loop While count < 1
 
     End Sub
 
