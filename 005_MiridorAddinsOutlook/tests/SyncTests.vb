@@ -215,6 +215,17 @@ Public Class SyncTests
 
     End Sub
 
+    <Fact>
+    Public Sub ASettingThatTheDialogCanNotShowIsReported()
+        Dim db = TestDb.Database()
+        UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "FilterType", "Weeks")
+        Try
+            Assert.Equal(1, ClosingMessages(Sub() outlook.Host.Click("btSync")))
+        Finally
+            UserParamHelper.SetParam(db, Environment.UserName, "MiridorSync", "FilterType", "Days")
+        End Try
+    End Sub
+
     Private Shared Iterator Function AllNodes(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         For Each node As TreeNode In nodes
             Yield node
