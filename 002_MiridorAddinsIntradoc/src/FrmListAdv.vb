@@ -40,7 +40,6 @@ Public Class FrmListAdv
         ' Closing this window closes every open form of the application, not only the dialogs it
         ' opened.
         Dim AllSubForm As System.Windows.Forms.FormCollection = Application.OpenForms
-        Dim ind As Integer
         If AllSubForm.Count >= 1 Then
             For Each openForm As System.Windows.Forms.Form In AllSubForm.Cast(Of System.Windows.Forms.Form).ToList()
                 openForm.Close()
