@@ -11,7 +11,6 @@ using Newtonsoft.Json.Linq;
 using System.Web;
 using Miridor.Addins.OutlookV2;
 using Microsoft.Office.Tools.Ribbon;
-using smacCreation;
 
 namespace Miridor.Addins.OutlookV2
 {

@@ -1,4 +1,0 @@
-// The namespace that offlineForm.cs uses; nothing of it is called.
-namespace smacCreation
-{
-}
