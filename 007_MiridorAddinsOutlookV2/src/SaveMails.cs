@@ -13,10 +13,10 @@ namespace Miridor.Addins.OutlookV2
     /// <summary>
     /// Files the mails of ThisAddIn.mails, and the attachments of ThisAddIn.mailAttachements that
     /// stay ticked, into a folder of a case of the store: each is written into gedPath, then sent
-    /// to the web API. The case comes from the mail's subject (filtredAffCode) or the search, the
+    /// to the web API. The case comes from the mail's subject (filteredAffCode) or the search, the
     /// folder from the user's default for mails in or out (mode "OI"/"OO") or the folder tree.
     /// When the user enters services, the services form follows. Also the add-in's log (the file
-    /// that Log2 writes).
+    /// that Log writes).
     /// </summary>
     public partial class SaveMails : Form
     {
@@ -59,7 +59,7 @@ namespace Miridor.Addins.OutlookV2
 
             lstMails.Items.AddRange(addIn.mails.Select(m => (object)m.id_mailsubject).ToArray());
             foreach (MailAttachement attachement in addIn.mailAttachements) lstAttachments.Items.Add(attachement.attachement, attachement.toSave);
-            txtAffaire.Text = addIn.filtredAffCode;
+            txtAffaire.Text = addIn.filteredAffCode;
             txtFolder.Text = (addIn.mode == "OI" ? addIn.user.defaultOutlookInTree : addIn.user.defaultOutlookOutTree) ?? string.Empty;
             txtComment.Text = addIn.comment;
 
@@ -131,7 +131,7 @@ namespace Miridor.Addins.OutlookV2
             }
         }
 
-        public static void Log(string message) => Globals.ThisAddIn.Log2(message);
+        public static void Log(string message) => Globals.ThisAddIn.Log(message);
 
         public static void LogException(Exception ex) => Log(ex.GetType().FullName + ": " + ex.Message + Environment.NewLine + ex.StackTrace);
     }

@@ -29,7 +29,7 @@ namespace Miridor.Addins.OutlookV2
         public string entitydata = string.Empty;
         public string aff_code = string.Empty;
 
-        public string filtredAffCode = string.Empty;
+        public string filteredAffCode = string.Empty;
         public string mode = "OO";
         public string typeEntite = "AFF";
         public List<MailData> mails = new List<MailData>();
@@ -88,25 +88,25 @@ namespace Miridor.Addins.OutlookV2
             emailData.id_mailto = "";
             if (m.To != null)
             {
-                emailData.id_mailto = m.To.ToString();
+                emailData.id_mailto = m.To;
             }
 
             emailData.id_mailcc = "";
             if (m.CC != null)
             {
-                emailData.id_mailcc = m.CC.ToString();
+                emailData.id_mailcc = m.CC;
             }
 
             emailData.id_mailbcc = "";
             if (m.BCC != null)
             {
-                emailData.id_mailbcc = m.BCC.ToString();
+                emailData.id_mailbcc = m.BCC;
             }
 
             emailData.id_mailsendername = "";
             if (m.Sender != null && m.Sender.Name != null)
             {
-                emailData.id_mailsendername = m.Sender.Name.ToString();
+                emailData.id_mailsendername = m.Sender.Name;
             }
 
             emailData.id_mailsenderemailaddress = "";
@@ -123,22 +123,21 @@ namespace Miridor.Addins.OutlookV2
                 // after the last occurrence of the marker, skipping one separator character. For
                 // example, with marker "REF:" the subject "Offer signed REF: A123 follow-up" gives
                 // the case code "A123" and the stored subject "Offer signed ".
-                if (m.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
+                if (m.Subject.Contains(Globals.ThisAddIn.user.refMail.Trim()))
                 {
-                    string subject = m.Subject.ToString().Substring(0, m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
 
-                    string[] parts = (m.Subject.ToString().Substring(Math.Min(m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, m.Subject.ToString().Length))).Split(' ');
+                    string[] parts = (m.Subject.Substring(Math.Min(m.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, m.Subject.Length))).Split(' ');
                     // This overwrites the add-in-wide filtered case code, so the last parsed mail
                     // wins. A subject without the marker leaves the previous value in place.
-                    Globals.ThisAddIn.filtredAffCode = parts[0];
+                    Globals.ThisAddIn.filteredAffCode = parts[0];
 
                     // The stored subject keeps only the text before the marker, so the case code
                     // and anything after it are not filed as part of the subject.
-                    emailData.id_mailsubject = m.Subject.ToString().Substring(0, m.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                    emailData.id_mailsubject = m.Subject.Substring(0, m.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                 }
                 else
                 {
-                    emailData.id_mailsubject = m.Subject.ToString();
+                    emailData.id_mailsubject = m.Subject;
                 }
 
             }
@@ -166,27 +165,25 @@ namespace Miridor.Addins.OutlookV2
                     // The extension includes the leading dot and is lowercased, so "Report.PDF"
                     // matches ".pdf". Attachments with any other extension are left out of the
                     // filing list.
-                    if (Path.GetExtension(att.FileName).ToString().ToLower() == ".doc" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".docx" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".xls" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".xlsx" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".ppt" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".pptx" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".pdf" ||
-                        Path.GetExtension(att.FileName).ToString().ToLower() == ".msg" ||
+                    if (Path.GetExtension(att.FileName).ToLower() == ".doc" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".docx" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".xls" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".xlsx" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".ppt" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".pptx" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".pdf" ||
+                        Path.GetExtension(att.FileName).ToLower() == ".msg" ||
                         Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg" ||
                         Path.GetExtension(att.FileName).ToLower().Trim() == ".png" ||
-                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg" ||
-                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpeg" ||
-                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg"
+                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpeg"
                         )
                     {
                         // The live Outlook attachment is kept with the entry so the save form can
                         // write it out later. The path stays empty until then.
                         MailAttachement attachement = new MailAttachement
                         {
-                            attachement = att.FileName.ToString(),
-                            ext = Path.GetExtension(att.FileName).ToString().ToLower(),
+                            attachement = att.FileName,
+                            ext = Path.GetExtension(att.FileName).ToLower(),
                             toSave = true,
                             path = "",
                             att = att
@@ -292,7 +289,7 @@ namespace Miridor.Addins.OutlookV2
                         // The sent-or-received mode is decided by the folder name, compared in
                         // lowercase, so any name added to this list must be written in lowercase.
                         // "OO" marks sent mail and "OI" marks received mail.
-                        string currentFolderName = explorer.CurrentFolder.Name.ToString().ToLower();
+                        string currentFolderName = explorer.CurrentFolder.Name.ToLower();
                         if (currentFolderName == "éléments envoyés" || currentFolderName == "sent" || currentFolderName == "eléments envoyés" || currentFolderName == "messages envoyés" || currentFolderName == "sent items" || currentFolderName == "verzonden items" || currentFolderName == "Verzonden items")
                         {
                             Globals.ThisAddIn.mode = "OO";
@@ -334,17 +331,16 @@ namespace Miridor.Addins.OutlookV2
                                     emailData.id_mailsubject = "";
                                     if (reportItem.Subject != null)
                                     {
-                                        if (reportItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
+                                        if (reportItem.Subject.Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                         {
-                                            string subject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
-                                            string[] parts = (reportItem.Subject.ToString().Substring(Math.Min(reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, reportItem.Subject.ToString().Length))).Split(' ');
+                                            string[] parts = (reportItem.Subject.Substring(Math.Min(reportItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, reportItem.Subject.Length))).Split(' ');
 
-                                            Globals.ThisAddIn.filtredAffCode = parts[0];
-                                            emailData.id_mailsubject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                                            Globals.ThisAddIn.filteredAffCode = parts[0];
+                                            emailData.id_mailsubject = reportItem.Subject.Substring(0, reportItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                         }
                                         else
                                         {
-                                            emailData.id_mailsubject = reportItem.Subject.ToString();
+                                            emailData.id_mailsubject = reportItem.Subject;
                                         }
 
 
@@ -371,25 +367,25 @@ namespace Miridor.Addins.OutlookV2
                                     SaveMails.Log("explorer Outlook - etape 4  is mailItem 2");
                                     if (mailItem.To != null)
                                     {
-                                        emailData.id_mailto = mailItem.To.ToString();
+                                        emailData.id_mailto = mailItem.To;
                                     }
 
                                     emailData.id_mailcc = "";
                                     if (mailItem.CC != null)
                                     {
-                                        emailData.id_mailcc = mailItem.CC.ToString();
+                                        emailData.id_mailcc = mailItem.CC;
                                     }
 
                                     emailData.id_mailbcc = "";
                                     if (mailItem.BCC != null)
                                     {
-                                        emailData.id_mailbcc = mailItem.BCC.ToString();
+                                        emailData.id_mailbcc = mailItem.BCC;
                                     }
 
                                     emailData.id_mailsendername = "";
                                     if (mailItem.Sender != null && mailItem.Sender.Name != null)
                                     {
-                                        emailData.id_mailsendername = mailItem.Sender.Name.ToString();
+                                        emailData.id_mailsendername = mailItem.Sender.Name;
                                     }
 
                                     emailData.id_mailsenderemailaddress = "";
@@ -401,18 +397,17 @@ namespace Miridor.Addins.OutlookV2
                                     emailData.id_mailsubject = "";
                                     if (mailItem.Subject != null)
                                     {
-                                        if (mailItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
+                                        if (mailItem.Subject.Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                         {
-                                            string subject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
 
-                                            string[] parts = (mailItem.Subject.ToString().Substring(Math.Min(mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, mailItem.Subject.ToString().Length))).Split(' ');
+                                            string[] parts = (mailItem.Subject.Substring(Math.Min(mailItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, mailItem.Subject.Length))).Split(' ');
 
-                                            Globals.ThisAddIn.filtredAffCode = parts[0];
-                                            emailData.id_mailsubject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                                            Globals.ThisAddIn.filteredAffCode = parts[0];
+                                            emailData.id_mailsubject = mailItem.Subject.Substring(0, mailItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                         }
                                         else
                                         {
-                                            emailData.id_mailsubject = mailItem.Subject.ToString();
+                                            emailData.id_mailsubject = mailItem.Subject;
                                         }
 
                                     }
@@ -453,40 +448,39 @@ namespace Miridor.Addins.OutlookV2
                                             {
                                                 try
                                                 {
-                                                    SaveMails.Log("Attachment trouvé - Nom: " + att.FileName.ToString());
+                                                    SaveMails.Log("Attachment trouvé - Nom: " + att.FileName);
                                                     SaveMails.Log("Attachment - DisplayName: " + att.DisplayName);
                                                     SaveMails.Log("Attachment - Type: " + att.Type.ToString());
                                                     SaveMails.Log("Attachment - Size: " + att.Size.ToString());
 
-                                                    if (Path.GetExtension(att.FileName).ToString().ToLower() == ".doc" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".docx" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".xls" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".xlsx" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".ppt" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".pptx" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".pdf" ||
-                                                        Path.GetExtension(att.FileName).ToString().ToLower() == ".msg" ||
+                                                    if (Path.GetExtension(att.FileName).ToLower() == ".doc" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".docx" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".xls" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".xlsx" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".ppt" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".pptx" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".pdf" ||
+                                                        Path.GetExtension(att.FileName).ToLower() == ".msg" ||
                                                         Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg" ||
                                                         Path.GetExtension(att.FileName).ToLower().Trim() == ".png" ||
-                                                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpeg" ||
-                                                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg"
+                                                        Path.GetExtension(att.FileName).ToLower().Trim() == ".jpeg"
                                                         )
                                                     {
                                                         MailAttachement attachement = new MailAttachement
                                                         {
-                                                            attachement = att.FileName.ToString(),
-                                                            ext = Path.GetExtension(att.FileName).ToString().ToLower(),
+                                                            attachement = att.FileName,
+                                                            ext = Path.GetExtension(att.FileName).ToLower(),
                                                             toSave = true,
                                                             path = "",
                                                             att = att
                                                         };
 
                                                         mailAttachements.Add(attachement);
-                                                        SaveMails.Log("Attachment ajouté à la liste: " + att.FileName.ToString());
+                                                        SaveMails.Log("Attachment ajouté à la liste: " + att.FileName);
                                                     }
                                                     else
                                                     {
-                                                        SaveMails.Log("Attachment ignoré (extension non supportée): " + att.FileName.ToString() + " - Extension: " + Path.GetExtension(att.FileName).ToString().ToLower());
+                                                        SaveMails.Log("Attachment ignoré (extension non supportée): " + att.FileName + " - Extension: " + Path.GetExtension(att.FileName).ToLower());
                                                     }
                                                 }
                                                 catch (System.Runtime.InteropServices.COMException comEx)
@@ -562,17 +556,16 @@ namespace Miridor.Addins.OutlookV2
                                 emailData.id_mailsubject = "";
                                 if (reportItem.Subject != null)
                                 {
-                                    if (reportItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
+                                    if (reportItem.Subject.Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                     {
-                                        string subject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
-                                        string[] parts = (reportItem.Subject.ToString().Substring(Math.Min(reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, reportItem.Subject.ToString().Length))).Split(' ');
+                                        string[] parts = (reportItem.Subject.Substring(Math.Min(reportItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, reportItem.Subject.Length))).Split(' ');
 
-                                        Globals.ThisAddIn.filtredAffCode = parts[0];
-                                        emailData.id_mailsubject = reportItem.Subject.ToString().Substring(0, reportItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                                        Globals.ThisAddIn.filteredAffCode = parts[0];
+                                        emailData.id_mailsubject = reportItem.Subject.Substring(0, reportItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                     }
                                     else
                                     {
-                                        emailData.id_mailsubject = reportItem.Subject.ToString();
+                                        emailData.id_mailsubject = reportItem.Subject;
                                     }
 
 
@@ -598,7 +591,7 @@ namespace Miridor.Addins.OutlookV2
                                 // folder shown in the explorer does not decide it.
                                 Outlook.Folder rootFolder = mailItem.Parent;
 
-                                string folderName = rootFolder.Name.ToString().ToLower();
+                                string folderName = rootFolder.Name.ToLower();
                                 if (folderName == "éléments envoyés" || folderName == "sent" || folderName == "eléments envoyés" || folderName == "messages envoyés" || folderName == "sent items" || folderName == "verzonden items" || folderName == "Verzonden items")
                                 {
                                     Globals.ThisAddIn.mode = "OO";
@@ -615,25 +608,25 @@ namespace Miridor.Addins.OutlookV2
                                 emailData.id_mailto = "";
                                 if (mailItem.To != null)
                                 {
-                                    emailData.id_mailto = mailItem.To.ToString();
+                                    emailData.id_mailto = mailItem.To;
                                 }
 
                                 emailData.id_mailcc = "";
                                 if (mailItem.CC != null)
                                 {
-                                    emailData.id_mailcc = mailItem.CC.ToString();
+                                    emailData.id_mailcc = mailItem.CC;
                                 }
 
                                 emailData.id_mailbcc = "";
                                 if (mailItem.BCC != null)
                                 {
-                                    emailData.id_mailbcc = mailItem.BCC.ToString();
+                                    emailData.id_mailbcc = mailItem.BCC;
                                 }
 
                                 emailData.id_mailsendername = "";
                                 if (mailItem.Sender != null && mailItem.Sender.Name != null)
                                 {
-                                    emailData.id_mailsendername = mailItem.Sender.Name.ToString();
+                                    emailData.id_mailsendername = mailItem.Sender.Name;
                                 }
 
                                 emailData.id_mailsenderemailaddress = "";
@@ -645,18 +638,17 @@ namespace Miridor.Addins.OutlookV2
                                 emailData.id_mailsubject = "";
                                 if (mailItem.Subject != null)
                                 {
-                                    if (mailItem.Subject.ToString().Contains(Globals.ThisAddIn.user.refMail.Trim()))
+                                    if (mailItem.Subject.Contains(Globals.ThisAddIn.user.refMail.Trim()))
                                     {
-                                        string subject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
 
-                                        string[] parts = (mailItem.Subject.ToString().Substring(Math.Min(mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, mailItem.Subject.ToString().Length))).Split(' ');
+                                        string[] parts = (mailItem.Subject.Substring(Math.Min(mailItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()) + Globals.ThisAddIn.user.refMail.Trim().Length + 1, mailItem.Subject.Length))).Split(' ');
 
-                                        Globals.ThisAddIn.filtredAffCode = parts[0];
-                                        emailData.id_mailsubject = mailItem.Subject.ToString().Substring(0, mailItem.Subject.ToString().LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
+                                        Globals.ThisAddIn.filteredAffCode = parts[0];
+                                        emailData.id_mailsubject = mailItem.Subject.Substring(0, mailItem.Subject.LastIndexOf(Globals.ThisAddIn.user.refMail.Trim()));
                                     }
                                     else
                                     {
-                                        emailData.id_mailsubject = mailItem.Subject.ToString();
+                                        emailData.id_mailsubject = mailItem.Subject;
                                     }
 
                                 }
@@ -691,40 +683,39 @@ namespace Miridor.Addins.OutlookV2
                                         {
                                             try
                                             {
-                                                SaveMails.Log("Attachment trouvé - Nom: " + att.FileName.ToString());
+                                                SaveMails.Log("Attachment trouvé - Nom: " + att.FileName);
                                                 SaveMails.Log("Attachment - DisplayName: " + att.DisplayName);
                                                 SaveMails.Log("Attachment - Type: " + att.Type.ToString());
                                                 SaveMails.Log("Attachment - Size: " + att.Size.ToString());
 
-                                                if (Path.GetExtension(att.FileName).ToString().ToLower() == ".doc" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".docx" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".xls" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".xlsx" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".ppt" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".pptx" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".pdf" ||
-                                                    Path.GetExtension(att.FileName).ToString().ToLower() == ".msg" ||
+                                                if (Path.GetExtension(att.FileName).ToLower() == ".doc" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".docx" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".xls" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".xlsx" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".ppt" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".pptx" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".pdf" ||
+                                                    Path.GetExtension(att.FileName).ToLower() == ".msg" ||
                                                     Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg" ||
                                                     Path.GetExtension(att.FileName).ToLower().Trim() == ".png" ||
-                                                    Path.GetExtension(att.FileName).ToLower().Trim() == ".jpeg" ||
-                                                    Path.GetExtension(att.FileName).ToLower().Trim() == ".jpg"
+                                                    Path.GetExtension(att.FileName).ToLower().Trim() == ".jpeg"
                                                     )
                                                 {
                                                     MailAttachement attachement = new MailAttachement
                                                     {
-                                                        attachement = att.FileName.ToString(),
-                                                        ext = Path.GetExtension(att.FileName).ToString().ToLower(),
+                                                        attachement = att.FileName,
+                                                        ext = Path.GetExtension(att.FileName).ToLower(),
                                                         toSave = true,
                                                         path = "",
                                                         att = att
                                                     };
 
                                                     mailAttachements.Add(attachement);
-                                                    SaveMails.Log("Attachment ajouté à la liste: " + att.FileName.ToString());
+                                                    SaveMails.Log("Attachment ajouté à la liste: " + att.FileName);
                                                 }
                                                 else
                                                 {
-                                                    SaveMails.Log("Attachment ignoré (extension non supportée): " + att.FileName.ToString() + " - Extension: " + Path.GetExtension(att.FileName).ToString().ToLower());
+                                                    SaveMails.Log("Attachment ignoré (extension non supportée): " + att.FileName + " - Extension: " + Path.GetExtension(att.FileName).ToLower());
                                                 }
                                             }
                                             catch (System.Runtime.InteropServices.COMException comEx)
@@ -867,10 +858,10 @@ namespace Miridor.Addins.OutlookV2
                     token = tokenValue as string;
                 }
 
-                object xUrlValue = key.GetValue("url");
-                if (xUrlValue != null)
+                object urlValue = key.GetValue("url");
+                if (urlValue != null)
                 {
-                    smacUrl = xUrlValue as string;
+                    smacUrl = urlValue as string;
                 }
             }
 
@@ -940,7 +931,7 @@ namespace Miridor.Addins.OutlookV2
         /// on disk even if Outlook ends abruptly. A write failure shows a message box each time it
         /// happens.
         /// </summary>
-        public void Log2(string message)
+        public void Log(string message)
         {
             try
             {
@@ -965,8 +956,7 @@ namespace Miridor.Addins.OutlookV2
         /// </summary>
         private void InternalStartup()
         {
-            // Startup and shutdown handlers are wired here. Startup itself is defined in another
-            // part of this partial class.
+            // Startup and shutdown handlers are wired here.
             this.Startup += new System.EventHandler(ThisAddIn_Startup);
             this.Shutdown += new System.EventHandler(ThisAddIn_Shutdown);
         }

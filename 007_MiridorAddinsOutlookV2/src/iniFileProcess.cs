@@ -144,7 +144,7 @@ namespace Miridor.Addins.OutlookV2
         /// Ping-based check; a host that blocks ICMP reports unavailable even when the server is
         /// up.
         /// </summary>
-        public bool IsServerAvailableBis()
+        public bool IsServerReachableByPing()
         {
             if (string.IsNullOrEmpty(DefaultServerName))
             {
