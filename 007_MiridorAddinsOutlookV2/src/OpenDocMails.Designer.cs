@@ -109,7 +109,7 @@ namespace Miridor.Addins.OutlookV2
             this.intradocTree.Name = "intradocTree";
             this.intradocTree.Size = new System.Drawing.Size(333, 532);
             this.intradocTree.TabIndex = 25;
-            this.intradocTree.DrawNode += new System.Windows.Forms.DrawTreeNodeEventHandler(this.intradocTree_DrawNode_1);
+            this.intradocTree.DrawNode += new System.Windows.Forms.DrawTreeNodeEventHandler(this.intradocTree_DrawNode);
             this.intradocTree.AfterSelect += new System.Windows.Forms.TreeViewEventHandler(this.intradocTree_AfterSelect);
             // 
             // dgvFilesGed

@@ -93,17 +93,17 @@ namespace Miridor.Addins.OutlookV2
                 var jsonObj = JObject.Parse(converttojsonstr);
                 foreach (var jsontok in jsonObj.GetValue("tree"))
                 {
-                    var className = (JObject)jsontok;
-                    string nbDoc = className.GetValue("NbDoc").ToString();
+                    var folder = (JObject)jsontok;
+                    string nbDoc = folder.GetValue("NbDoc").ToString();
                     var tn = new TreeNode();
                     // The node Name holds the folder Code. addtree and getDefaultTreeAff locate
                     // nodes by this key with Nodes.Find.
-                    tn.Name = className.GetValue("Code").ToString();
-                    tn.Text = (className.GetValue("Lib").ToString() + (nbDoc == "0" ? "" : "(" + nbDoc + ")"));
+                    tn.Name = folder.GetValue("Code").ToString();
+                    tn.Text = (folder.GetValue("Lib").ToString() + (nbDoc == "0" ? "" : "(" + nbDoc + ")"));
                     intradocTree.Nodes.Add(tn);
                     // Each root node is added before its children are built, so the Find in
                     // addtree can locate the parent.
-                    addtree(className);
+                    addtree(folder);
                 }
                 intradocTree.EndUpdate();
 
@@ -160,21 +160,19 @@ namespace Miridor.Addins.OutlookV2
         /// </summary>
         private void addtree(JObject item)
         {
-            IEnumerable<JToken> result = item.GetValue("children");
-            if (result != null)
+            if (item.GetValue("children") != null)
             {
                 foreach (var jsontok in item.GetValue("children"))
                 {
-                    var className = (JObject)jsontok;
-                    string nbDoc = className.GetValue("NbDoc").ToString();
+                    var folder = (JObject)jsontok;
+                    string nbDoc = folder.GetValue("NbDoc").ToString();
                     var tn = new TreeNode();
-                    tn.Name = className.GetValue("Code").ToString();
-                    tn.Text = className.GetValue("Lib").ToString() + (nbDoc == "0" ? "" : "(" + nbDoc + ")");
+                    tn.Name = folder.GetValue("Code").ToString();
+                    tn.Text = folder.GetValue("Lib").ToString() + (nbDoc == "0" ? "" : "(" + nbDoc + ")");
                     intradocTree.Nodes.Find(item.GetValue("Code").ToString(),true).First().Nodes.Add(tn);
-                    IEnumerable<JToken> result2 = className.GetValue("children");
-                    if (result2 != null)
+                    if (folder.GetValue("children") != null)
                     {
-                        addtree(className);
+                        addtree(folder);
                     }
                 }
             }
@@ -227,16 +225,16 @@ namespace Miridor.Addins.OutlookV2
                         // dialog with the typed text.
                         if (jsonObj.Count > 0)
                         {
-                            var className = (JObject)jsonObj[0];
+                            var found = (JObject)jsonObj[0];
                             if (this.ddlbEntity.Text.Trim() == "affaire")
                             {
-                                this.txtAffaire.Text = className.GetValue("aff_code").ToString();
-                                this.lblAffName.Text = className.GetValue("aff_name").ToString();
+                                this.txtAffaire.Text = found.GetValue("aff_code").ToString();
+                                this.lblAffName.Text = found.GetValue("aff_name").ToString();
                             }
                             else
                             {
-                                this.txtAffaire.Text = className.GetValue("co_code").ToString();
-                                this.lblAffName.Text = className.GetValue("co_last_name").ToString() + " " + className.GetValue("co_first_name").ToString();
+                                this.txtAffaire.Text = found.GetValue("co_code").ToString();
+                                this.lblAffName.Text = found.GetValue("co_last_name").ToString() + " " + found.GetValue("co_first_name").ToString();
                             }
 
                             Globals.ThisAddIn.aff_code = txtAffaire.Text;
@@ -307,7 +305,7 @@ namespace Miridor.Addins.OutlookV2
         /// Owner-drawn text keeps the selected folder highlighted even when the tree does not have
         /// focus (HideSelection is false).
         /// </summary>
-        private void intradocTree_DrawNode_1(object sender, DrawTreeNodeEventArgs e)
+        private void intradocTree_DrawNode(object sender, DrawTreeNodeEventArgs e)
         {
             // Use the NodeFont if it is not null, otherwise the control's font.
             Font nodeFont = e.Node.NodeFont;
@@ -347,11 +345,11 @@ namespace Miridor.Addins.OutlookV2
             // "Courrier(3)\Entrant(2)" becomes "Courrier\Entrant\".
             if (intradocTree.SelectedNode.FullPath.Contains("("))
             {
-                string[] resultsplit = intradocTree.SelectedNode.FullPath.Split(new string[] { "\\" }, StringSplitOptions.RemoveEmptyEntries);
-                foreach (var reschild in resultsplit)
+                string[] segments = intradocTree.SelectedNode.FullPath.Split(new string[] { "\\" }, StringSplitOptions.RemoveEmptyEntries);
+                foreach (var segment in segments)
                 {
-                    string[] resultsplitchild = reschild.Split(new string[] { "(" }, StringSplitOptions.RemoveEmptyEntries);
-                    path += resultsplitchild[0] + "\\";
+                    string[] parts = segment.Split(new string[] { "(" }, StringSplitOptions.RemoveEmptyEntries);
+                    path += parts[0] + "\\";
                 }
             }
             else
@@ -376,10 +374,10 @@ namespace Miridor.Addins.OutlookV2
                 var jsonObj = JArray.Parse(jsonstr);
                 foreach (var jsontok in jsonObj)
                 {
-                    var className = (JObject)jsontok;
+                    var document = (JObject)jsontok;
                     // Column order is checkbox, name, image, comment, created, updated, ged_Id.
                     // btnAdd_Click reads cells 1 and 6 by index.
-                    dgvFilesGed.Rows.Add(false, (className.GetValue("id_FileName").ToString()), null, (className.GetValue("id_Comment").ToString()), (className.GetValue("dCreate").ToString()), (className.GetValue("dUpdate").ToString()), (className.GetValue("ged_Id").ToString()));
+                    dgvFilesGed.Rows.Add(false, (document.GetValue("id_FileName").ToString()), null, (document.GetValue("id_Comment").ToString()), (document.GetValue("dCreate").ToString()), (document.GetValue("dUpdate").ToString()), (document.GetValue("ged_Id").ToString()));
                 }
             }
         }

@@ -104,14 +104,14 @@ namespace Miridor.Addins.OutlookV2
                 lblTarType.Visible = true;
                 // The method list is editable only when the server sends a lock value other than
                 // "0". A null lock keeps the list disabled.
-                ddlbPrestMethodes.Enabled = (prest.pre_Method_Tarif_Lock == null) ? false : (prest.pre_Method_Tarif_Lock.Trim()=="0") ? false : true;
+                ddlbPrestMethodes.Enabled = prest.pre_Method_Tarif_Lock != null && prest.pre_Method_Tarif_Lock.Trim() != "0";
                 txtNumTarif.Text = prest.pre_Tarif;
-                cbxUrgent.Checked = (prest.pre_Urgent == "Y") ? true : false;
+                cbxUrgent.Checked = prest.pre_Urgent == "Y";
                 // The server sends decimals with a "." separator. Decimal.ToString then shows them
                 // in the current culture, so "2.50" may appear as "2,50".
                 txtNbrUnit.Text = Decimal.Parse(prest.pre_Qty, new System.Globalization.NumberFormatInfo() { NumberDecimalSeparator = "." }).ToString();
                 txtAmount.Text = Decimal.Parse(prest.pre_Amount, new System.Globalization.NumberFormatInfo() { NumberDecimalSeparator = "." }).ToString();
-                cbxFact.Checked = (prest.pre_to_Bill == "Y") ? true : false;
+                cbxFact.Checked = prest.pre_to_Bill == "Y";
             }
         }
         private void getClients()

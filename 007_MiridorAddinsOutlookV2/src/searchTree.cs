@@ -11,13 +11,13 @@ using System.Windows.Forms;
 namespace Miridor.Addins.OutlookV2
 {
     /// <summary>
-    /// Modal picker over a case's document folders; after an OK result, path and ntte hold the
+    /// Modal picker over a case's document folders; after an OK result, path and code hold the
     /// chosen folder's path and code.
     /// </summary>
     public class searchTree : Form
     {
         public string path;
-        public string ntte;
+        public string code;
         private IContainer components;
         private TreeView intradocTree;
         private Button btnSelect;
@@ -25,8 +25,8 @@ namespace Miridor.Addins.OutlookV2
         public searchTree()
         {
             this.path = string.Empty;
-            this.ntte = string.Empty;
-            this.components = (IContainer)null;
+            this.code = string.Empty;
+            this.components = null;
             this.InitializeComponent();
             // Loads the tree from the server inside the constructor, so a failed request or bad
             // JSON throws before the dialog is shown.
@@ -37,25 +37,25 @@ namespace Miridor.Addins.OutlookV2
         {
             if (this.intradocTree.SelectedNode == null)
                 return;
-            string str = string.Empty;
+            string folderPath = string.Empty;
             // Node texts carry a document count as "(n)", so the count is cut from each path
             // segment before the path is returned.
             if (this.intradocTree.SelectedNode.FullPath.Contains("("))
             {
-                foreach (string str2 in this.intradocTree.SelectedNode.FullPath.Split(new string[1] { "\\" }, StringSplitOptions.RemoveEmptyEntries))
+                foreach (string segment in this.intradocTree.SelectedNode.FullPath.Split(new string[1] { "\\" }, StringSplitOptions.RemoveEmptyEntries))
                 {
                     // Keeps the text before the first "(": "Letters(3)\Sent(12)" becomes
                     // "Letters\Sent\". A folder name that itself holds "(" is cut there too.
-                    string[] strArray2 = str2.Split(new string[1] { "(" }, StringSplitOptions.RemoveEmptyEntries);
-                    str = str + strArray2[0] + "\\";
+                    string[] parts = segment.Split(new string[1] { "(" }, StringSplitOptions.RemoveEmptyEntries);
+                    folderPath = folderPath + parts[0] + "\\";
                 }
             }
             else
-                str = this.intradocTree.SelectedNode.FullPath + "\\";
-            this.path = str;
+                folderPath = this.intradocTree.SelectedNode.FullPath + "\\";
+            this.path = folderPath;
             // Node Name holds the server's folder Code, which is also the key addtree uses to find
             // parents.
-            this.ntte = this.intradocTree.SelectedNode.Name;
+            this.code = this.intradocTree.SelectedNode.Name;
             this.DialogResult = DialogResult.OK;
             this.Close();
         }
@@ -71,22 +71,21 @@ namespace Miridor.Addins.OutlookV2
             {
                 client.Headers.Add("x-token", Globals.ThisAddIn.token);
                 byte[] bytes = client.DownloadData(Globals.ThisAddIn.smacUrl + "api/document/tree/" + affcode + "/" + Globals.ThisAddIn.typeEntite);
-                string str = Encoding.UTF8.GetString(bytes);
-                Newtonsoft.Json.Linq.JObject jobject = Newtonsoft.Json.Linq.JObject.Parse(str);
-                Newtonsoft.Json.Linq.JToken jtoken = jobject.GetValue("tree");
-                foreach (Newtonsoft.Json.Linq.JToken obj in (IEnumerable<Newtonsoft.Json.Linq.JToken>)jobject.GetValue("tree"))
+                string json = Encoding.UTF8.GetString(bytes);
+                Newtonsoft.Json.Linq.JObject jobject = Newtonsoft.Json.Linq.JObject.Parse(json);
+                foreach (Newtonsoft.Json.Linq.JToken obj in jobject.GetValue("tree"))
                 {
-                    Newtonsoft.Json.Linq.JObject jobject1 = (Newtonsoft.Json.Linq.JObject)obj;
+                    Newtonsoft.Json.Linq.JObject folder = (Newtonsoft.Json.Linq.JObject)obj;
                     // NbDoc is shown only when it is not "0", so empty folders show no count.
-                    string text = jobject1.GetValue("NbDoc").ToString();
+                    string text = folder.GetValue("NbDoc").ToString();
                     this.intradocTree.Nodes.Add(new TreeNode()
                     {
-                        Name = jobject1.GetValue("Code").ToString(),
-                        Text = jobject1.GetValue("Lib").ToString() + (text != "0" ? "(" + text + ")" : "")
+                        Name = folder.GetValue("Code").ToString(),
+                        Text = folder.GetValue("Lib").ToString() + (text != "0" ? "(" + text + ")" : "")
                     });
                     // Children are attached by searching the whole tree for the parent's Code, so
                     // codes must be unique and the parent must already be added.
-                    this.addtree(jobject1);
+                    this.addtree(folder);
                 }
                 // Sort runs after every node is added; nodes are ordered by their displayed text,
                 // count suffix included.
@@ -103,20 +102,20 @@ namespace Miridor.Addins.OutlookV2
         {
             if (item.GetValue("children") == null)
                 return;
-            foreach (Newtonsoft.Json.Linq.JToken obj in (IEnumerable<Newtonsoft.Json.Linq.JToken>)item.GetValue("children"))
+            foreach (Newtonsoft.Json.Linq.JToken obj in item.GetValue("children"))
             {
-                Newtonsoft.Json.Linq.JObject jobject = (Newtonsoft.Json.Linq.JObject)obj;
-                string text = jobject.GetValue("NbDoc").ToString();
+                Newtonsoft.Json.Linq.JObject child = (Newtonsoft.Json.Linq.JObject)obj;
+                string text = child.GetValue("NbDoc").ToString();
                 TreeNode treeNode = new TreeNode()
                 {
-                    Name = jobject.GetValue("Code").ToString(),
-                    Text = jobject.GetValue("Lib").ToString() + (text != "0" ? "(" + text + ")" : "")
+                    Name = child.GetValue("Code").ToString(),
+                    Text = child.GetValue("Lib").ToString() + (text != "0" ? "(" + text + ")" : "")
                 };
                 // First throws if no node has this Code; with duplicate codes the first match
                 // found gets the child.
-                this.intradocTree.Nodes.Find(item.GetValue("Code").ToString(), true).First<TreeNode>().Nodes.Add(treeNode);
-                if (jobject.GetValue("children") != null)
-                    this.addtree(jobject);
+                this.intradocTree.Nodes.Find(item.GetValue("Code").ToString(), true).First().Nodes.Add(treeNode);
+                if (child.GetValue("children") != null)
+                    this.addtree(child);
             }
         }
 
@@ -129,7 +128,7 @@ namespace Miridor.Addins.OutlookV2
         }
 
         /// <summary>
-        /// Escape closes the dialog without setting DialogResult OK, so path and ntte stay empty.
+        /// Escape closes the dialog without setting DialogResult OK, so path and code stay empty.
         /// </summary>
         protected override bool ProcessCmdKey(ref Message msg, Keys keyData)
         {
@@ -147,19 +146,19 @@ namespace Miridor.Addins.OutlookV2
         {
             if (this.intradocTree.SelectedNode == null)
                 return;
-            string str = string.Empty;
+            string folderPath = string.Empty;
             if (this.intradocTree.SelectedNode.FullPath.Contains("("))
             {
-                foreach (string str2 in this.intradocTree.SelectedNode.FullPath.Split(new string[1] { "\\" }, StringSplitOptions.RemoveEmptyEntries))
+                foreach (string segment in this.intradocTree.SelectedNode.FullPath.Split(new string[1] { "\\" }, StringSplitOptions.RemoveEmptyEntries))
                 {
-                    string[] strArray2 = str2.Split(new string[1] { "(" }, StringSplitOptions.RemoveEmptyEntries);
-                    str = str + strArray2[0] + "\\";
+                    string[] parts = segment.Split(new string[1] { "(" }, StringSplitOptions.RemoveEmptyEntries);
+                    folderPath = folderPath + parts[0] + "\\";
                 }
             }
             else
-                str = this.intradocTree.SelectedNode.FullPath + "\\";
-            this.path = str;
-            this.ntte = this.intradocTree.SelectedNode.Name;
+                folderPath = this.intradocTree.SelectedNode.FullPath + "\\";
+            this.path = folderPath;
+            this.code = this.intradocTree.SelectedNode.Name;
             this.DialogResult = DialogResult.OK;
             this.Close();
         }
@@ -192,8 +191,8 @@ namespace Miridor.Addins.OutlookV2
             this.AutoScaleDimensions = new SizeF(6f, 13f);
             this.AutoScaleMode = AutoScaleMode.Font;
             this.ClientSize = new Size(276, 497);
-            this.Controls.Add((Control)this.btnSelect);
-            this.Controls.Add((Control)this.intradocTree);
+            this.Controls.Add(this.btnSelect);
+            this.Controls.Add(this.intradocTree);
             this.Name = nameof(searchTree);
             this.Text = "Arboressance";
             this.Load += new EventHandler(this.searchTree_Load);
