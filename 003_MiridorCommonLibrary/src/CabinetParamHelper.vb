@@ -69,7 +69,7 @@ Public Class CabinetParamHelper
         Catch ex As System.Exception
             ' Errors are shown to the user and not rethrown. The conversion below still runs on
             ' whatever val holds at that point.
-            MsgBox(ex.Message + Chr(13) + Chr(10) + ex.StackTrace)
+            MsgBox(ex.Message + vbCrLf + ex.StackTrace)
         End Try
         ' This conversion sits outside the Try, so a value that cannot become T throws to the
         ' caller, for example "abc" requested as Integer.
@@ -107,7 +107,7 @@ Public Class CabinetParamHelper
                 End If
             End If
         Catch ex As System.Exception
-            MsgBox(ex.Message + Chr(13) + Chr(10) + ex.StackTrace)
+            MsgBox(ex.Message + vbCrLf + ex.StackTrace)
         End Try
         Return Convert.ChangeType(val, GetType(T))
     End Function
@@ -140,7 +140,7 @@ Public Class CabinetParamHelper
             db.ExecuteScalar(sqlCmd)
         Catch ex As System.Exception
             paramSet = False
-            MsgBox(ex.Message + Chr(13) + Chr(10) + ex.StackTrace)
+            MsgBox(ex.Message + vbCrLf + ex.StackTrace)
         End Try
 
         Return paramSet
@@ -160,7 +160,7 @@ Public Class CabinetParamHelper
             db.ExecuteScalar(sqlCmd)
         Catch ex As System.Exception
             paramSet = False
-            MsgBox(ex.Message + Chr(13) + Chr(10) + ex.StackTrace)
+            MsgBox(ex.Message + vbCrLf + ex.StackTrace)
         End Try
 
         Return paramSet

@@ -30,8 +30,6 @@ Public Module CommonInfoIntradoc
             _Lg = lg
             Dim Message As String = String.Empty
             If Message Is String.Empty Then
-                Dim MySqlConn As New SqlConnection
-                Dim MySqlCmd As New SqlCommand
                 Dim sqlQuery As String = "[dbo].[sp_PortalTopMessage]"
                 Dim cmd As SqlCommand = _Db.GetStoredProcCommand(sqlQuery)
                 _Db.AddInParameter(cmd, "@AppCode", DbType.String, "000")
@@ -48,7 +46,6 @@ Public Module CommonInfoIntradoc
             End If
 
         Catch ex As Exception
-            Dim sw As New StringWriter
             Dim msg As String = String.Format(" {0} : {1}     -      {2} ", ex.Message, Now.ToString("dd/MM/yy HH:mm:ss"), ex.StackTrace)
 
             System.Windows.Forms.MessageBox.Show(msg)
@@ -80,16 +77,12 @@ Public Module CommonInfoIntradoc
     Sub TranslateSubControlPanel(ByVal c As TableLayoutPanel)
 
 
-        Dim col As Integer = c.ColumnCount, row As Integer = c.RowCount
-
-
         Dim controlsTypeArray() As String = {"Button", "Label", "CheckBox", "TableLayoutPanel"}
         ' Matching is by exact type name, so subclasses of these four types are not translated.
-        Dim conCol = (From cc As Control In c.Controls Where controlsTypeArray.Contains(cc.GetType.Name.ToString)).Select(Function(cc) cc)
+        Dim conCol = (From cc As Control In c.Controls Where controlsTypeArray.Contains(cc.GetType.Name))
 
         For Each conT As Control In conCol
-            If controlsTypeArray.Contains(conT.GetType.Name.ToString) Then
-                Dim cellPos As TableLayoutPanelCellPosition = c.GetCellPosition(conT)
+            If controlsTypeArray.Contains(conT.GetType.Name) Then
                 ' A TableLayoutPanel with no children has its own Text translated instead.
                 If conT.HasChildren And conT.GetType.Name = "TableLayoutPanel" Then
                     TranslateSubControlPanel(CType(conT, TableLayoutPanel))
@@ -97,7 +90,7 @@ Public Module CommonInfoIntradoc
                     ' The key here uses "_Control" and the short type name, while
                     ' TranslateControls uses "Control" and the full type name, so the two paths
                     ' look up different keys. The current text is sent as the default.
-                    conT.Text = TopMessageV2(_Db, _FormName & "_Control", conT.GetType.Name.ToString, conT.Name, _Lg, conT.Text, "TopPortal")
+                    conT.Text = TopMessageV2(_Db, _FormName & "_Control", conT.GetType.Name, conT.Name, _Lg, conT.Text, "TopPortal")
                 End If
             End If
         Next

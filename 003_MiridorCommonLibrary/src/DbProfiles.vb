@@ -77,7 +77,7 @@ Public Class DbProfiles
     ''' Every get reads the "DataBase" key of [Settings] from the ini file and every set writes it,
     ''' so the chosen default lasts across runs.
     ''' </summary>
-    Private Property _defaultdbProfile() As String
+    Private Property SavedDefaultDbProfileName() As String
         Get
             Return IniHelper.Read(IniFile.Path, "Settings", "DataBase")
         End Get
@@ -93,17 +93,17 @@ Public Class DbProfiles
     ''' </summary>
     Default ReadOnly Property DefaultDbProfileName(ByVal showProfiles As Boolean) As String
         Get
-            If String.IsNullOrEmpty(_defaultdbProfile) Then
+            If String.IsNullOrEmpty(SavedDefaultDbProfileName) Then
                 Select Case Me.Count
                     Case 1
-                        _defaultdbProfile = Me.Item(0).Name
+                        SavedDefaultDbProfileName = Me.Item(0).Name
                     Case Is > 1
                         ChooseDbProfile()
                 End Select
             ElseIf showProfiles And Me.Count > 1 Then
                 ChooseDbProfile()
             End If
-            Return _defaultdbProfile
+            Return SavedDefaultDbProfileName
         End Get
     End Property
 
@@ -122,10 +122,10 @@ Public Class DbProfiles
     End Property
 
     Private Sub ChooseDbProfile()
-        Dim frmDbProfiles As New frmDbProfiles(Me, _defaultdbProfile)
+        Dim frmDbProfiles As New frmDbProfiles(Me, SavedDefaultDbProfileName)
         frmDbProfiles.ShowDialog()
         ' The dialog's last selection is written straight to the settings file.
-        _defaultdbProfile = frmDbProfiles.DefaultDbProfile
+        SavedDefaultDbProfileName = frmDbProfiles.DefaultDbProfile
     End Sub
 
     Function GetSchema() As System.Xml.Schema.XmlSchema Implements System.Xml.Serialization.IXmlSerializable.GetSchema

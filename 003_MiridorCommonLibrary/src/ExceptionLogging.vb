@@ -4,7 +4,6 @@ Imports System.Linq.Expressions
 Imports Microsoft.Practices.EnterpriseLibrary.Data
 Imports Microsoft.Practices.EnterpriseLibrary.Data.Sql
 Public Class ExceptionLogging
-    Private exepurl As String
 
     ''' <summary>
     ''' Writes one row through sp_toplogFull. The application name, message, exception type name and
@@ -26,8 +25,8 @@ Public Class ExceptionLogging
 
 
         db.AddInParameter(cmd, "@vcAna1", DbType.String, application)
-        db.AddInParameter(cmd, "@vcAna2", DbType.String, exdb.Message.ToString())
-        db.AddInParameter(cmd, "@vcAna3", DbType.String, exdb.GetType().Name.ToString())
+        db.AddInParameter(cmd, "@vcAna2", DbType.String, exdb.Message)
+        db.AddInParameter(cmd, "@vcAna3", DbType.String, exdb.GetType().Name)
         db.AddInParameter(cmd, "@vcAna4", DbType.String, "")
         db.AddInParameter(cmd, "@vcAna5", DbType.String, "")
         db.AddInParameter(cmd, "@vcMemo", DbType.String, exdb.StackTrace.ToString())

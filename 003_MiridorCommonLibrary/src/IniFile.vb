@@ -1,5 +1,4 @@
 Imports System.IO
-Imports miridor.Common.Library.dMAX.core
 
 Public Class IniFile
     ''' <summary>
@@ -34,7 +33,6 @@ Public Class IniFile
             If IsNothing(_dbProfiles) Then
                 For Each section In Sections
                     If section.StartsWith("Database") Then
-                        Dim dbProfileName = section.TrimStart("Database".ToCharArray)
                         If IsNothing(_dbProfiles) Then
                             _dbProfiles = New DbProfiles
                         End If

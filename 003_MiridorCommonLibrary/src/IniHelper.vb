@@ -15,9 +15,8 @@ Public Module IniHelper
 Public Function Read(fileName As String, section As String, key As String, defVal As String) As String
 	Try
 
-        Dim length As Integer
         Dim sb As New System.Text.StringBuilder(255)
-		length = GetPrivateProfileString(section, key, defVal, sb, sb.Capacity, fileName)
+		GetPrivateProfileString(section, key, defVal, sb, sb.Capacity, fileName)
 		Return sb.ToString
 
 		Catch ex As Exception

@@ -43,8 +43,8 @@ Public Class UserParamHelper
 		Dim retVal As String = String.Empty
 		Try
 			' Values travel as command parameters and are never spliced into the SQL text.
-			Dim sc As String = "select [dbo].[GetApp_UserParam] (@sysDep, @usCode, @uspSection, @uspCode, @lgCode, @cabParam)"
-			Dim cmd = DirectCast(db.GetSqlStringCommand(sc), SqlCommand)
+			Dim sqlQuery As String = "select [dbo].[GetApp_UserParam] (@sysDep, @usCode, @uspSection, @uspCode, @lgCode, @cabParam)"
+			Dim cmd = DirectCast(db.GetSqlStringCommand(sqlQuery), SqlCommand)
 
 			db.AddInParameter(cmd, "@sysDep", DbType.String, sysDep)
 			db.AddInParameter(cmd, "@usCode", DbType.String, user)

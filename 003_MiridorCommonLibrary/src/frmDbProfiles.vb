@@ -42,8 +42,8 @@ Public Class frmDbProfiles
         For Each p As DbProfile In Profiles
             Dim name As String = p.Name
             ' The "Database" prefix is removed: "DatabaseSales" gives "Sales".
-            Dim name2 As String = CType(name.Substring("Database".Length), String)
-            Dim item As New ListViewItem(name2)
+            Dim shortName As String = name.Substring("Database".Length)
+            Dim item As New ListViewItem(shortName)
             ' The Tag keeps the full section name, which is what gets matched and returned.
             item.Tag = name
             item.ImageIndex = 0
@@ -99,7 +99,6 @@ Public Class frmDbProfiles
     Private Sub lvProfiles_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvProfiles.SelectedIndexChanged
         If lvProfiles.SelectedItems.Count > 0 Then
             Dim profileName As String = lvProfiles.SelectedItems(0).Tag
-            Dim p As DbProfile = Profiles.Find(Function(p1 As DbProfile) p1.Name = profileName)
             ' Merely highlighting an item changes the result, so any way of closing returns the
             ' last highlighted profile.
             Me.DefaultDbProfile = profileName
