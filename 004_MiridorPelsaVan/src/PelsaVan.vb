@@ -18,16 +18,16 @@ Public Class PelsaVan
     Private ReadOnly Property word() As Microsoft.Office.Interop.Word.Application
         Get
             If IsNothing(_word) Then
-                Dim ActiveW As Boolean = True
+                Dim wordRunning As Boolean = True
                 Try
                     ' GetActiveObject throws COMException when no Word instance is running; the
                     ' Finally block then starts a new, visible instance.
                     _word = Runtime.InteropServices.Marshal.GetActiveObject("Word.Application")
                 Catch ex As COMException
-                    ActiveW = False
+                    wordRunning = False
                     writetrace(ex.Message & vbCrLf & ex.StackTrace)
                 Finally
-                    If Not ActiveW Then
+                    If Not wordRunning Then
                         _word = New Microsoft.Office.Interop.Word.Application()
                         _word.Visible = True
                     End If
@@ -84,9 +84,9 @@ Public Class PelsaVan
     Public Sub MailMerge(ByVal dataSource As String, ByVal template As String) Implements IPelsaVan.MailMerge
         ' The clipboard gets the template, then the data source, separated by CRLF. This happens
         ' before the add-in call.
-        Dim cpcontent As String = template & vbCrLf & dataSource
+        Dim clipboardText As String = template & vbCrLf & dataSource
         Try
-            System.Windows.Forms.Clipboard.SetText(cpcontent)
+            System.Windows.Forms.Clipboard.SetText(clipboardText)
             WordAddin.MailMerge(dataSource, template)
         Catch ex As Exception
             writetrace(ex.Message & vbCrLf & ex.StackTrace)
@@ -142,8 +142,8 @@ Public Class PelsaVan
     Public Function CheckWinWord() As String
         ' Any WINWORD process counts, whether or not the add-in is loaded. The result is returned
         ' as the string "1" or "0".
-        Dim AllProc() As Process = Process.GetProcessesByName("WINWORD")
-        If AllProc.Count > 0 Then
+        Dim wordProcesses() As Process = Process.GetProcessesByName("WINWORD")
+        If wordProcesses.Count > 0 Then
             Return "1"
         Else
             Return "0"
@@ -168,9 +168,7 @@ Public Class PelsaVan
                 fs = File.Create(path)
             End If
 
-            Dim str As String = ""
-
-            str = "*************************"
+            Dim str As String = "*************************"
             str += "Message : " & vbCrLf
             str += msg & vbCrLf
             str += infosuplem
