@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports System.Data.SqlClient
 Imports Microsoft.Practices.EnterpriseLibrary.Common
 Imports Microsoft.Practices.EnterpriseLibrary.Data
-Imports Microsoft.Practices.EnterpriseLibrary.Data.SqlClient
+Imports Microsoft.Practices.EnterpriseLibrary.Data.Sql
 
 ''' <summary>
 ''' The database, language and form name of the last call are held here, and the translation helpers
@@ -33,10 +33,6 @@ Public Module CommonInfoIntradoc
             Dim command As SqlCommand
             Dim pname As String
             If message Is String.Empty Then
-                Dim sqlConnection1 As New SqlConnection()
-
-                Dim cmd As New SqlCommand()
-                Dim reader As SqlDataReader
                 pname = "[dbo].[sp_PortalTopMessage]"
                 command = _Db.GetStoredProcCommand(pname)
 
@@ -67,10 +63,10 @@ Public Module CommonInfoIntradoc
         _FormName = form.Name
         _Db = db
         _Lg = lg
-        Dim control = form.Controls.Cast(Of Control)
-        TranslateControls(control, GetType(Label))
-        TranslateControls(control, GetType(Button))
-        TranslateControls(control, GetType(CheckBox))
+        Dim controls = form.Controls.Cast(Of Control)
+        TranslateControls(controls, GetType(Label))
+        TranslateControls(controls, GetType(Button))
+        TranslateControls(controls, GetType(CheckBox))
 
 
     End Sub
@@ -81,24 +77,20 @@ Public Module CommonInfoIntradoc
     ''' current text as default.
     ''' </summary>
     Public Sub TranslateSubControlPanel(ByVal c As TableLayoutPanel)
-        Dim columns As Integer = c.ColumnCount
-        Dim rows As Integer = c.RowCount
-        Dim _list = {"Button", "Label", "CheckBox", "TableLayoutPanel"}
+        Dim controlTypes = {"Button", "Label", "CheckBox", "TableLayoutPanel"}
 
 
         Dim ctlCollection = From cc As Control In c.Controls
-                       Where _list.Contains(cc.GetType.Name.ToString)
+                       Where controlTypes.Contains(cc.GetType.Name)
                        Select cc
 
         For Each ct As Control In ctlCollection
 
 
-            Dim indexPosition As TableLayoutPanelCellPosition = c.GetCellPosition(ct)
-
             If ct.HasChildren And ct.GetType.Name = "TableLayoutPanel" Then
                 TranslateSubControlPanel(ct)
             Else
-                ct.Text = TopMessageV2(_Db, _FormName & "_Control", ct.GetType.Name.ToString, ct.Name, _Lg, ct.Text)
+                ct.Text = TopMessageV2(_Db, _FormName & "_Control", ct.GetType.Name, ct.Name, _Lg, ct.Text)
             End If
 
         Next
