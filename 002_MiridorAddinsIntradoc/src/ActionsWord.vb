@@ -8,7 +8,7 @@ Partial Public Class ActionsWord
 
     Private Sub BtSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtSave.Click
         Try
-            If ContainsSpecialChars(gestdoc.fileName.ToString.Trim) Then
+            If ContainsSpecialChars(gestdoc.fileName.Trim) Then
                 MsgBox("Caractère(s) interdit(s) dans le nom de fichier")
             Else
                 'sauvegarde liste des mails du module OUTLOOK
@@ -59,8 +59,8 @@ Partial Public Class ActionsWord
         Dim result As Boolean
         ' The set is the double quote plus * / \ < > | : ?; for example "devis:2" gives True and
         ' "devis 2" gives False.
-        Dim strHol As String = "" + Chr(&H22) + "*/\<>|:?"
-        result = s.IndexOfAny(strHol.ToCharArray) <> -1
+        Dim forbiddenChars As String = ControlChars.Quote & "*/\<>|:?"
+        result = s.IndexOfAny(forbiddenChars.ToCharArray) <> -1
         Return result
     End Function
 End Class

@@ -45,7 +45,7 @@ End Class
 ''' Drop-down hosting one control. Zero margins and padding with AutoSize off keep it at the
 ''' control's size as taken at construction.
 ''' </summary>
-Class WebBroswerToolTip2
+Class WebBrowserToolTip
     Inherits ToolStripDropDown
     Public ctl As Control
 

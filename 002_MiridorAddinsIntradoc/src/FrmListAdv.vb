@@ -12,7 +12,7 @@ Public Class FrmListAdv
     ''' this list.
     ''' </summary>
     Public ListMail As New List(Of MailsGrid)
-    Private ListAttachmenByMail As New List(Of AttachGrid)
+    Private ListAttachmentByMail As New List(Of AttachGrid)
     Private Popsearch As FrmDbSearch
     Private PopTreeView As TreeView
     ''' <summary>
@@ -106,7 +106,7 @@ Public Class FrmListAdv
                 For Each item In common.gestdoc.mails
                     ' Only IPM.NOTE items are cast to Outlook.MailItem; other item classes go
                     ' through late-bound Object calls.
-                    If CType(item, Object).MessageClass.ToString.ToUpper = "IPM.NOTE" Then
+                    If item.MessageClass.ToString.ToUpper = "IPM.NOTE" Then
                         ListMail.Add(CreateMail(i, CType(item, Microsoft.Office.Interop.Outlook.MailItem)))
                     Else : ListMail.Add(CreateMail(i, item))
                     End If
@@ -115,13 +115,13 @@ Public Class FrmListAdv
                 'on efface la liste
                 common.gestdoc.mails.Clear()
             Else
-                If CType(common.gestdoc.Doc, Object).MessageClass.ToString.ToUpper = "IPM.NOTE" Then
+                If common.gestdoc.Doc.MessageClass.ToString.ToUpper = "IPM.NOTE" Then
                     ListMail.Add(CreateMail(i, CType(common.gestdoc.Doc, Microsoft.Office.Interop.Outlook.MailItem)))
                 Else : ListMail.Add(CreateMail(i, common.gestdoc.Doc))
                 End If
             End If
         Else
-            If CType(common.gestdoc.Doc, Object).MessageClass.ToString.ToUpper = "IPM.NOTE" Then
+            If common.gestdoc.Doc.MessageClass.ToString.ToUpper = "IPM.NOTE" Then
                 ListMail.Add(CreateMail(i, CType(common.gestdoc.Doc, Microsoft.Office.Interop.Outlook.MailItem)))
             Else : ListMail.Add(CreateMail(i, common.gestdoc.Doc))
             End If
@@ -168,10 +168,10 @@ Public Class FrmListAdv
         MailGrid.Path = common.gestdoc.FullPath
 
         'Remplir le grid des mails
-        MailGrid.MailSubject = CType(Mail, Object).Subject
+        MailGrid.MailSubject = Mail.Subject
 
         'selection des mails
-        If CType(Mail, Object).MessageClass.ToString.ToUpper = "IPM.NOTE" Then
+        If Mail.MessageClass.ToString.ToUpper = "IPM.NOTE" Then
             If GestDoc.GetMailAttachment(CType(Mail, Microsoft.Office.Interop.Outlook.MailItem)).Count > 0 Then
                 MailGrid.Attach = True
             Else : MailGrid.Attach = False
@@ -180,17 +180,17 @@ Public Class FrmListAdv
             MailGrid.Attach = False
         End If
 
-        MailGrid.Body = CType(Mail, Object).Body  'Boby du message
+        MailGrid.Body = Mail.Body  'Boby du message
         MailGrid.Mail = Mail 'mail 
-        MailGrid.Comment = CType(Mail, Object).Subject 'comment = objet du mail
+        MailGrid.Comment = Mail.Subject 'comment = objet du mail
         'liste les attachments selon class
-        If CType(Mail, Object).MessageClass.ToString.ToUpper = "IPM.NOTE" Then
+        If Mail.MessageClass.ToString.ToUpper = "IPM.NOTE" Then
             Dim collAttach As List(Of Microsoft.Office.Interop.Outlook.Attachment) = GestDoc.GetMailAttachment(CType(Mail, Microsoft.Office.Interop.Outlook.MailItem))
             'initialisation de la list
-            ListAttachmenByMail = New List(Of AttachGrid)
+            ListAttachmentByMail = New List(Of AttachGrid)
             'boucle pour ajuouter la piece jointe au grid
-            For usi As Integer = 0 To collAttach.Count - 1 Step 1
-                Dim AttachItem As Microsoft.Office.Interop.Outlook.Attachment = collAttach(usi)
+            For attachIndex As Integer = 0 To collAttach.Count - 1 Step 1
+                Dim AttachItem As Microsoft.Office.Interop.Outlook.Attachment = collAttach(attachIndex)
                 'Cree objet de type AttahGrid
                 Dim mailAttachment As New AttachGrid
                 mailAttachment.Attachement = AttachItem.FileName
@@ -204,16 +204,16 @@ Public Class FrmListAdv
                 End If
 
 
-                mailAttachment.Index = usi
+                mailAttachment.Index = attachIndex
                 'si extension est permise
-                If System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".doc" Or
-                     System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".docx" Or
-                    System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".xls" Or
-                    System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".xlsx" Or
-                    System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".ppt" Or
-                    System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".pptx" Or
-                    System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".pdf" Or
-                    System.IO.Path.GetExtension(AttachItem.FileName).ToString.ToLower = ".msg" Then
+                If System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".doc" Or
+                     System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".docx" Or
+                    System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".xls" Or
+                    System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".xlsx" Or
+                    System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".ppt" Or
+                    System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".pptx" Or
+                    System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".pdf" Or
+                    System.IO.Path.GetExtension(AttachItem.FileName).ToLower = ".msg" Then
                     mailAttachment.Selected = True 'selected
                 Else
                     mailAttachment.Selected = False 'Non selected
@@ -223,9 +223,9 @@ Public Class FrmListAdv
                 ' Ext keeps the leading dot: "report.pdf" gives AttachmentFile "report" and Ext
                 ' ".pdf".
                 mailAttachment.Ext = System.IO.Path.GetExtension(AttachItem.FileName)
-                ListAttachmenByMail.Add(mailAttachment) 'ajout de l'objet Attachmetnt grid
+                ListAttachmentByMail.Add(mailAttachment) 'ajout de l'objet Attachmetnt grid
             Next
-            MailGrid.MailAttachements = ListAttachmenByMail
+            MailGrid.MailAttachements = ListAttachmentByMail
         End If
 
         Return MailGrid
@@ -582,17 +582,17 @@ Public Class FrmListAdv
         'ouvrir l'euvent si il existe.
         If e.RowIndex <> -1 Then
             'recupere le mail actuel
-            Dim PjMails As MailsGrid = ListMail(e.RowIndex)
+            Dim CurrentMail As MailsGrid = ListMail(e.RowIndex)
 
-            If Not String.IsNullOrEmpty(PjMails.Affaire) Then
-                For Each PjMail As AttachGrid In PjMails.MailAttachements
-                    PjMail.Path = String.Format(PjMail.Path, PjMails.Affaire)
+            If Not String.IsNullOrEmpty(CurrentMail.Affaire) Then
+                For Each PjMail As AttachGrid In CurrentMail.MailAttachements
+                    PjMail.Path = String.Format(PjMail.Path, CurrentMail.Affaire)
                 Next
             End If
 
             'remplir le grid des PJ
             DgvAttachements.AutoGenerateColumns = False
-            DgvAttachements.DataSource = PjMails.MailAttachements
+            DgvAttachements.DataSource = CurrentMail.MailAttachements
             DgvAttachements.Columns(0).DataPropertyName = "Selected"
             DgvAttachements.Columns(1).DataPropertyName = "AttachmentFile"
             DgvAttachements.Columns(2).DataPropertyName = "Ext"

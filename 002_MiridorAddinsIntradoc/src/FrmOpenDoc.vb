@@ -12,7 +12,7 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 Public Class FrmOpenDoc
 #Region "Variable"
     Private webBrowser1 As WebBrowser
-    Private toolTip As WebBroswerToolTip2
+    Private toolTip As WebBrowserToolTip
     Private _dsTree As DataSet = Nothing
     Private _FrmDisplayDoc As FrmDisplayDoc = Nothing
     Private displayClick As Integer = 0
@@ -98,30 +98,30 @@ Public Class FrmOpenDoc
                     If (folder.Trim <> "") And i = 0 Then
                         ' Find searches the whole tree by key, so a folder already present is not
                         ' added again.
-                        Dim nodef As TreeNode() = TrvFolders.Nodes.Find(key, True)
-                        If nodef.Length = 0 Then
+                        Dim found As TreeNode() = TrvFolders.Nodes.Find(key, True)
+                        If found.Length = 0 Then
                             Root.Nodes.Add(key, folder)
                         End If
                     ElseIf (folder.Trim <> "") And i > 0 Then
-                        Dim Noded As TreeNode() = TrvFolders.Nodes.Find(key, True)
-                        If Noded.Length = 0 Then
-                            Dim Nodep As TreeNode() = TrvFolders.Nodes.Find(ParentKey, True)
-                            If Nodep.Length = 0 Then
+                        Dim found As TreeNode() = TrvFolders.Nodes.Find(key, True)
+                        If found.Length = 0 Then
+                            Dim parents As TreeNode() = TrvFolders.Nodes.Find(ParentKey, True)
+                            If parents.Length = 0 Then
                                 ' If the parent is not in the tree yet, the folder is added at
                                 ' top level, beside the case root.
                                 TrvFolders.Nodes.Add(key, folder)
                             Else
 
-                                Nodep(0).Nodes.Add(key, folder)
+                                parents(0).Nodes.Add(key, folder)
                             End If
 
                         Else
 
-                            Dim NodeP As TreeNode() = TrvFolders.Nodes.Find(ParentKey, True)
-                            If NodeP.Length > 0 Then
+                            Dim parents As TreeNode() = TrvFolders.Nodes.Find(ParentKey, True)
+                            If parents.Length > 0 Then
 
-                                If NodeP(0).Nodes.Find(key, True).Length = 0 Then
-                                    NodeP(0).Nodes.Add(key, folder)
+                                If parents(0).Nodes.Find(key, True).Length = 0 Then
+                                    parents(0).Nodes.Add(key, folder)
                                 End If
                             End If
 
@@ -142,15 +142,15 @@ Public Class FrmOpenDoc
 #Region "Events"
     Private Sub TrvFolders_TreeViewSelectionChanged(ByVal sender As Object, ByVal ev As System.Windows.Forms.TreeViewEventArgs) Handles TrvFolders.TreeViewSelectionChanged
         DGFolder.Rows.Clear()
-        Dim subfold As String() = New String() {gestdoc.aff_Code.ToString.Trim() & "\"}
+        Dim caseSeparator As String() = New String() {gestdoc.aff_Code.Trim() & "\"}
 
         ' The first piece of the split is the folder path below the case. With node
         ' "A1\Contracts\2020" it gives "Contracts\2020". With the root node "A1" there is no "A1\"
         ' to split on, so the whole "A1" comes back and is blanked below.
-        Dim ssub = ev.Node.FullPath.Split(subfold, StringSplitOptions.RemoveEmptyEntries)(0).ToString
+        Dim subFolder = ev.Node.FullPath.Split(caseSeparator, StringSplitOptions.RemoveEmptyEntries)(0)
 
-        If ssub.Trim = gestdoc.aff_Code.Trim Then
-            ssub = ""
+        If subFolder.Trim = gestdoc.aff_Code.Trim Then
+            subFolder = ""
         End If
         If _dsTree IsNot Nothing Then
             Dim RowQuery As IEnumerable(Of DataRow)
@@ -158,28 +158,28 @@ Public Class FrmOpenDoc
                 Case "word"
                     ' The extension is the part after the last dot: "report.v2.docx" gives "docx".
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
-                           Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(ssub), "", ssub & "\")) And
+                           Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(subFolder), "", subFolder & "\")) And
                            (IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("docx") Or
                            IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("doc") Or
                            IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("dot") Or
                            IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("dotx"))
                 Case "excel"
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
-                           Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(ssub), "", ssub & "\")) And
+                           Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(subFolder), "", subFolder & "\")) And
                            (IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("xlsx") Or
                            IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("xls"))
                 Case "powerpoint"
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
-                          Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(ssub), "", ssub & "\")) And
+                          Where row("id_path").ToString.Equals(If(String.IsNullOrEmpty(subFolder), "", subFolder & "\")) And
                           (IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("pptx") Or
                           IO.Path.GetExtension(row("id_filename").ToString).TrimStart("."c).Trim().ToLower().Equals("ppt"))
                 Case Else
                     ' This is the only branch that lowercases both sides before comparing id_path.
                     RowQuery = From row As DataRow In _dsTree.Tables(0).Rows
-                        Where row("id_path").ToString.ToLower.Equals(If(String.IsNullOrEmpty(ssub), "", ssub.ToString.ToLower & "\"))
+                        Where row("id_path").ToString.ToLower.Equals(If(String.IsNullOrEmpty(subFolder), "", subFolder.ToLower & "\"))
             End Select
 
-            Dim Filefound = RowQuery.Select(Function(row)
+            Dim filesFound = RowQuery.Select(Function(row)
                                                 Dim fileItem As New FileModel
                                                 fileItem.id_filename = row("id_filename").ToString
                                                 fileItem.id_comment = row("id_comment").ToString
@@ -188,18 +188,18 @@ Public Class FrmOpenDoc
                                                 Return fileItem
                                             End Function)
 
-            For Each we In Filefound.ToList()
+            For Each foundFile In filesFound.ToList()
                 Dim Icon As Bitmap = My.Resources.txt
-                Select Case IO.Path.GetExtension(we.id_filename).TrimStart("."c).Trim().ToLower()
+                Select Case IO.Path.GetExtension(foundFile.id_filename).TrimStart("."c).Trim().ToLower()
                     Case "txt"
 
                         Icon = My.Resources.txt
                         'If there is a file .msg with same name use IconMsg and display Msg
                         'file.
-                        If File.Exists(gestdoc.pathRoot + "\" + gestdoc.aff_Code.ToString + "\" + ssub + "\" + we.id_filename.Replace(".txt", ".msg")) Then
+                        If File.Exists(gestdoc.pathRoot + "\" + gestdoc.aff_Code + "\" + subFolder + "\" + foundFile.id_filename.Replace(".txt", ".msg")) Then
                             ' The shown name switches to the .msg file, so later clicks build
                             ' their path to the .msg rather than the .txt.
-                            we.id_filename = we.id_filename.Replace(".txt", ".msg")
+                            foundFile.id_filename = foundFile.id_filename.Replace(".txt", ".msg")
                             Icon = My.Resources.msg
                         End If
                     Case "jpg"
@@ -221,7 +221,7 @@ Public Class FrmOpenDoc
 
                 End Select
 
-                Me.DGFolder.Rows.Add(Nothing, we.id_filename, Icon, we.id_comment, we.dCreate, we.dUpdate)
+                Me.DGFolder.Rows.Add(Nothing, foundFile.id_filename, Icon, foundFile.id_comment, foundFile.dCreate, foundFile.dUpdate)
             Next
 
         End If
@@ -311,8 +311,8 @@ Public Class FrmOpenDoc
 
     Private Sub BtAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtAdd.Click
         ' FullPath is the last clicked file; Outlook adds the checked files whatever it is.
-        Dim fichier As New FileInfo(FullPath)
-        If gestdoc.App.ToLower() = "outlook" OrElse (fichier.Exists AndAlso fichier.Length > 0) Then
+        Dim chosenFile As New FileInfo(FullPath)
+        If gestdoc.App.ToLower() = "outlook" OrElse (chosenFile.Exists AndAlso chosenFile.Length > 0) Then
             Select Case gestdoc.App.ToLower()
                 Case "outlook"
                     ' The attachments come from the checked list, not from FullPath.

@@ -501,16 +501,16 @@ Public Class GestPrestation
                     Methodtarif = .Item("pre_Method_Tarif").ToString
                     ' Only the text "0" unlocks. Any other value, including NULL read as "", sets
                     ' the lock.
-                    MethodtarifLock = IIf(.Item("pre_Method_Tarif_Lock").ToString.ToUpper = "0", False, True)
+                    MethodtarifLock = .Item("pre_Method_Tarif_Lock").ToString <> "0"
                     preTarif = .Item("pre_Tarif").ToString
                     ' Only "N" or "n" gives False; NULL becomes "" and reads as True. The same
                     ' rule applies to pre_To_Bill below.
-                    isUrgent = IIf(.Item("pre_Urgent").ToString.ToUpper = "N", False, True)
+                    isUrgent = .Item("pre_Urgent").ToString.ToUpper <> "N"
                     Qt = CDec(.Item("pre_Qty").ToString)
                     Amount = CDec(.Item("pre_Amount").ToString)
                     ' An empty memo here makes the Comment getter fall back to gestdoc.Comment.
                     Comment = .Item("pre_Memo").ToString
-                    isBillable = IIf(.Item("pre_To_Bill").ToString.ToUpper = "N", False, True)
+                    isBillable = .Item("pre_To_Bill").ToString.ToUpper <> "N"
                 End With
             End If
         Catch ex As Exception

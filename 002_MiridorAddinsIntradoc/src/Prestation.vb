@@ -60,7 +60,7 @@ Partial Public Class Prestation
         End If
         CmbMethods.Enabled = prest.MethodtarifLock
         ' The tariff number is editable only while the selected pricing method key is 3.
-        txtNumtarif.Enabled = IIf(CInt(CmbMethods.SelectedValue) = 3, True, False)
+        txtNumtarif.Enabled = CInt(CmbMethods.SelectedValue) = 3
         cbxFact.Checked = prest.isBillable
         cbxUrgent.Checked = prest.isUrgent
 
@@ -155,7 +155,7 @@ Partial Public Class Prestation
     ''' Only commits the code outside loading and UpdateData. Otherwise the control is reset to
     ''' prest.TarCode so it keeps showing prest's value.
     ''' </summary>
-    Private Sub STarif_SearchChanged2(ByVal sender As Object, ByVal e As TopSystem.Windows.Forms.ResultEventArgs) Handles STarif.GetingResult
+    Private Sub STarif_GetingResult(ByVal sender As Object, ByVal e As TopSystem.Windows.Forms.ResultEventArgs) Handles STarif.GetingResult
         Try
             If Not firstLoad And Not itemChanging Then
                 If Not String.IsNullOrEmpty(STarif.Text) Then

@@ -42,21 +42,21 @@ Public Class Save
                 End If
 
                 If olItem IsNot Nothing Then
-                    Dim PA As Outlook.PropertyAccessor
+                    Dim propertyAccessor As Outlook.PropertyAccessor
                     ' MAPI property tag of the transport headers, read through the
                     ' PropertyAccessor: a mail received has them, a mail sent has none.
-                    Dim PR_SMTP_ADDRESS As String = _
+                    Dim PR_TRANSPORT_MESSAGE_HEADERS As String = _
                         "http://schemas.microsoft.com/mapi/proptag/0x007D001E"
-                    PA = olItem.PropertyAccessor
+                    propertyAccessor = olItem.PropertyAccessor
 
-                    Dim strSmtpSender As String = ""
+                    Dim transportHeaders As String = ""
                     Try
-                        strSmtpSender = PA.GetProperty(PR_SMTP_ADDRESS)
+                        transportHeaders = propertyAccessor.GetProperty(PR_TRANSPORT_MESSAGE_HEADERS)
                     Catch ex As Exception
                         ' Outlook fails to read a property that the mail does not have.
                     End Try
 
-                    If strSmtpSender = "" Then _mode = "oo" Else _mode = "oi"
+                    If transportHeaders = "" Then _mode = "oo" Else _mode = "oi"
                 ElseIf gestdoc.App = "excel" Then
                     _mode = "e"
                 ElseIf gestdoc.App = "word" Then
@@ -304,7 +304,7 @@ Public Class Save
             ' message. When the service option is off or the file name is rejected, nothing
             ' happens here.
             If prest.Clients.Count > 0 Then
-                If gestdoc.isPrestation = True And ContainsSpecialChars(gestdoc.fileName.ToString) = False Then
+                If gestdoc.isPrestation = True And ContainsSpecialChars(gestdoc.fileName) = False Then
                     changeTabControl()
                     If gestdoc.App = "outlook" Then
                         Dim frmListAdv As FrmListAdv = DirectCast(ParentForm, FrmSaveDoc).frmListAdv
@@ -404,20 +404,20 @@ Public Class Save
                     ' String.Format throws FormatException.
                     If Not String.IsNullOrEmpty(oldAffCode) And Not oldAffCode.Trim = SAffaire.Text Then
                         Dim newpath As String = gestdoc.pathRoot & "\{0}\" & gestdoc.pathFolder
-                        Dim res As String = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, SAffaire.Text.ToString.Trim).ToString
+                        Dim res As String = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, SAffaire.Text.Trim)
                         res = newpath.Replace("{0}", SAffaire.Text.Trim)
                         frmListAdv.DgvMails.Rows(i).Cells(2).Value = res
                     Else
-                        frmListAdv.DgvMails.Rows(i).Cells(2).Value = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, SAffaire.Text.ToString.Trim).ToString
+                        frmListAdv.DgvMails.Rows(i).Cells(2).Value = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, SAffaire.Text.Trim)
                     End If
 
                     If frmListAdv.ListMail.Item(i).MailAttachements IsNot Nothing Then
-                        For Each atach As AttachGrid In frmListAdv.ListMail.Item(i).MailAttachements
+                        For Each attachment As AttachGrid In frmListAdv.ListMail.Item(i).MailAttachements
 
                             If Not String.IsNullOrEmpty(oldAffCode) And Not oldAffCode.Trim = SAffaire.Text Then
-                                atach.Path = gestdoc.AttachPath
+                                attachment.Path = gestdoc.AttachPath
                             Else
-                                atach.Path = String.Format(atach.Path, frmListAdv.DgvMails.Rows(i).Cells(1).Value.ToString.Trim)
+                                attachment.Path = String.Format(attachment.Path, frmListAdv.DgvMails.Rows(i).Cells(1).Value.ToString.Trim)
                             End If
                         Next
                     End If
@@ -451,22 +451,22 @@ Public Class Save
                         Dim oldAffCode As String = frmListAdv.DgvMails.Rows(i).Cells(1).Value.ToString.Trim
                         frmListAdv.DgvMails.Rows(i).Cells(1).Value = ev.Result.Item("aff_Code").Trim
                         If Not String.IsNullOrEmpty(oldAffCode) And Not oldAffCode.Trim = ev.Result.Item("aff_Code") Then
-                            Dim res As String = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, ev.Result.Item("aff_Code").ToString.Trim).ToString
+                            Dim res As String = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, ev.Result.Item("aff_Code").Trim)
                             ' Replace swaps every occurrence of the old code in the path, not only
                             ' the case folder segment.
                             res = res.Replace(oldAffCode, ev.Result.Item("aff_Code").Trim)
                             frmListAdv.DgvMails.Rows(i).Cells(2).Value = res
                         Else
-                            frmListAdv.DgvMails.Rows(i).Cells(2).Value = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, ev.Result.Item("aff_Code").ToString.Trim).ToString
+                            frmListAdv.DgvMails.Rows(i).Cells(2).Value = String.Format(frmListAdv.DgvMails.Rows(i).Cells(2).Value.ToString, ev.Result.Item("aff_Code").Trim)
                         End If
 
 
                         If frmListAdv.ListMail.Item(i).MailAttachements IsNot Nothing Then
-                            For Each atach As AttachGrid In frmListAdv.ListMail.Item(i).MailAttachements
+                            For Each attachment As AttachGrid In frmListAdv.ListMail.Item(i).MailAttachements
                                 If Not String.IsNullOrEmpty(oldAffCode) And Not oldAffCode.Trim = ev.Result.Item("aff_Code") Then
-                                    atach.Path = atach.Path.ToString.Replace(oldAffCode, ev.Result.Item("aff_Code").Trim)
+                                    attachment.Path = attachment.Path.Replace(oldAffCode, ev.Result.Item("aff_Code").Trim)
                                 Else
-                                    atach.Path = String.Format(atach.Path, frmListAdv.DgvMails.Rows(i).Cells(1).Value.ToString.Trim)
+                                    attachment.Path = String.Format(attachment.Path, frmListAdv.DgvMails.Rows(i).Cells(1).Value.ToString.Trim)
                                 End If
                             Next
                         End If

@@ -2,15 +2,15 @@ Public Class TypeFileOutlook
 
 #Region "Methods"
 
-    Private Sub cbxDocx_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxMsg.CheckedChanged
+    Private Sub cbxMsg_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbxMsg.CheckedChanged
         gestdoc.isMsg = cbxMsg.Checked
-        gestdoc.isTxt = CbxTxt.Checked.ToString
+        gestdoc.isTxt = CbxTxt.Checked
     End Sub
 
-    Private Sub TypeFileWord_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TypeFileOutlook_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             gestdoc.isMsg = cbxMsg.Checked
-            gestdoc.isTxt = cbxMsg.Checked.ToString
+            gestdoc.isTxt = cbxMsg.Checked
             gestdoc.isSaveAttach = False
             gestdoc.isSaveAttachOnly = False
             ' The attachment grid and path box follow cbxAttached, which starts unchecked.
@@ -65,7 +65,7 @@ Public Class TypeFileOutlook
     End Sub
 
     Private Sub CbxTxt_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CbxTxt.CheckedChanged
-        gestdoc.isTxt = CbxTxt.Checked.ToString
+        gestdoc.isTxt = CbxTxt.Checked
     End Sub
 
 #End Region
