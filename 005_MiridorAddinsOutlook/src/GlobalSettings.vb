@@ -49,7 +49,7 @@ Public Class GlobalSettings
       Return Miridor.Common.Library.UserParamHelper.GetParam(Of String)(Common.Db, Common.User, GlobalSection, "FilterType", "Days")
     End Get
     Set(value As String)
-      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterType", value.ToString)
+      Miridor.Common.Library.UserParamHelper.SetParam(Common.Db, Common.User, GlobalSection, "FilterType", value)
     End Set
   End Property
 #End Region

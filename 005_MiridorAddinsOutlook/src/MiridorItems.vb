@@ -13,9 +13,8 @@ Public Class MiridorItem
         lstProperties = Me.GetType.GetProperties()
 
         For Each propertyInfo As System.Reflection.PropertyInfo In lstProperties
-            Dim property_name As String = propertyInfo.Name
-            Dim value As Object = Me.GetType.GetProperty(property_name).GetValue(Me, Nothing)
-            Dim typeInfo As Type = Me.GetType.GetProperty(property_name).PropertyType
+            Dim value As Object = propertyInfo.GetValue(Me, Nothing)
+            Dim typeInfo As Type = propertyInfo.PropertyType
             Dim dbParamType As DbType
 
             ' Matches on exact type. Nullable dates go as DateTime, and any type not listed is
@@ -34,7 +33,7 @@ Public Class MiridorItem
                 Case Else
                     dbParamType = DbType.String
             End Select
-            Common.Db.AddInParameter(sqlCmd, property_name, dbParamType, value)
+            Common.Db.AddInParameter(sqlCmd, propertyInfo.Name, dbParamType, value)
         Next
 
         intResult = Common.Db.ExecuteNonQuery(sqlCmd)

@@ -23,7 +23,7 @@ Public Class Synchronizer(Of AvType As {New, iMiridorItem})
     Private ReadOnly Property ItemType As String
         Get
             If String.IsNullOrEmpty(_itemType) Then
-                _itemType = String.Format("{0}", GetType(AvType).Name)
+                _itemType = GetType(AvType).Name
             End If
             Return _itemType
         End Get
@@ -50,8 +50,7 @@ Public Class Synchronizer(Of AvType As {New, iMiridorItem})
             OutlookItems = GetOutlookItems()
             Dim synchArg As New MiridorSyncArgument(MiridorItems.Count)
             RaiseEvent BeforeSync(synchArg)
-            For Each AvItem As AvType In MiridorItems
-                Dim i As AvType = AvItem
+            For Each i As AvType In MiridorItems
                 Dim status As String
                 Dim key As String = i.MiridorId
                 ' A 1-based position, so the last item reports value = maximum.

@@ -89,7 +89,7 @@ Public Class SynchronizerControl
     End Property
 
     <System.ComponentModel.Category("Miridor-Outlook")>
-    Public ReadOnly Property FoldePath As String
+    Public ReadOnly Property FolderPath As String
         Get
             Dim result As String = String.Empty
             If Not DesignMode Then
@@ -131,12 +131,12 @@ Public Class SynchronizerControl
     End Sub
 
     Public Sub Bind()
-        lblFolderPath.Text = FoldePath
+        lblFolderPath.Text = FolderPath
     End Sub
 
     Public Sub Synchronize()
         ' Skipped unless enabled and a folder path is known.
-        If cbxSelector.Checked AndAlso Not String.IsNullOrEmpty(FoldePath) Then
+        If cbxSelector.Checked AndAlso Not String.IsNullOrEmpty(FolderPath) Then
             Dim f As Microsoft.Office.Interop.Outlook.Folder = Common.outlookapplication.Session.GetFolderFromID(EntryId, StoreId)
             Select Case SelectorType
                 Case itemType.People
@@ -154,13 +154,13 @@ Public Class SynchronizerControl
         End If
     End Sub
 
-    Public Sub Init(ByVal isInSych As Boolean)
-        cbxSelector.Enabled = Not isInSych
-        btChooseFolder.Enabled = Not isInSych
+    Public Sub Init(ByVal isInSync As Boolean)
+        cbxSelector.Enabled = Not isInSync
+        btChooseFolder.Enabled = Not isInSync
         ' The label is hidden only where the progress bar appears, since both occupy the same
         ' spot.
-        lblFolderPath.Visible = Not isInSych Or (isInSych And Not cbxSelector.Checked)
-        pbStatus.Visible = isInSych And cbxSelector.Checked
+        lblFolderPath.Visible = Not isInSync Or (isInSync And Not cbxSelector.Checked)
+        pbStatus.Visible = isInSync And cbxSelector.Checked
     End Sub
 
     Public Sub New()

@@ -165,11 +165,8 @@ Partial Public NotInheritable Class ThisAddIn
 
     Private Sub ThisAddIn_Startup() Handles Me.Startup
         Try
-            Dim strInipath As String
-            ' The folder and file name are joined by string concatenation before Path.Combine,
-            ' which receives a single argument.
-            strInipath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Top System\Miridor\avo.ini")
-            Dim parser As ConfigParser = New ConfigParser(strInipath)
+            Dim iniPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Top System\Miridor\avo.ini"
+            Dim parser As ConfigParser = New ConfigParser(iniPath)
             ' Settings, and sync when enabled, are loaded only when the server answers.
             ' Otherwise the add-in is marked offline and the offline dialog may be shown.
             If (parser.IsServerAvailable(30000)) Then
@@ -239,9 +236,8 @@ Partial Public NotInheritable Class ThisAddIn
 
     Protected Overrides Function CreateRibbonExtensibilityObject() As Microsoft.Office.Core.IRibbonExtensibility
         Try
-            Dim strInipath As String
-            strInipath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Top System\Miridor\avo.ini")
-            Dim parser As ConfigParser = New ConfigParser(strInipath)
+            Dim iniPath As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) + "\Top System\Miridor\avo.ini"
+            Dim parser As ConfigParser = New ConfigParser(iniPath)
             ' With no server the ribbon object is Nothing, so no ribbon is loaded for the
             ' session. This is checked separately from the startup check.
             If (parser.IsServerAvailable(30000)) Then
@@ -351,7 +347,6 @@ Partial Public NotInheritable Class ThisAddIn
                 ' message class, including subclasses of IPM.Note, passes the raw CurrentItem.
                 If I.CurrentItem.MessageClass.ToString.ToUpper = "IPM.NOTE" Then
                     Mail = TryCast(I.CurrentItem, MailItem)
-                    Dim dt As DateTime = CType(Mail, MailItem).ReceivedTime
                 Else
                     Mail = I.CurrentItem
 
@@ -368,7 +363,7 @@ Partial Public NotInheritable Class ThisAddIn
     'save
     Private Sub ShowSaveIntradoc()
         Dim Expl As Object
-        Dim ExOSV As Microsoft.Office.Interop.Outlook.Explorer
+        Dim explorer As Microsoft.Office.Interop.Outlook.Explorer
         Dim selectedMail As Microsoft.Office.Interop.Outlook.MailItem
 
         Dim Mail As Object
@@ -380,9 +375,8 @@ Partial Public NotInheritable Class ThisAddIn
 
             'Save   
             If TypeOf Expl Is Microsoft.Office.Interop.Outlook.Explorer Then
-                Dim ol = Globals.ThisAddIn.Application.GetNamespace("MAPI")
-                ExOSV = Globals.ThisAddIn.Application.ActiveExplorer()
-                Dim SelectedItem As Microsoft.Office.Interop.Outlook.Selection = ExOSV.Selection
+                explorer = Globals.ThisAddIn.Application.ActiveExplorer()
+                Dim SelectedItem As Microsoft.Office.Interop.Outlook.Selection = explorer.Selection
                 Dim MailToSaveObj As New List(Of Object)
                 For i As Integer = 0 To (SelectedItem.Count - 1)
                     ' Selection is 1-based, hence i + 1. A non-"Note" item only shows a
@@ -459,7 +453,7 @@ Partial Public NotInheritable Class ThisAddIn
 
                     ' The attachments are listed first, as the loop replaces them on the mail.
                     For Each attachment As Microsoft.Office.Interop.Outlook.Attachment In attachments.Cast(Of Microsoft.Office.Interop.Outlook.Attachment).ToList()
-                        ext = System.IO.Path.GetExtension(attachment.FileName).ToString.ToLower
+                        ext = System.IO.Path.GetExtension(attachment.FileName).ToLower
                         Dim attachmentName As String = System.IO.Path.GetFileName(attachment.FileName)
                         Select Case ext
                             Case ".doc", ".docx"
@@ -558,7 +552,7 @@ Partial Public NotInheritable Class ThisAddIn
                 End If
                 sub_word = subject.Substring(startIndex)
                 res = sub_word.Split(New Char() {" "c})
-                Return res(0).ToString
+                Return res(0)
             End If
             Return String.Empty
         Else
@@ -647,7 +641,7 @@ Partial Public NotInheritable Class ThisAddIn
     End Sub
     Private Sub AddMailItemInbox(ByVal EntryIDCollection As String)
         Try
-            Dim ToolsDb As DbCommand
+            Dim insertCommand As DbCommand
             Dim sqlQuery As String
             Dim ns As Microsoft.Office.Interop.Outlook.NameSpace = Application.GetNamespace("MAPI")
             Dim Inbox As MAPIFolder = Application.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox)
@@ -656,7 +650,7 @@ Partial Public NotInheritable Class ThisAddIn
             ' stored as EntryIDFolder, and the resolved item's EntryID is stored as
             ' EntryIDItem.
             inboxMail = ns.GetItemFromID(EntryIDCollection, Inbox.StoreID)
-            Dim str As String = Inbox.StoreID
+            Dim storeId As String = Inbox.StoreID
             Dim part1 As String = String.Empty
             Dim part2 As String = String.Empty
             Dim part3 As String = String.Empty
@@ -666,9 +660,9 @@ Partial Public NotInheritable Class ThisAddIn
             ' with no length limit. For a 600-character StoreID: part1 = 1–255, part2 =
             ' 256–510, part3 = 511–600. An ID of 255 characters or fewer leaves part2 and
             ' part3 empty.
-            If Len(str) > 255 Then
-                part1 = Left$(str, 255)
-                part2 = Mid$(str, 256, Len(str) - 255)
+            If Len(storeId) > 255 Then
+                part1 = Left$(storeId, 255)
+                part2 = Mid$(storeId, 256, Len(storeId) - 255)
                 If Len(part2) > 255 Then
                     part3 = Mid$(part2, 256, Len(part2) - 255)
                     part2 = Left$(part2, 255)
@@ -676,7 +670,7 @@ Partial Public NotInheritable Class ThisAddIn
                     part3 = ""
                 End If
             Else
-                part1 = str
+                part1 = storeId
                 part2 = ""
                 part3 = ""
 
@@ -684,15 +678,15 @@ Partial Public NotInheritable Class ThisAddIn
 
 
             sqlQuery = "insert into mailitems (us_code,EntryIDItem,StoreIDFolder,StoreIDFolder_part2,StoreIDFolder_part3,EntryIDFolder) values (@us_code,@EntryIDItem,@StoreIDFolder,@StoreIDFolder_part2,@StoreIDFolder_part3,@EntryIDFolder)"
-            ToolsDb = Common.Db.GetSqlStringCommand(sqlQuery)
+            insertCommand = Common.Db.GetSqlStringCommand(sqlQuery)
             ' A Nothing user is stored as an empty string rather than NULL.
-            Common.Db.AddInParameter(ToolsDb, "@us_code", DbType.String, If(User, String.Empty))
-            Common.Db.AddInParameter(ToolsDb, "@EntryIDItem", DbType.String, inboxMail.EntryID)
-            Common.Db.AddInParameter(ToolsDb, "@StoreIDFolder", DbType.String, part1)
-            Common.Db.AddInParameter(ToolsDb, "@StoreIDFolder_part2", DbType.String, part2)
-            Common.Db.AddInParameter(ToolsDb, "@StoreIDFolder_part3", DbType.String, part3)
-            Common.Db.AddInParameter(ToolsDb, "@EntryIDFolder", DbType.String, If(EntryIDCollection, String.Empty))
-            Common.Db.ExecuteNonQuery(ToolsDb)
+            Common.Db.AddInParameter(insertCommand, "@us_code", DbType.String, If(User, String.Empty))
+            Common.Db.AddInParameter(insertCommand, "@EntryIDItem", DbType.String, inboxMail.EntryID)
+            Common.Db.AddInParameter(insertCommand, "@StoreIDFolder", DbType.String, part1)
+            Common.Db.AddInParameter(insertCommand, "@StoreIDFolder_part2", DbType.String, part2)
+            Common.Db.AddInParameter(insertCommand, "@StoreIDFolder_part3", DbType.String, part3)
+            Common.Db.AddInParameter(insertCommand, "@EntryIDFolder", DbType.String, If(EntryIDCollection, String.Empty))
+            Common.Db.ExecuteNonQuery(insertCommand)
 
         Catch ex As System.Exception
             ExceptionLogging.SendExceptToDB(Common.Db, ex, "outlook")

@@ -75,7 +75,7 @@ Public Class fChooseFolder
             ' The first matching case wins, so a folder that is both the current and the default
             ' path becomes the selection but never the default node.
             Select Case folder.FolderPath
-                Case _selector.FoldePath
+                Case _selector.FolderPath
                     TrvFolder.SelectedNode = newnode
                     DisplayFolderInfo()
                 Case _selector.DefaultFolderPath
@@ -106,7 +106,7 @@ Public Class fChooseFolder
         Return 0
     End Function
 
-    Public Sub CloseWihReturn()
+    Public Sub CloseWithReturn()
         If Not String.IsNullOrEmpty(lblPath.Tag) Then
             ' Index 0 is the path, 1 the entry id and 2 the store id, matching how AddFolders
             ' builds the Tag.
@@ -126,7 +126,7 @@ Public Class fChooseFolder
     End Sub
 
     Private Sub BtnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnOK.Click
-        CloseWihReturn()
+        CloseWithReturn()
     End Sub
 
     Private Sub BtnCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnCancel.Click
@@ -134,7 +134,7 @@ Public Class fChooseFolder
         Me.Close()
     End Sub
 
-    Private Sub FolderDialog_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub fChooseFolder_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Any failure ends loading silently, leaving the tree as far as it was built.
             Miridor.Common.Library.CommonInfoIntradoc.TranslateFormV2(Me, Common.Db, Common.Lg)
@@ -156,15 +156,15 @@ Public Class fChooseFolder
     End Sub
 
     Private Sub TrvFolder_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TrvFolder.DoubleClick
-        CloseWihReturn()
+        CloseWithReturn()
     End Sub
 
     Sub New(ByVal selector As SynchronizerControl)
         ' _selector must be set first, since FilterName below reads it.
         _selector = selector
         InitializeComponent()
-        Dim lg As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "FolderSynch", "FolderSynch", Common.Lg, "", "TopPortal")
-        Me.Text = String.Format(lg, FilterName)
+        Dim titleFormat As String = Miridor.Common.Library.CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinOutlook", "FolderSynch", "FolderSynch", Common.Lg, "", "TopPortal")
+        Me.Text = String.Format(titleFormat, FilterName)
     End Sub
 
     Public Sub DisplayFolderInfo()

@@ -269,7 +269,7 @@ Partial Public Class fMiridorSync
         Get
             ' The mode is read back from the button caption that the setter writes, so the
             ' captions "Basic" and "Advanced" must stay in step.
-            Return CBool(btSettings.Text = "Basic")
+            Return btSettings.Text = "Basic"
 
         End Get
         Set(ByVal advanced As Boolean)
@@ -443,7 +443,7 @@ Partial Public Class fMiridorSync
         If rbAll.Checked Then FilterType = rbAll.Tag
     End Sub
 
-    Private Sub rbFilterDate_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbFilterDays.CheckedChanged
+    Private Sub rbFilterDays_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbFilterDays.CheckedChanged
         If rbFilterDays.Checked Then FilterType = rbFilterDays.Tag
     End Sub
 
