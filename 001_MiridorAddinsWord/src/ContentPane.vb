@@ -95,7 +95,6 @@ Public Class ContentPane
             ' This puts the selection on the clipboard, replacing whatever the user had copied
             ' there.
             Globals.ThisAddIn.Application.Selection.FormattedText.Copy()
-            Dim ff As DataFormats.Format = DataFormats.GetFormat(16)
 
             ' Only the plain text of the selection reaches the box; its formatting is not kept.
             Me.txtContent.Text = Globals.ThisAddIn.Application.Selection.FormattedText.Text

@@ -4,14 +4,14 @@ Friend Module DatasetExtension
         ' Only the first table is written. With no tables, no file is created or overwritten.
         If ds.Tables.Count > 0 Then
             Dim sw As New IO.StringWriter()
-            Dim hearderList As New List(Of String)
+            Dim headerList As New List(Of String)
             For Each dc As Data.DataColumn In ds.Tables(0).Columns
-                hearderList.Add(dc.ColumnName)
+                headerList.Add(dc.ColumnName)
             Next
 
 
             ' A quote inside a name or a value is doubled, as the reader expects.
-            Dim header = String.Join(",", hearderList.ToArray.Select(Function(f) String.Format("""{0}""", f.Replace("""", """"""))))
+            Dim header = String.Join(",", headerList.ToArray.Select(Function(f) String.Format("""{0}""", f.Replace("""", """"""))))
             sw.WriteLine(header)
 
             Dim row As String

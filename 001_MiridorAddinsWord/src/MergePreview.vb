@@ -341,7 +341,6 @@ Public Class MergePreview
             ' lines. "<#LIST" tags close with "#END#>", "<#CONTENT" tags with "#>".
             Dim r As Regex = New Regex(String.Format("({0}((.|\n)*?){1})|({2}((.|\n)*?){3})", "<#LIST", "#END#>", "<#CONTENT", "#>"))
             Dim matchesTags As MatchCollection = r.Matches(docText)
-            Dim nbFusioncustom As Integer = matchesTags.Count()
             For Each t As System.Text.RegularExpressions.Match In matchesTags
                 Dim tagFusion As String
                 tagFusion = t.Value
@@ -371,9 +370,9 @@ Public Class MergePreview
                         Globals.ThisAddIn.Application.Selection.GoTo(What:=Microsoft.Office.Interop.Word.WdGoToDirection.wdGoToFirst)
                         With Globals.ThisAddIn.Application.Selection.Range.Find
                             ' Positional arguments: no case, whole-word, wildcard, sounds-like or
-                            ' word-form matching, search forward, wrap 1 to continue from the top,
+                            ' word-form matching, search forward, wrap to continue from the top,
                             ' no format, replace one occurrence.
-                            .Execute(tagFusion, False, False, False, False, False, True, 1, _
+                            .Execute(tagFusion, False, False, False, False, False, True, Microsoft.Office.Interop.Word.WdFindWrap.wdFindContinue, _
                                      False, replace, CType(what, Microsoft.Office.Interop.Word.WdReplace))
                         End With
                         tagFusion = what
@@ -413,7 +412,7 @@ Public Class MergePreview
                         ' field named inside the tag is deleted, and its name, chevrons and
                         ' brackets are stripped from the search text so Find still matches the
                         ' document once the field result is gone.
-                        Dim s As String = mf.Code.Text.ToString.Replace("MERGEFIELD", "").Replace("\* MERGEFORMAT", "")
+                        Dim s As String = mf.Code.Text.Replace("MERGEFIELD", "").Replace("\* MERGEFORMAT", "")
                         If tagFusion.Contains(s.Trim) Then
                             tagFusion = tagFusion.Replace(s.Trim, "").Replace("«", "").Replace("»", "").Replace("[", "").Replace("]", "")
                             mf.Delete()
@@ -438,7 +437,7 @@ Public Class MergePreview
                         Globals.ThisAddIn.Application.Selection.Find.Replacement.ClearFormatting()
                         Globals.ThisAddIn.Application.Selection.GoTo(What:=Microsoft.Office.Interop.Word.WdGoToDirection.wdGoToFirst)
                         With Globals.ThisAddIn.Application.Selection.Find
-                            .Execute(tagFusion, False, False, False, False, False, True, 1, _
+                            .Execute(tagFusion, False, False, False, False, False, True, Microsoft.Office.Interop.Word.WdFindWrap.wdFindContinue, _
                                      False, replace, CType(what, Microsoft.Office.Interop.Word.WdReplace))
                         End With
                         tagFusion = what

@@ -56,12 +56,12 @@ Public Class MergeSourceLetter
         ' when the result is DBNull, the label keeps its previous text.
         If Not String.IsNullOrEmpty(Me.sysdep) And Not String.IsNullOrEmpty(Me.lg) _
         And Not String.IsNullOrEmpty(Me.affCode) Then
-            Dim cmd1 As SqlCommand = Common.Db.GetStoredProcCommand("[PelsaVan].[LetParamGetAffData]")
+            Dim cmd As SqlCommand = Common.Db.GetStoredProcCommand("[PelsaVan].[LetParamGetAffData]")
 
-            Common.Db.AddInParameter(cmd1, "@sysDep", DbType.String, Me.sysdep)
-            Common.Db.AddInParameter(cmd1, "@LgCode", DbType.String, Me.lg)
-            Common.Db.AddInParameter(cmd1, "@affCode", DbType.String, Me.affCode)
-            Dim result As Object = Common.Db.ExecuteScalar(cmd1)
+            Common.Db.AddInParameter(cmd, "@sysDep", DbType.String, Me.sysdep)
+            Common.Db.AddInParameter(cmd, "@LgCode", DbType.String, Me.lg)
+            Common.Db.AddInParameter(cmd, "@affCode", DbType.String, Me.affCode)
+            Dim result As Object = Common.Db.ExecuteScalar(cmd)
             If Not IsDBNull(result) Then
                 Me.lblAffInfo.Text = result
             End If
@@ -71,11 +71,11 @@ Public Class MergeSourceLetter
     Public Sub LoadContact()
         If Not String.IsNullOrEmpty(Me.sysdep) And Not String.IsNullOrEmpty(Me.lg) _
         And Not String.IsNullOrEmpty(Me.coCode) Then
-            Dim cmd1 As SqlCommand = Common.Db.GetStoredProcCommand("[PelsaVan].[LetParamGetContData]")
-            Common.Db.AddInParameter(cmd1, "@sysDep", DbType.String, Me.sysdep)
-            Common.Db.AddInParameter(cmd1, "@LgCode", DbType.String, Me.lg)
-            Common.Db.AddInParameter(cmd1, "@coCode", DbType.String, Me.coCode)
-            Dim result As Object = Common.Db.ExecuteScalar(cmd1)
+            Dim cmd As SqlCommand = Common.Db.GetStoredProcCommand("[PelsaVan].[LetParamGetContData]")
+            Common.Db.AddInParameter(cmd, "@sysDep", DbType.String, Me.sysdep)
+            Common.Db.AddInParameter(cmd, "@LgCode", DbType.String, Me.lg)
+            Common.Db.AddInParameter(cmd, "@coCode", DbType.String, Me.coCode)
+            Dim result As Object = Common.Db.ExecuteScalar(cmd)
             If Not IsDBNull(result) Then
                 Me.lblCoInfo.Text = result
             End If

@@ -46,7 +46,7 @@ Public Class MergeSourceMailingContacts
                 AddRowBeforeProcess = True
             End If
 
-            Dim WhereClause = String.Format("{0} = '{1}'", textBox.Tag, CType(textBox.Text, String).Replace("'", "''"))
+            Dim WhereClause = String.Format("{0} = '{1}'", textBox.Tag, textBox.Text.Replace("'", "''"))
             Dim cmd = DirectCast(Common.Db.GetStoredProcCommand("[PelsaVan].[TempDataGetMailContacts]"), SqlCommand)
 
             Common.Db.AddInParameter(cmd, "@Key", DbType.String, key)

@@ -208,17 +208,17 @@ Public Class PelsaVan
             Else
                 fs = File.Create(logFile)
             End If
-            Dim pref As String = ""
+            Dim entry As String = ""
             If fs IsNot Nothing Then
-                pref = "*************************"
-                pref = pref & "Message : " & vbCrLf & msg & vbCrLf & infosuplem
+                entry = "*************************"
+                entry = entry & "Message : " & vbCrLf & msg & vbCrLf & infosuplem
                 ' The extra line break is added only when supplementary info is present. Entries
                 ' end on the closing banner without a line break, so the next entry starts on the
                 ' same line.
-                If Len(infosuplem) > 0 Then pref = pref & vbCrLf
-                pref = pref & "*************************"
+                If Len(infosuplem) > 0 Then entry = entry & vbCrLf
+                entry = entry & "*************************"
                 ' GetBytes never emits the byte-order mark, even when the file was just created.
-                Dim info As System.Byte() = (New System.Text.UTF8Encoding(True)).GetBytes(pref)
+                Dim info As System.Byte() = (New System.Text.UTF8Encoding(True)).GetBytes(entry)
 
                 fs.Write(info, 0, info.Length)
                 fs.Close()

@@ -205,7 +205,7 @@ Partial Public NotInheritable Class ThisAddIn
                 SysDep = UserParamHelper.GetParam(Of String)(Common.Db, User, "Miridor", "SysDep", "000")
                 SysYear = Now.Year.ToString
                 AddHandler Application.DocumentBeforeClose, AddressOf WordApp_DocumentBeforeClose
-                AddHandler Application.WindowBeforeRightClick, AddressOf ApplicationEvents4_WindowBeforeRightClickEventHandler
+                AddHandler Application.WindowBeforeRightClick, AddressOf WordApp_WindowBeforeRightClick
                 isInitialized = True
             Else
                 OffLine = "True"
@@ -220,10 +220,9 @@ Partial Public NotInheritable Class ThisAddIn
     End Sub
 
 
-    Public Sub ApplicationEvents4_WindowBeforeRightClickEventHandler(selection As Microsoft.Office.Interop.Word.Selection, ByRef Cancel As Boolean)
+    Public Sub WordApp_WindowBeforeRightClick(selection As Microsoft.Office.Interop.Word.Selection, ByRef Cancel As Boolean)
 
         If selection.Text.Trim.Length > 0 Then
-            Dim texte = selection.Text
             SetCommandVisibility("add", True)
         Else
             SetCommandVisibility("add", False)
@@ -408,9 +407,9 @@ Partial Public NotInheritable Class ThisAddIn
 
         ' Type is set to Unknown here as well, because Reset may fail before setting it.
         Type = MergeType.Unknown
-        Dim fedPane As MergePane = ShowMergePane(mergeKind)
+        Dim mergePane As MergePane = ShowMergePane(mergeKind)
 
-        Return fedPane
+        Return mergePane
     End Function
 
     Private Function IsTemplateNeeded(ByVal mergeKind As MergeType) As Boolean
@@ -464,8 +463,6 @@ Partial Public NotInheritable Class ThisAddIn
             ' The pane is only created when fields were found or no template is needed; otherwise
             ' Nothing is returned below.
             If Not selectedFields = String.Empty Or Not IsTemplateNeeded(mergeKind) Then
-                Dim oldType As MergeType = Type
-
                 Dim pane = New MergePane(mergeKind)
                 Dim width As Integer = pane.Width
                 pane.AllowDrop = True
@@ -512,8 +509,8 @@ Partial Public NotInheritable Class ThisAddIn
 
             ' The alert shows only while the registry value is absent; any stored value, whatever
             ' it is, suppresses it.
-            Dim myValue As Object = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Top System", "showOfflineAlert", Nothing)
-            If myValue Is Nothing Then
+            Dim alertSetting As Object = Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\Top System", "showOfflineAlert", Nothing)
+            If alertSetting Is Nothing Then
                 Dim frm = New TopSystem.Windows.formOffLine
                 frm.ShowDialog()
             End If
@@ -569,11 +566,11 @@ Partial Public NotInheritable Class ThisAddIn
     Private Sub ReplaceFields()
         Try
 
-            Dim fedPane As FieldsReplace = New FieldsReplace
+            Dim replacePane As FieldsReplace = New FieldsReplace
             Dim pane As Microsoft.Office.Tools.CustomTaskPane
-            Dim width As Integer = fedPane.Width
+            Dim width As Integer = replacePane.Width
             Dim title As String = CommonInfoIntradoc.TopMessageV2(Common.Db, "AddinWord", "OfficeWord", "ReplaceFusion", Lg, "", "TopPortal")
-            pane = CustomTaskPanes.Add(fedPane, title)
+            pane = CustomTaskPanes.Add(replacePane, title)
             pane.DockPosition = Microsoft.Office.Core.MsoCTPDockPosition.msoCTPDockPositionFloating
             pane.Width = width
             pane.Height = 130
@@ -685,7 +682,7 @@ Partial Public NotInheritable Class ThisAddIn
 
                 With .DataSource
                     .FirstRecord = 1
-                    .LastRecord = -16
+                    .LastRecord = Microsoft.Office.Interop.Word.WdMailMergeDefaultRecord.wdDefaultLastRecord
                 End With
                 Globals.ThisAddIn.Ribbon.Activate()
                 Dim docname As String = Globals.ThisAddIn.ActiveDocument.FullName
@@ -737,7 +734,7 @@ Partial Public NotInheritable Class ThisAddIn
                 .SuppressBlankLines = True
                 With .DataSource
                     .FirstRecord = 1
-                    .LastRecord = -16
+                    .LastRecord = Microsoft.Office.Interop.Word.WdMailMergeDefaultRecord.wdDefaultLastRecord
                 End With
                 Globals.ThisAddIn.Ribbon.Activate()
                 Dim docname As String = Globals.ThisAddIn.ActiveDocument.FullName

@@ -25,6 +25,7 @@ namespace Microsoft.Office.Interop.Word
     public enum WdCursorType { wdCursorWait = 0, wdCursorIBeam = 1, wdCursorNormal = 2 }
     public enum WdWordDialog { wdDialogFileOpen = 80, wdDialogFileSaveAs = 84 }
     public enum WdFindWrap { wdFindStop = 0, wdFindContinue = 1, wdFindAsk = 2 }
+    public enum WdMailMergeDefaultRecord { wdDefaultFirstRecord = 1, wdDefaultLastRecord = -16 }
 
     public delegate void ApplicationEvents4_DocumentBeforeCloseEventHandler(Document Doc, ref bool Cancel);
     public delegate void ApplicationEvents4_WindowBeforeRightClickEventHandler(Selection Sel, ref bool Cancel);
