@@ -87,11 +87,11 @@ Public Class FieldsReplace
             Common.Db.AddInParameter(cmd, "@Lg", Data.DbType.String, Me.lg)
 
             Me.dsSource = Common.Db.ExecuteDataSet(cmd)
-            Dim dsTarget As New Data.DataSet
+            Dim dsTarget As Data.DataSet
 
             Dim cmdTarget As System.Data.SqlClient.SqlCommand = DirectCast(Common.Db.GetStoredProcCommand("[PelsaVan].[GetFieldType]"), System.Data.SqlClient.SqlCommand)
             Common.Db.AddInParameter(cmdTarget, "@Lg", Data.DbType.String, Me.lg)
-            dsTarget = Common.Db.ExecuteDataSet(cmd)
+            dsTarget = Common.Db.ExecuteDataSet(cmdTarget)
 
 
             Me.cbFieldSource.ValueMember = "Code"

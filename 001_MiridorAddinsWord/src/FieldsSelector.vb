@@ -175,7 +175,6 @@ Public Class FieldsSelector
                 Dim RowInfo As DataRow = (DirectCast(Row.DataBoundItem, DataRowView)).Row
                 If IsNothing(RowInfo) = False Then
                     Dim Code As String = RowInfo.Field(Of String)("Code")
-                    Dim Description As String = RowInfo.Field(Of String)("Description")
                     Dim oRange As Microsoft.Office.Interop.Word.Range
                     oRange = Globals.ThisAddIn.Application.Selection.Range
                     ActiveDocument.Fields.Add(oRange, Microsoft.Office.Interop.Word.WdFieldType.wdFieldMergeField, Code)
@@ -192,7 +191,7 @@ Public Class FieldsSelector
     ''' Option Compare Text makes these comparisons ignore case, so "fieldIndice" matches. A change
     ''' to lg reloads everything; a source or index change reloads only the fields.
     ''' </summary>
-    Private Sub MailMergeFieldSelector_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles Me.PropertyChanged
+    Private Sub FieldsSelector_PropertyChanged(ByVal sender As Object, ByVal e As System.ComponentModel.PropertyChangedEventArgs) Handles Me.PropertyChanged
         Select Case e.PropertyName
             Case "lg"
                 GetInitialData()

@@ -538,7 +538,7 @@ Public Class MergePreview
         End If
     End Sub
 
-    Private Sub dgPreview_DragDrop_1(sender As Object, e As DragEventArgs) Handles dgPreview.DragDrop
+    Private Sub dgPreview_DragDrop(sender As Object, e As DragEventArgs) Handles dgPreview.DragDrop
         ' The dropped data itself is not read; the new block takes the text of Word's current
         ' selection, with id 0.
         Dim ContentPane As ContentPane = New ContentPane(Globals.ThisAddIn.Application.Selection.Text, "new", 0)
@@ -548,7 +548,7 @@ Public Class MergePreview
 
     <System.Security.Permissions.UIPermissionAttribute(System.Security.Permissions.SecurityAction.Assert,
     Clipboard:=System.Security.Permissions.UIPermissionClipboard.AllClipboard)>
-    Private Sub dgPreview_DragEnter1(sender As Object, e As DragEventArgs) Handles dgPreview.DragEnter
+    Private Sub dgPreview_DragEnter(sender As Object, e As DragEventArgs) Handles dgPreview.DragEnter
         ' DragDrop is raised only when DragEnter sets an effect other than None.
         e.Effect = DragDropEffects.Copy
     End Sub
